@@ -1,0 +1,53 @@
+Partial Class Taomainin
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents iconsmall As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripDropDownButton3 As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents ToolStripMenuItem16 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tsGrid0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGrid6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsGridX As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridX1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridX2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridX3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridX4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridX5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridX6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsGridY6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripDropDownButtonSnap As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents toolbarnapXY As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbarnapX As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbarnapY As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolbarnapCross As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewElevation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDrawOffSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnubeamtable As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuprintcover As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnufileprint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnucheckcolmratio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnucheckewallratio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnutoolsep As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnutoolsakuzu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tooltippanel As System.Windows.Forms.Panel
+    Friend WithEvents tooltippanel2 As System.Windows.Forms.Panel
+    Friend WithEvents tooltiplabel As System.Windows.Forms.Label
+    Friend WithEvents PanelToolBar As System.Windows.Forms.Panel
+    Friend WithEvents mnuprintgene As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnueditsiyoufinish As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnueditsiyouewall As System.Windows.Forms.ToolStripMenuItem
+End Class

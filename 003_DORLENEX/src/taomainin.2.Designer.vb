@@ -1,0 +1,56 @@
+Partial Class Taomainin
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewCross As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDrawPosCheck As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Statusmousejob As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents mnuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileProjOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSearch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents iconPoint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconinmode As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconauto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconnonauto As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents icongridsnap As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconxsnap As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconysnap As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents icon45 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconcross As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconcut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconenlarge As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuNewZai As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuNewHin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuNewJW As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuNewTW As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileTempOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStrip2 As System.Windows.Forms.ToolStrip
+    Friend WithEvents zainew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents hinnew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents jwnew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents twnew As System.Windows.Forms.ToolStripButton
+    Friend WithEvents zaieasy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents hineasy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconsp1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents icontemplate As System.Windows.Forms.ToolStripButton
+    Friend WithEvents icondataopen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconsp2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents iconsave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconsaveas As System.Windows.Forms.ToolStripButton
+    Friend WithEvents iconprint As System.Windows.Forms.ToolStripButton
+    Friend WithEvents spf0 As System.Windows.Forms.ToolStripSeparator
+End Class
