@@ -158,18 +158,6 @@ Partial Public Module taogrfx
 
     End Sub
 
-    Public Enum TaoInclusion
-        AllIn               '包含(内包) 内側の詰め込み
-        AllOut              '包含(外包)
-        NoInclusion         'クロス
-        BlueSame            '一致(複線）　完全内包のfillと捕らえられる
-        RedSame             '一致(複線）
-        LapPoint            '接触(線）
-        LapIn               '接触(点) 内側の詰め込み
-        LapLine             '接触(複線) 内側の詰め込み
-        PointLineBlueSame   '接触と一致の組み合わせ 
-        PointLineRedSame    '接触と一致の組み合わせ
-    End Enum
 
 
     Public Function PolyInclusion(ByVal blue() As PointF, ByVal red() As PointF) As TaoInclusion
