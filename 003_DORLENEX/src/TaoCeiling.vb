@@ -284,9 +284,6 @@ Partial Public Module taowood4
     End Structure
 
     Partial Public Structure TaoCeiling
-        Public Name As String
-        Public Note As String
-        Public Kind As Integer
         Public Overrides Function ToString() As String
             Return Name
         End Function

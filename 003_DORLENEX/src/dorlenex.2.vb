@@ -8,7 +8,7 @@ Imports zenteNix.taostring
 Imports zenteNix.taofilesys
 Imports zenteNix.taoexec
 
-Partial Public Module dorlenex
+Partial Public Module taowood4
 
     '**** DATA STRUCTURE ****
 

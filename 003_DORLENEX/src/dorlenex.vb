@@ -1,6 +1,6 @@
 Imports zenteNix.taogrfx
 
-Partial Public Module dorlenex
+Partial Public Module taowood4
 
 #Region "member type"
 
@@ -8,36 +8,7 @@ Partial Public Module dorlenex
     ''' Every member table is indexed (floor index, slot). In the lookups below the floor index is
     ''' kaino minus the kind's FirstKai.
     ''' </summary>
-    Public g_tuka(,) As TaoColm
-
-    Public g_eyuka(,) As TaoRectMember
-    Public g_ebalc(,) As TaoRectMember
-    Public g_ev(,) As TaoRectMember
-    Public g_eyane(,) As TaoRectMember
-
-    Public g_temppoint(,) As TaoColm '仮想点
-
-    Public g_e3yuka(,) As TaoPolyLoad       '片持壁床伏図用
-    Public g_e3balc(,) As TaoPolyLoad       '片持壁床伏図用
-    Public g_e3yane(,) As TaoPolyLoad       '片持壁床伏図用
-
-    Public g_3yuka(,) As TaoPolyLoad
-    Public g_3balc(,) As TaoPolyLoad
-    Public g_3yane(,) As TaoPolyLoad
-
-    Public g_yanemen(,) As TaoPolyLoad
-    Public g_nokipoly(,) As TaoPolyLoad
-
-    Public g_moya(,) As TaoLoadMember
-
-    Public g_zoning(,) As TaoRectMember
-    Public g_gousei(,) As TaoRectMember
-    Public g_kaidan(,) As TaoRectMember
-
     Public g_e3kaidan(,) As TaoPolyLoad   '片持壁床伏図用
-    Public g_kaidan3(,) As TaoPolyLoad
-
-    Public g_gousei3(,) As TaoPolyLoad
 
 #End Region
 

@@ -6,15 +6,7 @@ Imports TAO_PRINT.TAOPrint
 Imports zenteNix.taovalue
 Imports zenteNix.taogrfx
 Imports DORLENEX.dorlenexprint
-Partial Module dorlenexprint
-    ''' <summary>
-    ''' m_prnwidth and m_prnheight are the page bounds used to clamp grids and to decide page
-    ''' breaks.
-    ''' </summary>
-    Dim m_projmaxjikux, m_projmaxjikuy As Integer
-    Dim m_modulex, m_moduley As Single
-    Dim m_axisposx, m_axisposy As Single
-    Dim m_prnwidth, m_prnheight As Single
+Partial Module taowood4print
     ''' <summary>
     ''' Draws X axis names along a horizontal line at y, from startjiku to lastjiku in either order.
     ''' A descending range steps backwards. Names sit above the line and span lengths below it.

@@ -5,8 +5,6 @@ Imports zenteNix.taovalue
 
 Partial Module taowood4print
 
-    Public Property g_print As TAOPrint
-
     Private Function EwallValueAns(ByVal kaino As Integer) As String
         'return string
         Dim str1, str2 As String

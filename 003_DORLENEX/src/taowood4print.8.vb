@@ -6,8 +6,6 @@ Imports zenteNix.taovalue
 
 Partial Module taowood4print
 
-    Public Property g_print As TAO_PRINT.TAOPrint
-
     '''<summary>軸組図、耐力壁線-通、エレベーション</summary>
     '''<returns>終了高さ</returns>
     '''<param name="dbl">値=true。2面用(エレベーション用),False:1日面に入れる</param>

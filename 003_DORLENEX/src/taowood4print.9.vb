@@ -12,8 +12,6 @@ Partial Module taowood4print
     ''' <summary>
     ''' Every routine here draws through g_print, so it must be set before any of them run.
     ''' </summary>
-    Public Property g_print As TAOPrint
-
     '*******************************************************
     'Chap４上  立面図
     '*******************************************************
