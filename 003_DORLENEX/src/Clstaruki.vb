@@ -191,17 +191,17 @@ Public Class Clstaruki
         Dim load As Integer
         Dim w As Single
         Dim swm As String = ""
-        Dim pos As Single = tao_CurrentY
+        Dim pos As Single = g_print.tao_CurrentY
         ' Past 200 the page is ended and printing resumes near the top, at 3.
         If pos > 200 Then
-            Call TAO_EndPage()
+            Call g_print.TAO_EndPage()
             pos = 3
         End If
         '●材料定数
         Dim Sdv As String = "[ " & d.name & " ]"
-        pos = TAO_String(Sdv, 10, pos)
+        pos = g_print.TAO_String(Sdv, 10, pos)
         Dim mzai As String = MaterialData(d, area, ix, ze)
-        Dim mzai_pos As Single = TAO_String(mzai, 10 + 30, pos + 3)
+        Dim mzai_pos As Single = g_print.TAO_String(mzai, 10 + 30, pos + 3)
         pos = DrawBeam(pos + 5, d)
 
         ' The load text starts below whichever is lower, the material text or the beam drawing.
@@ -223,10 +223,10 @@ Public Class Clstaruki
             Dim vv As String
             vv = YaneLoad(d.load, d.pit, w)
             dv &= vv
-            Call TAO_String(dv, 10, mzai_pos)
-            Call taoCurrentYadd(3)
+            Call g_print.TAO_String(dv, 10, mzai_pos)
+            Call g_print.taoCurrentYadd(3)
             Call StressOut(d, w, fb, fs, young, area, ix, ze, lmt)
-            Call taoCurrentYadd(3)
+            Call g_print.taoCurrentYadd(3)
         End If
         '長期積雪
         If BinaryTrue(load, 1) Then
@@ -236,10 +236,10 @@ Public Class Clstaruki
             dv = "[ 長期積雪 ]" & vbCrLf
             dv &= MaterialAllow(d.woodno - 1, 1, d.d, m_sys)
             dv &= RoofSnowLoad(d.load, d.koubai, 1, d.pit, w)
-            Call TAO_String(dv, 10)
-            Call taoCurrentYadd(3)
+            Call g_print.TAO_String(dv, 10)
+            Call g_print.taoCurrentYadd(3)
             Call StressOut(d, w, fb, fs, young, area, ix, ze, lmt)
-            Call taoCurrentYadd(3)
+            Call g_print.taoCurrentYadd(3)
         End If
         '短期積雪
         If BinaryTrue(load, 2) Then
@@ -249,10 +249,10 @@ Public Class Clstaruki
             dv = "[ 短期積雪 ]" & vbCrLf
             dv &= MaterialAllow(d.woodno - 1, 2, d.d, m_sys)
             dv &= RoofSnowLoad(d.load, d.koubai, 2, d.pit, w)
-            Call TAO_String(dv, 10)
-            Call taoCurrentYadd(3)
+            Call g_print.TAO_String(dv, 10)
+            Call g_print.taoCurrentYadd(3)
             Call StressOut(d, w, fb, fs, young, area, ix, ze, lmt)
-            Call taoCurrentYadd(3)
+            Call g_print.taoCurrentYadd(3)
         End If
         '短期風
         If BinaryTrue(load, 3) Then
@@ -264,21 +264,21 @@ Public Class Clstaruki
             ' WindLoadWeight fills w (uplift), w2 (downward) and swm (the downward text). The
             ' uplift text and stresses print first, then the downward ones.
             dv = WindLoadWeight(d, q, w, w2, swm)
-            Call TAO_String(dv, 10)
-            Call taoCurrentYadd(3)
+            Call g_print.TAO_String(dv, 10)
+            Call g_print.taoCurrentYadd(3)
             ' Uplift can make w negative, so StressOut gets the magnitude only. The printed load
             ' line above keeps the sign.
             w = Math.Abs(w)
             Call StressOut(d, w, fb, fs, young, area, ix, ze, lmt)
-            Call taoCurrentYadd(3)
-            Call TAO_String(swm, 10)
-            Call taoCurrentYadd(3)
+            Call g_print.taoCurrentYadd(3)
+            Call g_print.TAO_String(swm, 10)
+            Call g_print.taoCurrentYadd(3)
             w2 = Math.Abs(w2)
             Call StressOut(d, w2, fb, fs, young, area, ix, ze, lmt)
-            Call taoCurrentYadd(3)
+            Call g_print.taoCurrentYadd(3)
         End If
 
-        Return tao_CurrentY
+        Return g_print.tao_CurrentY
     End Function
     '梁表示
     Private Function DrawBeam(pos As Single, d As TaoTarukiMember) As Single
@@ -563,7 +563,7 @@ Public Class Clstaruki
 
         End Select
         If dv <> "" Then
-            Call TAO_String(dv, 10, tao_CurrentY)
+            Call g_print.TAO_String(dv, 10, g_print.tao_CurrentY)
         End If
 
     End Sub

@@ -281,7 +281,7 @@ Partial Public Class Clscalc
     ''' 2 gives NL.102. It returns an empty string when the file does not exist. Assigning a value
     ''' has no effect.
     ''' </summary>
-    Friend Property VerticalColmValueFile(ByVal loadtype As Integer) As String
+    Default Friend Property VerticalColmValueFile(ByVal loadtype As Integer) As String
         Get
             Dim fname As String = ""
             If loadtype >= 0 AndAlso loadtype <= 3 Then

@@ -492,7 +492,7 @@ Partial Public Class Clscalc
     '返り値　　：index
     '備考　　　:
     '************************************************
-    Friend ReadOnly Property EwallLenAns(ByVal kaino As Integer, ByVal xy As XYHoukou, ByVal powerhoukou As Integer) As String
+    Friend ReadOnly Property EwallLenAns(ByVal kaino As Integer, ByVal xy As XYHoukou, Optional ByVal powerhoukou As Integer = 0) As String
         Get
             Dim mesarr As String = ""
 

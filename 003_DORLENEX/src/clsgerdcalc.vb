@@ -3768,6 +3768,57 @@ Partial Public Class clsgerdcalc : Implements IDisposable
         Return rstring
     End Function
 
+    ''' <summary>
+    ''' 軸組検定比図の梁の表示データ。kaino 階の梁 gno のスパンごとに、RatioListTitle で決めた
+    ''' 応力種別 w の結果を返す。各要素は ArrayList で、スパン中央の平面X・Y の後に凡例の順の文字列
+    ''' （梁名称、梁せい、曲げモーメント、左右せん断力、各検定比、たわみ、たわみスパン比）が続く。
+    ''' スパンがモジュール未満は省略、中間荷重の作用しない区間は梁名称・梁せいのみ。
+    ''' </summary>
+    Friend Function GerdRatioJikuOut(ByVal kaino As Integer, ByVal gno As Integer, ByVal w As Integer) As ArrayList
+        Dim retlist As New ArrayList
+        Dim kai As Integer = kaino - m_minkai
+        ' Storeys below m_minkai are not calculated and get no labels.
+        If kai < 0 Then Return retlist
+        Dim calctype As GerdStressType = m_jikustress(w)
+        Dim sparray As ArrayList = m_calcdata(kai, gno).spandata
+        Dim gmate As GerdMaterial = m_material(kai, gno)
+        Dim wload() As GPSKdata = {}
+        Dim pload() As GPSKdata = {}
+        Dim wdeltaload() As GPSKdata = {}
+        Dim pdeltaload() As GPSKdata = {}
+        Dim simplecant As Integer
+        For spanindex As Integer = 0 To sparray.Count - 1
+            Dim gspan As GerdSpan = CType(sparray(spanindex), GerdSpan)
+            If gspan.span < g_module Then Continue For
+            '左（上）端の支持条件を決定
+            If gspan.simplecanty = 1 AndAlso spanindex = 0 Then
+                simplecant = 1
+            ElseIf gspan.simplecanty = 2 AndAlso spanindex = sparray.Count - 1 Then
+                simplecant = 2
+            Else
+                simplecant = 0
+            End If
+            Dim onedata As New ArrayList
+            onedata.Add((gspan.pos1.X + gspan.pos2.X) / 2)
+            onedata.Add((gspan.pos1.Y + gspan.pos2.Y) / 2)
+            onedata.Add("No." & (gno + 1).ToString)
+            If CalctypeTrue(calctype) AndAlso CalcLoadTypeData(gspan.wpload, calctype, wload, pload, wdeltaload, pdeltaload) > 0 Then
+                Dim bd As clstaocmq.BeamData = SpanCmq(calctype, gspan.span * 100, simplecant, wload, pload)
+                Dim arr As New ArrayList
+                GerdOneCalcC(gspan, bd, calctype, gmate, arr)
+                ' arr holds the left shear twice (items 2 and 3); the legend lists it once.
+                arr.RemoveAt(2)
+                onedata.AddRange(arr)
+            Else
+                Dim d As Integer = gmate.calcd
+                If d = 0 Then d = gmate.d
+                onedata.Add(d.ToString)
+            End If
+            retlist.Add(onedata)
+        Next
+        Return retlist
+    End Function
+
 #Region "Windgerd"
 
     Friend Function MakeWindGerd(ByVal kaino As Integer, _

@@ -646,7 +646,7 @@ Partial Public Class frmkiso
         If indexs.Count = 0 Then Return
         Dim index As Integer = indexs(0)
 
-        Dim sline As taogrfx.TaoLine = g_appdata.g_clskiso.get_NunoLine(index)
+        Dim sline As taogrfx.TaoLine = g_appdata.g_clskiso.NunoLine(index)
         ' Clears the previously highlighted line before drawing the selected one.
         taodrawdata.TempRefresh()
         taodrawdata.TempLine(sline.pos1, sline.pos2, Color.Blue, 2, True)

@@ -524,7 +524,7 @@ Partial Module taowood4print
         ' One font size, chosen from the whole text to fit the printable width, is used for every
         ' page. The Pop below restores the previous size, so the two must stay paired.
         unituny = g_print.PrintableFontSizeSet(sstr, prnwidth)
-        taowooddata.FontSizePush(unituny)
+        FontSizePush(unituny)
         ' ChrW(12) is the form-feed character, and each segment between form feeds is printed on
         ' its own page.
         sdata = Split(sstr, ChrW(12))
@@ -533,7 +533,7 @@ Partial Module taowood4print
             Call g_print.TAO_String(title, 0)
             g_print.TAO_EndPage()
         Next i
-        taowooddata.FontSizePop()
+        FontSizePop()
         Return True
     End Function
 #End Region
@@ -662,7 +662,7 @@ Partial Module taowood4print
 
         ypos += 5
         ' The list is printed at size 8. The Pop after the loop restores the previous size.
-        taowooddata.FontSizePush(8)
+        FontSizePush(8)
         For i As Integer = 0 To rr.Length - 1
             ' rr(i) = 1 selects entry i, and allout prints every entry. Entries with an empty name
             ' are skipped either way.
@@ -676,7 +676,7 @@ Partial Module taowood4print
             End If
 
         Next i
-        taowooddata.FontSizePop()
+        FontSizePop()
         Return ypos
     End Function
 #End Region

@@ -157,5 +157,14 @@ Partial Module taowood4print
         ''' </summary>
         CalcEffect = 100
     End Enum
+    '計算書の版（g_apptypeと比べる）：耐震診断＝許容応力度計算のJW以上、新規はその一つ前
+    Public Enum ApplicationIndex As Integer
+        新規 = APPTYPE.APPHIN
+        耐震診断 = APPTYPE.APPJW
+    End Enum
+    '建物種別（g_apptypeと比べる）：地盤・地業を建物概要に載せるのはWood48以上
+    Public Enum HouseType As Integer
+        Wood48 = APPTYPE.APPJW
+    End Enum
 
 End Module

@@ -16,50 +16,50 @@ Partial Module taowood4print
         If g_appdata.g_clscalc.m_powercalc Then
             ret = "CASE 1   [ X方向→　Y方向↑ ]" & vbCrLf & vbCrLf
             str1 = "X 方向" & vbCrLf
-            str1 = str1 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.XHoukou)
+            str1 = str1 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.XHoukou)
             str1 = str1 & vbCrLf & Chr(1)
             str2 = "Y 方向" & vbCrLf
-            str2 = str2 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.YHoukou)
+            str2 = str2 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.YHoukou)
             str2 = str2 & vbCrLf & Chr(1)
             ret = ret & str1 & str2
             str1 = g_appdata.g_clscalc.HensinrituAns(kaino, 1)
             ret = ret & str1 & Chr(1)
             ret = ret & "CASE 2   [ X方向→　Y方向↓ ]" & vbCrLf & vbCrLf
             str1 = "X 方向" & vbCrLf
-            str1 = str1 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.XHoukou)
+            str1 = str1 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.XHoukou)
             str1 = str1 & vbCrLf & Chr(1)
             str2 = "Y 方向" & vbCrLf
-            str2 = str2 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.YHoukou, 1)
+            str2 = str2 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.YHoukou, 1)
             str2 = str2 & vbCrLf & Chr(1)
             ret = ret & str1 & str2
             str1 = g_appdata.g_clscalc.HensinrituAns(kaino, 2)
             ret = ret & str1 & Chr(1)
             ret = ret & "CASE 3   [ X方向←　Y方向↑ ]" & vbCrLf & vbCrLf
             str1 = "X 方向" & vbCrLf
-            str1 = str1 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.XHoukou, 1)
+            str1 = str1 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.XHoukou, 1)
             str1 = str1 & vbCrLf & Chr(1)
             str2 = "Y 方向" & vbCrLf
-            str2 = str2 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.YHoukou)
+            str2 = str2 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.YHoukou)
             str2 = str2 & vbCrLf & Chr(1)
             ret = ret & str1 & str2
             str1 = g_appdata.g_clscalc.HensinrituAns(kaino, 3)
             ret = ret & str1 & Chr(1)
             ret = ret & "CASE 4   [ X方向←　Y方向↓ ]" & vbCrLf & vbCrLf
             str1 = "X 方向" & vbCrLf
-            str1 = str1 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.XHoukou, 1)
+            str1 = str1 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.XHoukou, 1)
             str1 = str1 & vbCrLf & Chr(1)
             str2 = "Y 方向" & vbCrLf
-            str2 = str2 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.YHoukou, 1)
+            str2 = str2 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.YHoukou, 1)
             str2 = str2 & vbCrLf & Chr(1)
             ret = ret & str1 & str2
             str1 = g_appdata.g_clscalc.HensinrituAns(kaino, 4)
             ret = ret & str1 & Chr(1)
         Else
             str1 = "X 方向" & vbCrLf
-            str1 = str1 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.XHoukou)
+            str1 = str1 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.XHoukou)
             str1 = str1 & vbCrLf & vbCrLf
             str2 = "Y 方向" & vbCrLf
-            str2 = str2 & g_appdata.g_clscalc.get_EwallLenAns(kaino, XYHoukou.YHoukou)
+            str2 = str2 & g_appdata.g_clscalc.EwallLenAns(kaino, XYHoukou.YHoukou)
             str2 = str2 & vbCrLf & vbCrLf
             ret = ret & str1 & str2
             str1 = g_appdata.g_clscalc.HensinrituAns(kaino, 1)
@@ -183,7 +183,7 @@ Partial Module taowood4print
             ' The penthouse row takes the top index jk-1 and prints the same weight as both the
             ' floor and cumulative value. jk is then reduced so the floor loop below does not
             ' print that index again.
-            kai = g_appdata.g_clsjisin.get_KaiWei(jk - 1)
+            kai = g_appdata.g_clsjisin.KaiWei(jk - 1)
             xs = xcol(2) - 5
             g_print.TAO_String(kai.ToString, xs, ypos1, StringAlignment.Far)
             xs = xcol(3) - 5
@@ -210,21 +210,21 @@ Partial Module taowood4print
             xs = (xcol(0) + xcol(1)) / 2
             g_print.TAO_String(k.ToString, xs, ypos1)
             xs = xcol(2) - 5
-            kai = g_appdata.g_clsjisin.get_KaiWei(k - 1)
+            kai = g_appdata.g_clsjisin.KaiWei(k - 1)
             g_print.TAO_String(kai.ToString, xs, ypos1, StringAlignment.Far)
             xs = xcol(3) - 5
-            kai = g_appdata.g_clsjisin.get_KaiTotalWei(k - 1)
+            kai = g_appdata.g_clsjisin.KaiTotalWei(k - 1)
             g_print.TAO_String(kai.ToString, xs, ypos1, StringAlignment.Far)
             xs = xcol(4) - 5
-            alfa = g_appdata.g_clsjisin.get_KaiJisinAlfa(k - 1)
+            alfa = g_appdata.g_clsjisin.KaiJisinAlfa(k - 1)
             g_print.TAO_String(alfa.ToString("0.000"), xs, ypos1, StringAlignment.Far)
             xs = xcol(5) - 5
-            a1 = g_appdata.g_clsjisin.get_KaiJisinAi(k - 1)
+            a1 = g_appdata.g_clsjisin.KaiJisinAi(k - 1)
             g_print.TAO_String(a1.ToString("0.000"), xs, ypos1, StringAlignment.Far)
             xs = xcol(6) - 5
             ' The floor area is looked up with the 1-based floor number k, while the weight, alpha
             ' and Ai getters take k-1.
-            a2 = g_appdata.g_clsrei46.get_KaiJisinArea(k)
+            a2 = g_appdata.g_clsrei46.KaiJisinArea(k)
             g_print.TAO_String(a2.ToString("0.000"), xs, ypos1, StringAlignment.Far)
             xs = (xcol(6) + xcol(7)) / 2
             ' Co = 0.2 with Z and Rt taken as 1. 19.6 is Qo = 1960 N/㎡ divided by 100, which turns
@@ -322,11 +322,11 @@ Partial Module taowood4print
         ' Only these two zone lists are later passed on for wall drawing. Overhang and balcony
         ' areas are hatched but not used for walls.
         If job = Printtype.QuaterValueX Then
-            ar1 = g_appdata.g_clsrei46.get_QuaterXYZonePoly(kaino, clsrei46.quaterzone.xtop)
-            ar2 = g_appdata.g_clsrei46.get_QuaterXYZonePoly(kaino, clsrei46.quaterzone.xbottom)
+            ar1 = g_appdata.g_clsrei46.QuaterXYZonePoly(kaino, clsrei46.quaterzone.xtop)
+            ar2 = g_appdata.g_clsrei46.QuaterXYZonePoly(kaino, clsrei46.quaterzone.xbottom)
         Else
-            ar1 = g_appdata.g_clsrei46.get_QuaterXYZonePoly(kaino, clsrei46.quaterzone.yleft)
-            ar2 = g_appdata.g_clsrei46.get_QuaterXYZonePoly(kaino, clsrei46.quaterzone.yright)
+            ar1 = g_appdata.g_clsrei46.QuaterXYZonePoly(kaino, clsrei46.quaterzone.yleft)
+            ar2 = g_appdata.g_clsrei46.QuaterXYZonePoly(kaino, clsrei46.quaterzone.yright)
         End If
 
         ' Each area kind has its own hatch style: backward diagonal for quarter zones, 25 percent
@@ -336,19 +336,19 @@ Partial Module taowood4print
         ArrayPosHatch(cliparr, ar1, disx, disy)
         ArrayPosHatch(cliparr, ar2, disx, disy)
 
-        If g_appdata.g_clsrei46.get_KaiOverHangTrue(kaino) Then
+        If g_appdata.g_clsrei46.KaiOverHangTrue(kaino) Then
             Dim ar3, ar4 As ArrayList
             g_print.taoHatchBrush(Drawing2D.HatchStyle.Percent25, Color.Black, Color.Transparent)
             If job = Printtype.QuaterValueX Then
-                ar3 = g_appdata.g_clsrei46.get_QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.xtop)
-                ar4 = g_appdata.g_clsrei46.get_QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.xbottom)
+                ar3 = g_appdata.g_clsrei46.QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.xtop)
+                ar4 = g_appdata.g_clsrei46.QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.xbottom)
             Else
-                ar3 = g_appdata.g_clsrei46.get_QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.yleft)
-                ar4 = g_appdata.g_clsrei46.get_QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.yright)
+                ar3 = g_appdata.g_clsrei46.QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.yleft)
+                ar4 = g_appdata.g_clsrei46.QuaterXYZoneOverHangPoly(kaino, clsrei46.quaterzone.yright)
             End If
             ArrayPosHatch(cliparr, ar3, disx, disy)
             ArrayPosHatch(cliparr, ar4, disx, disy)
-            Dim arover As ArrayList = g_appdata.g_clsrei46.get_KaiOverHangArr(kaino)
+            Dim arover As ArrayList = g_appdata.g_clsrei46.KaiOverHangArr(kaino)
             If arover.Count > 0 Then
                 OverHangPolyDraw(arover, disx, disy)
             End If
@@ -359,11 +359,11 @@ Partial Module taowood4print
             Dim ar5, ar6 As ArrayList
 
             If job = Printtype.QuaterValueX Then
-                ar5 = g_appdata.g_clsrei46.get_QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.xtop)
-                ar6 = g_appdata.g_clsrei46.get_QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.xbottom)
+                ar5 = g_appdata.g_clsrei46.QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.xtop)
+                ar6 = g_appdata.g_clsrei46.QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.xbottom)
             Else
-                ar5 = g_appdata.g_clsrei46.get_QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.yleft)
-                ar6 = g_appdata.g_clsrei46.get_QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.yright)
+                ar5 = g_appdata.g_clsrei46.QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.yleft)
+                ar6 = g_appdata.g_clsrei46.QuaterXYZoneBalcPoly(kaino, clsrei46.quaterzone.yright)
             End If
 
             g_print.taoHatchBrush(Drawing2D.HatchStyle.ForwardDiagonal, Color.Black, Color.Transparent)
@@ -379,7 +379,7 @@ Partial Module taowood4print
     Private Sub QuaterZoneEwallOut(ByVal kaino As Integer, job As Printtype, ByVal ar1 As ArrayList,
                                    ByVal ar2 As ArrayList, ByVal disx As Single, ByVal disy As Single)
 
-        Dim mab As TaoLine = g_appdata.g_clsrei46.get_QuaterZoneKaiMaxSize(kaino)
+        Dim mab As TaoLine = g_appdata.g_clsrei46.QuaterZoneKaiMaxSize(kaino)
         Dim mapos As PointF = mab.pos1
         Dim mbpos As PointF = mab.pos2
         Dim clippos1, clippos2 As PointF
@@ -505,7 +505,7 @@ Partial Module taowood4print
                 eup = AreaPoint(cp1, cp2, pos2, True)
                 If eup = 0 Then
                     '削除区間に入っていない
-                    ename = g_appdata.g_clsewall.get_Name(CInt(g_ewall(kaiindex, i).A)) '壁種類
+                    ename = g_appdata.g_clsewall.Name(CInt(g_ewall(kaiindex, i).A)) '壁種類
                     eweihh = CInt(g_ewall(kaiindex, i).B)
                     edown = LineNews(pos1, pos2, poly)
                     EwallOneDraw(pos1, pos2, ename, eweihh, shonawidth, edown, fkaku, disx, disy)
@@ -574,7 +574,7 @@ Partial Module taowood4print
 
         g_print.tao_LineStyle = Drawing2D.DashStyle.Solid
 
-        Dim qkmax As TaoLine = g_appdata.g_clsrei46.get_QuaterZoneKaiMaxSize(kaino)
+        Dim qkmax As TaoLine = g_appdata.g_clsrei46.QuaterZoneKaiMaxSize(kaino)
         Dim qmpos1 As PointF = qkmax.pos1
         Dim qmpos2 As PointF = qkmax.pos2
 

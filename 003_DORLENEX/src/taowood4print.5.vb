@@ -236,7 +236,7 @@ Partial Module taowood4print
         ' Half the footing width: g_NunoB = 150 gives rb = 0.075.
         rb = g_appdata.g_clsKiso.g_NunoB / 2000
 
-        slist = get_KaiYukaOutline(1)
+        slist = KaiYukaOutline(1)
 
         For n = 0 To slist.Count - 1
             oldslist = DirectCast(slist.Item(n), ArrayList)
@@ -311,7 +311,7 @@ Partial Module taowood4print
         rb = g_appdata.g_clsKiso.g_NunoB / 2000
         PenWidthPush(0.2F)
 
-        slist = get_KaiYukaOutline(1)
+        slist = KaiYukaOutline(1)
 
         '外.社
         For n = 0 To slist.Count - 1

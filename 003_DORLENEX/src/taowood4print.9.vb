@@ -477,7 +477,7 @@ Partial Module taowood4print
             ' Cut to 52 so the name stays inside the 55-wide species column.
             wname = g_print.TextWidthCut(wname, 52)
             g_print.TAO_String(wname, 2, posy, StringAlignment.Near, StringAlignment.Near)
-            allowval = g_appdata.g_clsjyusyu.JyusyuAllowValue(windex(i) - 1)
+            allowval = g_appdata.g_clsjyusyu.JyusyuAllowValue(windex(i) - 1, 0)
             ' allowval(0) to allowval(9) are the ten stress columns, right-aligned just inside
             ' each column's right edge; allowval(10) is the Young's modulus, so each array needs
             ' at least 11 entries.
