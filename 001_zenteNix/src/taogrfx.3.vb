@@ -886,4 +886,151 @@ Partial Public Module taogrfx
         Return linespoly.Count
     End Function
 #End Region
+#Region "HoukouTime"
+    '2点の方向を時計の時刻で返す　12:+Y 3:+X 6:-Y 9:-X（30°ごとに丸める）　同じ点は0
+    Public Function HoukouTime(ByVal pos1 As PointF, ByVal pos2 As PointF) As Integer
+        If Houkou(pos1.X, pos1.Y, pos2.X, pos2.Y) = HOUKOU_POINT Then Return 0
+        Dim angle As Single = Point2Angle(pos1, pos2, True)
+        Dim time As Integer = CInt(Math.Round((450 - angle) / 30)) Mod 12
+        If time = 0 Then time = 12
+        Return time
+    End Function
+    '時刻をHoukouの方向コード(HOUKOU_UP〜HOUKOU_POINT)にする
+    Public Function HoukouTimeHoukou(ByVal time As Integer) As Integer
+        Select Case time
+            Case 12 : Return HOUKOU_UP
+            Case 1, 2 : Return HOUKOU_UPRIGHT
+            Case 3 : Return HOUKOU_RIGHT
+            Case 4, 5 : Return HOUKOU_DNRIGHT
+            Case 6 : Return HOUKOU_DN
+            Case 7, 8 : Return HOUKOU_DNLEFT
+            Case 9 : Return HOUKOU_LEFT
+            Case 10, 11 : Return HOUKOU_UPLEFT
+        End Select
+        Return HOUKOU_POINT
+    End Function
+#End Region
+#Region "PolyType"
+    '形の判定用の頂点　閉じた点・重なった点・直線上の中間点を除く
+    Private Function PolyTypePoints(ByVal poly() As PointF) As PointF()
+        Dim pts As New List(Of PointF)
+        For i As Integer = 0 To poly.Length - 1 - PolyMaxLength(poly)
+            pts.Add(poly(i))
+        Next
+        Dim del As Boolean = True
+        Do While del AndAlso pts.Count > 2
+            del = False
+            For i As Integer = 0 To pts.Count - 1
+                Dim pb As PointF = pts((i + pts.Count - 1) Mod pts.Count)
+                Dim pn As PointF = pts((i + 1) Mod pts.Count)
+                ' 前の点と同じ点（LP_Line1ERR）、または前後の点の直線上にある点
+                If LineAndPoint(pb, pts(i), pn) < TaoLINEPOINT.LP_RSE Then
+                    pts.RemoveAt(i)
+                    del = True
+                    Exit For
+                End If
+            Next
+        Loop
+        Return pts.ToArray
+    End Function
+    Private Function PolyTypeParallel(ByVal p1 As PointF, ByVal p2 As PointF, ByVal p3 As PointF, ByVal p4 As PointF) As Boolean
+        Dim cp As PointF
+        Return LineCrossPoint(p1, p2, p3, p4, cp, 4) = TaoLINEPOINT.LP_PARAREL
+    End Function
+    Private Function PolyTypeXY(ByVal p1 As PointF, ByVal p2 As PointF) As Boolean
+        Select Case Houkou(p1.X, p1.Y, p2.X, p2.Y)
+            Case HOUKOU_UP, HOUKOU_DN, HOUKOU_LEFT, HOUKOU_RIGHT
+                Return True
+        End Select
+        Return False
+    End Function
+    '多角形の形
+    Public Function PolyType(ByVal poly() As PointF) As TaoPolyType
+        Dim p() As PointF = PolyTypePoints(poly)
+        Select Case p.Length
+            Case Is < 3
+                Return TaoPolyType.Unknown
+            Case 3
+                Select Case RightTriangleTrue(p(0), p(1), p(2))
+                    Case 0, 1, 2
+                        Return TaoPolyType.RightTriangle
+                End Select
+                Return TaoPolyType.Triangle
+            Case 4
+                Dim para13 As Boolean = PolyTypeParallel(p(0), p(1), p(2), p(3))
+                Dim para24 As Boolean = PolyTypeParallel(p(1), p(2), p(3), p(0))
+                If para13 AndAlso para24 Then
+                    If SingleCompare(0.00001, Math.Abs(Math.Cos(TwoLinesCos(p(0), p(1), p(0), p(3))))) = 1 Then
+                        Return TaoPolyType.Square
+                    End If
+                    If PolyTypeXY(p(0), p(1)) OrElse PolyTypeXY(p(1), p(2)) Then
+                        Return TaoPolyType.ParallelogramXY
+                    End If
+                    Return TaoPolyType.Parallelogram
+                ElseIf para13 Then
+                    Return TaoPolyType.Trapezoid13
+                ElseIf para24 Then
+                    Return TaoPolyType.Trapezoid24
+                End If
+        End Select
+        ' 全ての辺がX・Y方向の多角形
+        For i As Integer = 0 To p.Length - 1
+            If PolyTypeXY(p(i), p((i + 1) Mod p.Length)) = False Then
+                Return TaoPolyType.Polygon_General
+            End If
+        Next
+        Return TaoPolyType.Polygon
+    End Function
+    '形ごとの面積と式
+    Public Function PolyTypeArea(ByVal poly() As PointF, ByVal polytype As TaoPolyType, ByRef siki As String) As Single
+        Dim p() As PointF = PolyTypePoints(poly)
+        Dim fmt As String = "0.000"
+        Dim a, b, h As Single
+        Dim cp As PointF
+        Dim area As Single
+        Select Case polytype
+            Case TaoPolyType.Square
+                a = PointPointLength(p(0), p(1))
+                b = PointPointLength(p(1), p(2))
+                area = a * b
+                siki = a.ToString(fmt) & " * " & b.ToString(fmt)
+            Case TaoPolyType.RightTriangle
+                ' 直角の角を0番目にする
+                Dim r As Integer = RightTriangleTrue(p(0), p(1), p(2))
+                a = PointPointLength(p(r), p((r + 1) Mod 3))
+                b = PointPointLength(p(r), p((r + 2) Mod 3))
+                area = a * b / 2
+                siki = a.ToString(fmt) & " * " & b.ToString(fmt) & " / 2"
+            Case TaoPolyType.Triangle
+                a = PointPointLength(p(0), p(1))
+                h = PerpendicularPoint(p(0), p(1), p(2), cp)
+                area = a * h / 2
+                siki = a.ToString(fmt) & " * " & h.ToString(fmt) & " / 2"
+            Case TaoPolyType.Trapezoid13, TaoPolyType.Trapezoid24
+                Dim s As Integer = If(polytype = TaoPolyType.Trapezoid13, 0, 1)
+                a = PointPointLength(p(s), p(s + 1))
+                b = PointPointLength(p(s + 2), p((s + 3) Mod 4))
+                h = PerpendicularPoint(p(s), p(s + 1), p(s + 2), cp)
+                area = (a + b) * h / 2
+                siki = "( " & a.ToString(fmt) & " + " & b.ToString(fmt) & " ) * " & h.ToString(fmt) & " / 2"
+            Case TaoPolyType.Parallelogram, TaoPolyType.ParallelogramXY
+                a = PointPointLength(p(0), p(1))
+                h = PerpendicularPoint(p(0), p(1), p(2), cp)
+                ' XY方向の辺を底辺にする
+                If polytype = TaoPolyType.ParallelogramXY AndAlso PolyTypeXY(p(0), p(1)) = False Then
+                    a = PointPointLength(p(1), p(2))
+                    h = PerpendicularPoint(p(1), p(2), p(3), cp)
+                End If
+                area = a * h
+                siki = a.ToString(fmt) & " * " & h.ToString(fmt)
+            Case TaoPolyType.Polygon, TaoPolyType.Polygon_General
+                '割取り法
+                Return PolyCut(poly, siki)
+            Case Else
+                siki = ""
+                Return PolyArea(poly)
+        End Select
+        Return To45Adust(area, 4)
+    End Function
+#End Region
 End Module

@@ -929,5 +929,88 @@ Partial Public Module taogrfx
 
     End Function
 
+    '======================================================================================
+    '角度変換
+    '======================================================================================
+    Public Function RadianToDegree(ByVal radian As Single) As Single
+        Return CSng(radian * 180.0# / Math.PI)
+    End Function
+
+    Public Function DegreeToRadian(ByVal degree As Single) As Single
+        Return CSng(degree * Math.PI / 180.0#)
+    End Function
+
+    '======================================================================================
+    '平行線　pos1→pos2の進行方向の右側(Y上向き座標)へdistance、負なら左側
+    '戻り値　1:作成した　0:長さのない線
+    '======================================================================================
+    Public Function ParaLine(ByVal pos1 As PointF, ByVal pos2 As PointF, ByVal distance As Single,
+                             ByRef para1 As PointF, ByRef para2 As PointF) As Integer
+        Dim lenx As Single = pos2.X - pos1.X
+        Dim leny As Single = pos2.Y - pos1.Y
+        Dim len As Single = CSng(Math.Sqrt(lenx * lenx + leny * leny))
+        If len < 0.0001 Then Return 0
+        Dim dx As Single = leny / len * distance
+        Dim dy As Single = -lenx / len * distance
+        para1 = To45Adust(New PointF(pos1.X + dx, pos1.Y + dy), 4)
+        para2 = To45Adust(New PointF(pos2.X + dx, pos2.Y + dy), 4)
+        Return 1
+    End Function
+
+    Public Function ParaLine(ByVal pos1 As Point, ByVal pos2 As Point, ByVal distance As Single,
+                             ByRef para1 As Point, ByRef para2 As Point) As Integer
+        Dim p1, p2 As PointF
+        If ParaLine(New PointF(pos1.X, pos1.Y), New PointF(pos2.X, pos2.Y), distance, p1, p2) <> 1 Then Return 0
+        para1 = Point.Round(p1)
+        para2 = Point.Round(p2)
+        Return 1
+    End Function
+
+    '======================================================================================
+    'オフセットした線を多角形にする（隣り合う線の交点を頂点とし、始点で閉じる）
+    '======================================================================================
+    Public Function OffSetLine2Poly(ByVal lines() As TaoLine) As PointF()
+        Dim num As Integer = lines.Length
+        If num = 0 Then Return New PointF() {}
+        Dim poly(num) As PointF
+        Dim cp As PointF
+        Dim befor As TaoLine
+        For i As Integer = 0 To num - 1
+            befor = lines((i + num - 1) Mod num)
+            ' 平行（同一直線上）のときは交点がないので、その線の始点を使う
+            If LineCrossPoint(befor.pos1, befor.pos2, lines(i).pos1, lines(i).pos2, cp, 4) < 0 Then
+                cp = lines(i).pos1
+            End If
+            poly(i) = cp
+        Next
+        poly(num) = poly(0)
+        Return poly
+    End Function
+
+    '======================================================================================
+    '線の伸縮　raberflag 1:始点側 2:終点側 3:両側 をrabersizeだけ伸ばす（負は縮める）
+    '戻り値　(0)始点 (1)終点
+    '======================================================================================
+    Public Function RaberLine(ByVal point1 As PointF, ByVal point2 As PointF,
+                              ByVal rabersize As Single, ByVal raberflag As Integer) As PointF()
+        Dim ret() As PointF = {point1, point2}
+        Dim len As Single = PointPointLength(point1, point2)
+        If len = 0 Then Return ret
+        Dim ux As Single = (point2.X - point1.X) / len * rabersize
+        Dim uy As Single = (point2.Y - point1.Y) / len * rabersize
+        If (raberflag And 1) <> 0 Then
+            ret(0) = New PointF(point1.X - ux, point1.Y - uy)
+        End If
+        If (raberflag And 2) <> 0 Then
+            ret(1) = New PointF(point2.X + ux, point2.Y + uy)
+        End If
+        Return ret
+    End Function
+
+    Public Function RaberLine(ByVal point1 As Point, ByVal point2 As Point,
+                              ByVal rabersize As Single, ByVal raberflag As Integer) As Point()
+        Dim pf() As PointF = RaberLine(New PointF(point1.X, point1.Y), New PointF(point2.X, point2.Y), rabersize, raberflag)
+        Return New Point() {Point.Round(pf(0)), Point.Round(pf(1))}
+    End Function
 
 End Module

@@ -52,6 +52,15 @@ Partial Public Module taogrfx
         LP_Line1ERR = -1
         LP_Line2ERR = -2
         LP_PARAREL = -3
+        ' 線の始点・終点（範囲比較の境界に使う名前）
+        LP_FIRSTEND = LP_FIRST
+        LP_SECONDEND = LP_END
+        LP_SECONDEX = LP_ENDEX
+        ' 線上のコード(1〜7)の上限。これ以上は左右(LP_LEFT/LP_RIGHT)が加算されたコード
+        LP_RSE = LP_LEFT
+        LP_START_END = LP_FIRST
+        LP_END_START = LP_END
+        LP_ROOM = LP_ENDEX
     End Enum
     Enum TaoLapType
         NON = 0
@@ -132,6 +141,8 @@ Partial Public Module taogrfx
         Parallelogram = 6
         ParallelogramXY = 7
         Polygon = 8
+        ' 上記の形にならない多角形（割取り法で面積を求める）
+        Polygon_General = 9
     End Enum
 
     Public Structure TaoPolyTypeData

@@ -550,19 +550,19 @@ Partial Public Module taogrfx
         '　　　　　　　　３〜８は辺の方向を示す
         Dim cos As Single
         Dim direction As Integer
-        cos = TwoLinesCos(pos1, pos2, pos1, pos3)
+        cos = Math.Cos(TwoLinesCos(pos1, pos2, pos1, pos3))
         If SingleCompare(0.00001, Math.Abs(cos)) = 1 Then
             Return 0
         End If
 
-        cos = TwoLinesCos(pos2, pos3, pos2, pos1)
+        cos = Math.Cos(TwoLinesCos(pos2, pos3, pos2, pos1))
 
         If SingleCompare(0.00001, Math.Abs(cos)) = 1 Then
             Return 1
         End If
 
 
-        cos = TwoLinesCos(pos3, pos1, pos3, pos2)
+        cos = Math.Cos(TwoLinesCos(pos3, pos1, pos3, pos2))
         If SingleCompare(0.00001, Math.Abs(cos)) = 1 Then
             Return 2
         End If
