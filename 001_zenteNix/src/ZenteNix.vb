@@ -64,6 +64,7 @@ Public Module ZenteNix
         LeftBottom
         CenterBottom
         RightBottom
+        CenterOnScreen = CenterCenter
     End Enum
 
     ''' <summary>

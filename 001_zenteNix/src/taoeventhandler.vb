@@ -716,4 +716,36 @@ Public Module taoeventhandler
 
         End If
     End Sub
+#Region "フォームのタイトル・入力チェック"
+    ''' <summary>
+    ''' フォームのタイトルラベルの背景色（各フォームのタイトルと同じ LightCyan）
+    ''' </summary>
+    Public Sub FormLabelTitleBackColor(ByVal lbl As Label)
+        lbl.BackColor = Color.LightCyan
+    End Sub
+    ''' <summary>
+    ''' 一覧(TaoListView)に追加する前の入力チェック。txtが空白、またはmode=1(追加)で
+    ''' 一覧のcolumn列に同じ文字があればメッセージを出してFalseを返す。
+    ''' </summary>
+    Public Function taoEditDataCheck(ByVal column As Integer, ByVal txt As TextBox, ByVal list As Object, ByVal mode As Integer) As Boolean
+        Dim s As String = Trim(txt.Text)
+        Dim msg As String = ""
+        If s = "" Then
+            msg = "入力されていません"
+        ElseIf mode = 1 Then
+            Dim lines() As String = list.GetItemDataes()
+            For i As Integer = 0 To lines.Length - 1
+                Dim d() As String = list.GetOneLineDataes(i)
+                If column < d.Length AndAlso Trim(d(column)) = s Then
+                    msg = s & " は既に登録されています"
+                    Exit For
+                End If
+            Next
+        End If
+        If msg = "" Then Return True
+        taomsg.WarningMsgShow(msg, "入力チェック", "", txt.FindForm())
+        txt.Focus()
+        Return False
+    End Function
+#End Region
 End Module

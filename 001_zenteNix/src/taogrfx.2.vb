@@ -133,6 +133,7 @@ Partial Public Module taogrfx
 
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Sub PolyMinMax(ByVal Poly() As PointF, ByRef MinX As Single, ByRef MinY As Single, ByRef MaxX As Single, ByRef MaxY As Single)
         Dim Min As Single
         Dim Max As Single
@@ -304,6 +305,7 @@ Partial Public Module taogrfx
     '  複数の線上にある　1000
     '  内側線上 1=始点と終点　2～ = cross回数 
     '  外　　　 0
+    <System.Runtime.CompilerServices.Extension()>
     Public Function PolyInside(ByVal poly() As PointF, ByVal pos As PointF) As Integer
         Dim minp As PointF
         Dim maxp As PointF
@@ -312,6 +314,7 @@ Partial Public Module taogrfx
     End Function
 
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function PolyInside(ByVal poly() As PointF, ByVal pos As PointF, ByVal minp As PointF, ByVal maxp As PointF) As Integer
         Dim i As Integer
         Dim lineinside As Integer

@@ -575,6 +575,7 @@ Partial Public Module taogrfx
     '================================================================================================================================================================================
     '直線と点の判定
     '================================================================================================================================================================================
+    <System.Runtime.CompilerServices.Extension()>
     Public Function LineAndPoint(ByVal Pos1 As PointF, ByVal Pos2 As PointF, ByVal Pos3 As PointF) As TaoLINEPOINT
         Pos1 = To45Adust(Pos1, 4)
         Pos2 = To45Adust(Pos2, 4)
@@ -844,7 +845,7 @@ Partial Public Module taogrfx
     Public Function AreaPoint(ByVal Pos1 As PointF, _
                           ByVal Pos2 As PointF, _
                           ByVal Po As PointF, _
-                          ByVal Online As Boolean) As Integer
+                          Optional ByVal Online As Boolean = True) As Integer
         Return AreaPoint(Pos1.X, Pos1.Y, Pos2.X, Pos2.Y, Po.X, Po.Y, Online)
     End Function
 

@@ -38,6 +38,12 @@ Partial Public Module taogrfx
         RectLap = 8
         PointLineRedSame = 9
         PointLineBlueSame = 10
+        ' DORLENEXで使う名前（PolyInclusionの結果）
+        TaoNo = NoInclusion
+        ExcludeABHit = LapIn
+        ExcludeBAHit = AllOut
+        MATCH = BlueSame
+        Include = AllIn
     End Enum
     Enum TaoLINEPOINT
         LP_FIRSTEX = 1
@@ -61,6 +67,54 @@ Partial Public Module taogrfx
         LP_START_END = LP_FIRST
         LP_END_START = LP_END
         LP_ROOM = LP_ENDEX
+        ' DORLENEXで使う名前
+        NONE = 0
+        ' 始点・終点（線上の範囲の境界）
+        Cross_Pos1_Star = LP_FIRST
+        Cross_Pos2_End = LP_END
+        ON_LINE1 = LP_FIRST
+        NOT_ON_LINE = LP_END
+        LINELEFT = LP_FIRST
+        LINERIGHT = LP_END
+        Crossing = LP_FIRST
+        Cross_Postures = LP_END
+        p1_LINE = LP_FIRST
+        p2_LINE = LP_END
+        PointAndOnLine_P1 = LP_FIRST
+        PointAndOn = LP_END
+        LPSAMESP = LP_FIRST
+        SPSTARTP = LP_END
+        LINE_Line = LP_FIRST
+        ENDPOINT1 = LP_FIRST
+        ENDPOINT2 = LP_END
+        LEFTEND = LP_FIRST
+        RIGHTEND = LP_END
+        Pos1 = LP_FIRST
+        CROSSP2 = LP_END
+        PointOnStart = LP_FIRST
+        PointOnEnd = LP_END
+        pos2 = LP_FIRST
+        pos6 = LP_END
+        側線の交点 = LP_FIRST
+        側線の起点終 = LP_END
+        ' 延長線上
+        OUTLINEP1 = LP_FIRSTEX
+        OUTLINEP2 = LP_ENDEX
+        NOCROSS = LP_FIRSTEX
+        CROSSP4 = LP_ENDEX
+        LINEP2_NT = LP_ENDEX
+        Left = LP_FIRSTEX
+        Cross = LP_ENDEX
+        側線の始点側 = LP_FIRSTEX
+        側線の終点側 = LP_ENDEX
+        ' 線上のコードの上限
+        Cross_Rengo_End = LP_LEFT
+        ' LineCrossPointのエラー・平行
+        P1_p1P2 = LP_Line1ERR
+        P2_P1p2 = LP_Line2ERR
+        LINEP2_T = LP_PARAREL
+        TaoParall = LP_PARAREL
+        Cross_CrossPoint_Not_Exist_MaxModeCode = LP_PARAREL
     End Enum
     Enum TaoLapType
         NON = 0
@@ -143,6 +197,16 @@ Partial Public Module taogrfx
         Polygon = 8
         ' 上記の形にならない多角形（割取り法で面積を求める）
         Polygon_General = 9
+        ' DORLENEXで使う名前（PolyTypeの結果）
+        ORTHO = Polygon
+        RECT = Square
+        TRAPEZOID = Trapezoid13
+        TRAPEZOID2 = ParallelogramXY
+        PARALLELOGRAM_TYPE1 = Trapezoid24
+        PARALLELOGRAM_TYPE2 = Parallelogram
+        ZERO_OR_TWO_P4 = RightTriangle
+        NONE = Polygon_General
+        DrawPoly = Polygon_General
     End Enum
 
     Public Structure TaoPolyTypeData

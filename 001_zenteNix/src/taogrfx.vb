@@ -254,6 +254,7 @@ Partial Public Module taogrfx
     '========================================================================================
     ' LineCrossPoint
     '----------------------------------------------------------------------------------------
+    <System.Runtime.CompilerServices.Extension()>
     Public Function LineCrossPoint(ByVal Line1Pos1 As PointF, ByVal Line1Pos2 As PointF,
                                                     ByVal Line2Pos1 As PointF, ByVal Line2Pos2 As PointF,
                                                     ByRef CrossPoint As PointF, Optional digits As Integer = 4) As TaoLINEPOINT

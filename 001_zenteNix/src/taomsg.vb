@@ -12,6 +12,15 @@ Public Module taomsg
         TaoMsgSaveProj = 3
         taoMsgSaveNo = 4
         TaoMsgCancel = 5
+        ' DORLENEXで使う名前（SaveMsgShowの押したボタン順）
+        SAVE = TaoMsgSave
+        NOSAVE = TaoMsgSaveAs
+        SAVEAS = TaoMsgSaveProj
+        ALLEXIT = taoMsgSaveNo
+        TaoMsgNotSave = taoMsgSaveNo
+        [EXIT] = TaoMsgCancel
+        CancelButton = TaoMsgCancel
+        msg_cancel = TaoMsgCancel
     End Enum
 
     ''' <summary>
@@ -86,8 +95,8 @@ Public Module taomsg
         f.lblcolorbar.BackColor = Color.Yellow
         Return f.InformationMsgShow(msg, caption, buttontext)
     End Function
-    Public Sub InformationMsgShow(ByVal msg As String, ByVal caption As String, ByVal buttontext As String, _
-                                  ByVal owner As Form)
+    Public Sub InformationMsgShow(ByVal msg As String, ByVal caption As String, Optional ByVal buttontext As String = "", _
+                                  Optional ByVal owner As Form = Nothing)
         Dim f As New frmtaomsgbox
         f.lblcolorbar.BackColor = Color.Yellow
         f.InformationMsgShow(msg, caption, buttontext, owner)
@@ -159,8 +168,8 @@ Public Module taomsg
         End If
         WarningMsgShow(msg, caption, "", Nothing)
     End Sub
-    Public Sub WarningMsgShow(ByVal msg As String, ByVal caption As String, ByVal buttontext As String, _
-                            ByVal owner As Form)
+    Public Sub WarningMsgShow(ByVal msg As String, ByVal caption As String, Optional ByVal buttontext As String = "", _
+                            Optional ByVal owner As Form = Nothing)
         If Trim(msg) = "" Then
             Return
         End If

@@ -72,6 +72,7 @@ Partial Public Module taovalue
     End Function
 
     'Single値の比較 0.0005以内なら同一とみなす
+    <System.Runtime.CompilerServices.Extension()>
     Public Function SingleCompare(ByVal Value1 As Single, ByVal Value2 As Single) As Integer
         Return SingleCompare(Value1, Value2, 0.0005)
     End Function
@@ -515,7 +516,7 @@ Partial Public Module taovalue
     End Sub
 
     '45度用小数点以下補正
-    Public Function To45Adust(ByVal Value As Single, ByVal Digits As Integer) As Single
+    Public Function To45Adust(ByVal Value As Single, Optional ByVal Digits As Integer = 4) As Single
         ' Rounds half away from zero at Digits decimals. For example, 2.5 with 0 digits gives 3,
         ' -2.5 gives -3, and 0 stays 0. The work is done in Double and narrowed back to Single.
         Dim Pow As Double = 10 ^ Digits
@@ -586,7 +587,8 @@ Partial Public Module taovalue
     End Function
 
     'Single値の切捨
-    Public Function ToRoundDown(ByVal Value As Single, ByVal Digits As Integer) As Single
+    <System.Runtime.CompilerServices.Extension()>
+    Public Function ToRoundDown(ByVal Value As Single, Optional ByVal Digits As Integer = 0) As Single
         ' Rounds toward zero: 1.238 with 2 digits gives 1.23, and -1.238 gives -1.23.
         Dim Pow As Double = 10 ^ Digits
         If Value > 0 Then
