@@ -1,0 +1,72 @@
+Imports zenteNix.taogrfx
+
+Public Class GeometryTests
+    Private Shared Function P(x As Single, y As Single) As PointF
+        Return New PointF(x, y)
+    End Function
+
+    ' L字: 4x2 の下部 + 2x3 の上部 = 14、直交多角形は割取り法で式が2項になる
+    ' （割取りの線は x = 0〜1000 / y = 0〜1000 なので、図形は正の座標に置く）
+    <Fact>
+    Public Sub AreaByType_LShapeAndTrapezoid()
+        Dim l() As PointF = {P(10, 10), P(14, 10), P(14, 12), P(12, 12), P(12, 15), P(10, 15), P(10, 10)}
+        Dim siki As String = ""
+        Assert.Equal(TaoPolyType.ORTHO, PolyType(l))
+        Assert.Equal(14.0F, PolyArea(l, siki), 3)
+        Assert.Contains(" + ", siki)
+
+        ' 台形 (6 + 3) * 3 / 2 = 13.5、第1線と第3線が平行
+        Dim t() As PointF = {P(10, 10), P(16, 10), P(14, 13), P(11, 13), P(10, 10)}
+        Assert.Equal(TaoPolyType.Trapezoid13, PolyType(t))
+        Assert.Equal(13.5F, PolyArea(t, siki), 3)
+        Assert.Equal("( 6.000 + 3.000 ) * 3.000 / 2", siki)
+    End Sub
+
+    <Fact>
+    Public Sub LineCross_AndPointClassification()
+        ' (0,0)-(2,2) と (0,2)-(2,0) は中点 (1,1) で交わる
+        Dim cp As PointF
+        Assert.Equal(TaoLINEPOINT.LP_CENTER, LineCrossPoint(P(0, 0), P(2, 2), P(0, 2), P(2, 0), cp, 4))
+        Assert.Equal(P(1, 1), cp)
+        ' 平行線
+        Assert.Equal(TaoLINEPOINT.TaoParall, LineCrossPoint(P(0, 0), P(2, 0), P(0, 1), P(2, 1), cp, 4))
+        ' 線の終点上の点は LP_END（DORLENEXの NOT_ON_LINE / Cross_Pos2_End）
+        Assert.Equal(TaoLINEPOINT.NOT_ON_LINE, P(0, 0).LineAndPoint(P(4, 0), P(4, 0)))
+        ' (1,1) は (0,0)-(4,0) の左側、始点寄り: LP_FIRSTMID + LP_LEFT
+        Assert.Equal(TaoLINEPOINT.LP_FIRSTMID + TaoLINEPOINT.LP_LEFT, LineAndPoint(P(0, 0), P(4, 0), P(1, 1)))
+        ' 延長線上
+        Assert.Equal(TaoLINEPOINT.OUTLINEP2, LineAndPoint(P(0, 0), P(4, 0), P(6, 0)))
+    End Sub
+
+    <Fact>
+    Public Sub OffsetPolygon_SquareGrowsByOne()
+        Dim sq() As PointF = {P(0, 0), P(4, 0), P(4, 4), P(0, 4), P(0, 0)}
+        Dim off() As PointF = OffSetPoly(sq, 1)
+        Assert.Equal({P(-1, -1), P(5, -1), P(5, 5), P(-1, 5), P(-1, -1)}, off)
+        Assert.Equal(36.0F, PolyArea(off), 3)
+    End Sub
+
+    ' 10x10 の中に 2x2 の中抜け: 包含は Include、向きを逆にした穴の符号付き面積で 100 - 4
+    <Fact>
+    Public Sub PolygonWithHole()
+        Dim outer() As PointF = {P(0, 0), P(10, 0), P(10, 10), P(0, 10), P(0, 0)}
+        Dim hole() As PointF = {P(4, 4), P(4, 6), P(6, 6), P(6, 4), P(4, 4)}
+        Assert.Equal(TaoInclusion.Include, PolyInclusion(outer, hole))
+        Assert.Equal(96.0F, PolyArea(outer, False) + PolyArea(hole, False), 3)
+    End Sub
+
+    <Fact>
+    Public Sub AngleConversion()
+        Assert.Equal(90.0F, RadianToDegree(CSng(Math.PI / 2)), 3)
+        Assert.Equal(CSng(Math.PI), DegreeToRadian(180), 5)
+        Assert.Equal(135.0F, Point2Angle(P(0, 0), P(-1, 1), True), 3)
+    End Sub
+
+    ' メッセージボックスのフォームはリソース（画像・アイコン）を読み込んで作られる
+    <Fact>
+    Public Sub MessageBoxFormLoadsResources()
+        Using f As New frmtaomsgbox
+            Assert.NotNull(f.Icon)
+        End Using
+    End Sub
+End Class
