@@ -209,7 +209,7 @@ Public Class Clstaruki
 
         '●荷重
         load = d.loadtype
-        Dim yaneload As Integer = YaneLoad(d.load)
+        Dim yaneload As Integer = Me.YaneLoad(d.load)
         '長期
         If BinaryTrue(load, 0) Then
             fb = g_appdata.g_clsjyusyu.AllowFb(wno, StressTime.longtime, d.d, m_sys)
@@ -221,7 +221,7 @@ Public Class Clstaruki
             dv &= "　　" & yaneload.ToString("0") & " N/㎡" & vbCrLf
             dv &= MaterialAllow(wno, 0, d.d, m_sys)
             Dim vv As String
-            vv = YaneLoad(d.load, d.pit, w)
+            vv = Me.YaneLoad(d.load, d.pit, w)
             dv &= vv
             Call g_print.TAO_String(dv, 10, mzai_pos)
             Call g_print.taoCurrentYadd(3)
@@ -388,7 +388,7 @@ Public Class Clstaruki
         Dim kb As Single = d.koubai
         Dim beamtype As Integer = d.beamtype
         Dim pit As Single = d.pit
-        Dim yaneload As Integer = YaneLoad(d.load)
+        Dim yaneload As Integer = Me.YaneLoad(d.load)
         Dim angle As Single = YaneKoubai2Angle(kb, 1)
         Dim Cos_R As Single = DegreeCos(angle)
         Cos_R = To45Adust(Cos_R, 3)

@@ -451,7 +451,7 @@ Partial Public Class Clsyanemen : Implements IDisposable
         For n As Integer = 0 To arr.Count - 1
             cnt = arr.Item(n)
             lst.Add(cnt)
-            index = BackExtensionNoki(cnt)
+            index = BackExtentPointIndex(cnt)
             If index >= 0 Then      '外周が凹の時などは無い
                 ' ArrayList.Remove drops by value, and only values already added from earlier
                 ' items can go. The order of arr therefore decides which neighbour is kept.

@@ -335,7 +335,7 @@ Partial Public Class Clsyanemen
         For i As Integer = 0 To leftline.Count - 1
             line(i) = leftline(i)
         Next
-        Lines2Poly(line, arlist)
+        Lines2Poly(line, arlist, True)
         KiritumaYanemen(arlist, noki.pos1, koubai, news, mune.leftno)
 
         koubai = m_koubai(mune.rightno)
@@ -345,7 +345,7 @@ Partial Public Class Clsyanemen
         For i As Integer = 0 To rightline.Count - 1
             line(i) = rightline(i)
         Next
-        Lines2Poly(line, arlist)
+        Lines2Poly(line, arlist, True)
         KiritumaYanemen(arlist, noki.pos1, koubai, news, mune.rightno)
         NakaNukeInOutLine()
         m_yanetype = YaneType.切り妻
@@ -591,7 +591,7 @@ Partial Public Class Clsyanemen
         kmune = KiritumaMune(noki1, noki2)
         ' With m_nakanuke at 0, the ridge is returned as built.
         If m_nakanuke = 0 Then Return kmune
-        OutLineExention(kmune)
+        OutLineExtent(kmune)
         Return kmune
     End Function
     Private Function KiritumaMune(ByVal noki1 As Integer, ByVal noki2 As Integer, _
@@ -617,7 +617,7 @@ Partial Public Class Clsyanemen
         ParaLine(np1, np2, ketadiff, paraline1, paraline2)
         kmune = ParallelKariline(paraline1, paraline2, _
                                     np3, np4, noki1, noki2)
-        OutLineExention(kmune)
+        OutLineExtent(kmune)
         Dim state%
         ' The side test uses np4, or np3 when the ridge starts exactly at np4. A code above 20
         ' makes noki1 the left eave.
@@ -677,7 +677,7 @@ Partial Public Class Clsyanemen
         ' rotated polygon.
         ymem.nokilevel = ymem.level(index)
         ymem.koubai = -ymem.koubai
-        LevelCalc(poly, ymem.koubai, ymem.nokilevel, p1, ll)
+        YanemenLevelCalc(poly, ymem.koubai, ymem.nokilevel, p1, ll)
         ymem.level = ll
     End Sub
     Private Sub FlatYane()

@@ -772,4 +772,172 @@ Partial Public Class Clsyanemen
         End If
     End Sub
 #End Region
+#Region "構造体・公開メンバー"
+    ''' <summary>
+    ''' 屋根線(仮線・棟・隅木・谷)。leftno,rightnoは線の左右にある軒番号、minposは交わる最深点、
+    ''' torigerは中抜けの凹点から引いた線。
+    ''' </summary>
+    Public Structure Yoseline
+        Public p1 As PointF
+        Public p2 As PointF
+        Public minpos As PointF
+        Public leftno As Integer
+        Public rightno As Integer
+        Public toriger As Boolean
+    End Structure
+    ''' <summary>
+    ''' 屋根面。posの0-1が軒線、levelは各点の高さ、nokilevelは軒の高さ。
+    ''' </summary>
+    Public Structure Yanemen
+        Public pos() As PointF
+        Public koubai As Single
+        Public news As Integer
+        Public nokino As Integer
+        Public yanetype As YaneType
+        Public level() As Single
+        Public nokilevel As Single
+        Public area As Single
+        Public gx As Single
+        Public gy As Single
+    End Structure
+    Public Enum YaneType
+        不明
+        フラット
+        片流れ
+        切り妻
+        寄棟
+    End Enum
+    Public Delegate Sub CompletedEventHandler(ByVal sender As Object, ByVal message As String)
+    Public Delegate Sub MuneMakeErrorEventHandler(ByVal sender As Object, ByVal message As String)
+
+    Public Sub New()
+        ModuleValueInit()
+    End Sub
+    Protected Overridable Sub Dispose(ByVal disposing As Boolean)
+        If Not disposedValue Then
+            If disposing Then
+                m_kariline = Nothing
+                m_yaneline = Nothing
+                m_naka = Nothing
+                m_outline = Nothing
+                m_kaiyaneoutline = Nothing
+            End If
+            m_yanemen = Nothing
+            m_devideline = Nothing
+        End If
+        disposedValue = True
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+    End Sub
+    Friend ReadOnly Property KariLineCount As Integer
+        Get
+            Return m_kariline.Count
+        End Get
+    End Property
+    Friend ReadOnly Property YaneLineCount As Integer
+        Get
+            Return m_yaneline.Count
+        End Get
+    End Property
+    Friend ReadOnly Property YanemenCount As Integer
+        Get
+            If m_yanemen Is Nothing Then Return 0
+            Return m_yanemen.Length
+        End Get
+    End Property
+    Friend ReadOnly Property YanemenData(ByVal index As Integer) As Yanemen
+        Get
+            Return m_yanemen(index)
+        End Get
+    End Property
+    ''' <summary>
+    ''' 線の一覧 0:分割線 1:仮線 2:屋根線
+    ''' </summary>
+    Private Function LineList(ByVal linetype As Integer) As Generic.List(Of Yoseline)
+        Select Case linetype
+            Case 0
+                If m_devideline Is Nothing Then Return New Generic.List(Of Yoseline)
+                Return New Generic.List(Of Yoseline)(m_devideline)
+            Case 1
+                Return m_kariline
+            Case Else
+                Return m_yaneline
+        End Select
+    End Function
+    ''' <summary>
+    ''' 線データ(X,Y,左右軒番号)を一覧用文字列で返す 0:分割線 1:仮線 2:屋根線
+    ''' </summary>
+    Friend Function YaneLineData(ByVal linetype As Integer) As String()
+        Dim lst As Generic.List(Of Yoseline) = LineList(linetype)
+        Dim d(lst.Count - 1) As String
+        Dim l As Yoseline
+        For i As Integer = 0 To lst.Count - 1
+            l = lst(i)
+            d(i) = l.p1.X.ToString("0.000") & "～" & l.p2.X.ToString("0.000") & "," &
+                   l.p1.Y.ToString("0.000") & "～" & l.p2.Y.ToString("0.000") & "," &
+                   l.leftno.ToString & "-" & l.rightno.ToString
+        Next
+        Return d
+    End Function
+    Friend Function GetLine(ByVal index As Integer, ByVal linetype As Integer) As TaoLine
+        Dim l As Yoseline = LineList(linetype)(index)
+        Dim t As TaoLine
+        t.pos1 = l.p1
+        t.pos2 = l.p2
+        Return t
+    End Function
+    ''' <summary>
+    ''' 線の取得 0:分割線 1:仮線 2:屋根線
+    ''' </summary>
+    Default Friend ReadOnly Property Item(ByVal index As Integer, ByVal linetype As Integer) As TaoLine
+        Get
+            Return GetLine(index, linetype)
+        End Get
+    End Property
+    ''' <summary>
+    ''' 屋根面の辺ごとの X1,Y1,Z1,X2,Y2,Z2
+    ''' </summary>
+    Friend Function YanemenLevelList(ByVal index As Integer) As String()
+        Dim d() As String = {}
+        If m_yanemen Is Nothing OrElse index < 0 OrElse index >= m_yanemen.Length Then Return d
+        Dim pos() As PointF = m_yanemen(index).pos
+        Dim lvl() As Single = m_yanemen(index).level
+        If pos Is Nothing OrElse lvl Is Nothing Then Return d
+        Dim n As Integer = Math.Min(pos.Length, lvl.Length)
+        ReDim d(n - 1)
+        Dim j As Integer
+        For i As Integer = 0 To n - 1
+            j = If(i < n - 1, i + 1, 0)
+            d(i) = pos(i).X.ToString("0.000") & "," & pos(i).Y.ToString("0.000") & "," & lvl(i).ToString("0.000") & "," &
+                   pos(j).X.ToString("0.000") & "," & pos(j).Y.ToString("0.000") & "," & lvl(j).ToString("0.000")
+        Next
+        Return d
+    End Function
+    Friend Function YanemenPoly(ByVal index As Integer) As PointF()
+        Return m_yanemen(index).pos
+    End Function
+    ''' <summary>
+    ''' 組になる相手が無く残った仮線は外周の内側部分だけを屋根線にする
+    ''' </summary>
+    Friend Sub RemainCalc()
+        Dim kline As Yoseline
+        For i As Integer = 0 To m_kariline.Count - 1
+            kline = m_kariline(i)
+            If InRoof(New PointF((kline.p1.X + kline.p2.X) / 2, (kline.p1.Y + kline.p2.Y) / 2)) Then
+                m_yaneline.Add(kline)
+            Else
+                CombTypeCutAdd(kline)
+            End If
+        Next
+        m_kariline.Clear()
+    End Sub
+    ''' <summary>
+    ''' 軒線の始点・終点(軒番号順)
+    ''' </summary>
+    Friend Sub NokiLine(ByVal index As Integer, ByRef p1 As PointF, ByRef p2 As PointF)
+        NokiPos(index, p1, p2)
+    End Sub
+#End Region
 End Class

@@ -262,9 +262,9 @@ Public Class Clsneda : Implements IDisposable
                 Case 0
                     snow = 0
                 Case 1
-                    snow = g_appdata.SnowWeight(1, TaoMember.BALC)
+                    snow = g_appdata.SnowWeight(1, TaoMember.BALC, 0)
                 Case 2
-                    snow = g_appdata.SnowWeight(0, TaoMember.BALC)
+                    snow = g_appdata.SnowWeight(0, TaoMember.BALC, 0)
             End Select
         Else
             snow = 0

@@ -1,0 +1,54 @@
+Imports System.Collections
+Imports System.Drawing
+Imports Xunit
+
+''' <summary>
+''' 屋根面作成(Clsyanemen)。外周 10m×6m の長方形、勾配4/10。
+''' 切妻: 南北の軒だけ勾配 → 10×3 = 30㎡ の面が2つ。
+''' 寄棟: 全軒に勾配 → 南北の台形 (10+4)/2×3 = 21㎡ が2つ、東西の三角形 6×3/2 = 9㎡ が2つ。
+''' </summary>
+Public Class RoofTests
+    Private Shared Function Rect() As ArrayList
+        Return New ArrayList From {New PointF(0, 0), New PointF(10, 0), New PointF(10, 6), New PointF(0, 6), New PointF(0, 0)}
+    End Function
+
+    Private Shared Function Areas(ys As DORLENEX.Clsyanemen) As Single()
+        Dim a(ys.YanemenCount - 1) As Single
+        For i As Integer = 0 To a.Length - 1
+            a(i) = CSng(Math.Round(ys.YanemenData(i).area, 3))
+        Next
+        Array.Sort(a)
+        Return a
+    End Function
+
+    <Fact>
+    Public Sub GableRectangleMakesTwoPlanes()
+        Dim ys As New DORLENEX.Clsyanemen
+        Dim n As Integer = ys.GroupDataSet(Rect(), 0)
+        Assert.Equal(4, n)
+        ys.NokiKoubai(0) = 4
+        ys.NokiKoubai(2) = 4
+        ys.StanderdLevel = 0
+        ys.YanemenCalc()
+        Assert.Equal(DORLENEX.Clsyanemen.YaneType.切り妻, ys.SlopeCountYaneType)
+        Assert.Equal(2, ys.YanemenCount)
+        Assert.Equal(New Single() {30, 30}, Areas(ys))
+        For i As Integer = 0 To 1
+            Assert.Equal(DORLENEX.Clsyanemen.YaneType.切り妻, ys.YanemenData(i).yanetype)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub HipRectangleMakesFourPlanes()
+        Dim ys As New DORLENEX.Clsyanemen
+        ys.GroupDataSet(Rect(), 4)
+        ys.StanderdLevel = 0
+        ys.YanemenCalc()
+        Assert.Equal(DORLENEX.Clsyanemen.YaneType.寄棟, ys.SlopeCountYaneType)
+        Assert.Equal(4, ys.YanemenCount)
+        Assert.Equal(New Single() {9, 9, 21, 21}, Areas(ys))
+        For i As Integer = 0 To 3
+            Assert.Equal(DORLENEX.Clsyanemen.YaneType.寄棟, ys.YanemenData(i).yanetype)
+        Next
+    End Sub
+End Class
