@@ -121,7 +121,7 @@ Partial Public Class TaoListView
 
         If msg <> "" Then
             add = {"置き換え", "キャンセル"}
-            ret = zenteNix.taomsg.InformationMsgShow(msg, "同一データの置き換え", add, Me.Font)
+            ret = New Global.zenteNix.frmtaomsgbox().InformationMsgShow(msg, "同一データの置き換え", add, Me.Font)
             ' Choosing the cancel button aborts before any row or history entry is written.
             If ret = DialogResult.No Then Exit Sub
         End If

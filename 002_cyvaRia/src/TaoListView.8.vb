@@ -237,7 +237,7 @@ Partial Public Class TaoListView
     Public Delegate Sub TaoButtonEClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub TaoButtonEMouseUpEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     Public Delegate Sub TaoColumnSelectEventHandler(ByVal sender As Object, ByVal column As Integer)
-    Private Delegate Sub TaoDeleteClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TaoDeleteClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub TaoEditClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub TaoFullRowSelectCheckedChangeEventHandler(ByVal sender As Object, ByVal e As Boolean)
     Public Delegate Sub TaoInsertClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)

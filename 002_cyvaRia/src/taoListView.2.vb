@@ -5,7 +5,7 @@ Partial Public Class TaoListView
 
     Private backcoloritems As New ArrayList
     Private coloritems As New ArrayList
-    Private grayitems As New ArrayList
+    Public grayitems As New ArrayList
     Private greenitems As New ArrayList
 
     Private m_lblmsgvisible As Boolean = False
@@ -159,7 +159,7 @@ Partial Public Class TaoListView
             m_UseItemStyle = value
         End Set
     End Property
-    Default Public Property StripButton(ByVal name As String) As ToolStripButton
+    Public Property StripButton(ByVal name As String) As ToolStripButton
         Get
             Return SearchStripButton(name)
         End Get

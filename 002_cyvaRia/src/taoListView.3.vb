@@ -700,6 +700,62 @@ Partial Public Class TaoListView
         End Get
     End Property
 
+    ''' <summary>
+    ''' リストビューの表示幅(ストレッチ列の配分先)
+    ''' </summary>
+    Private ReadOnly Property ListViewWidth() As Integer
+        Get
+            Return ListView1.ClientSize.Width
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' リストビューの先頭表示行のインデックス(行がないときは0)
+    ''' </summary>
+    Public ReadOnly Property TopItemIndex() As Integer
+        Get
+            If ListView1.TopItem Is Nothing Then Return 0
+            Return ListView1.TopItem.Index
+        End Get
+    End Property
+
+    <Category("taoListView"), Description("列幅の固定"), DefaultValue(False)>
+    Public Property ColumnWidthFix() As Boolean
+        Get
+            Return m_columnfix
+        End Get
+        Set(ByVal value As Boolean)
+            m_columnfix = value
+        End Set
+    End Property
+
+    Private Sub ListView1_ColumnWidthChanging(sender As Object, e As ColumnWidthChangingEventArgs) Handles ListView1.ColumnWidthChanging
+        ' 列幅固定のときは利用者による列幅変更を取り消す
+        If m_columnfix Then
+            e.Cancel = True
+            e.NewWidth = ListView1.Columns(e.ColumnIndex).Width
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 履歴(Undo/Redo)を新しくする。Trueで空の履歴を作り、Falseで履歴を持たない
+    ''' </summary>
+    Public Sub TaoListViewUndoNew(ByVal undonew As Boolean)
+        If undonew Then
+            m_undo = New clshistory
+            m_undo.Init()
+        Else
+            m_undo = Nothing
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 選択をすべて解除する
+    ''' </summary>
+    Public Sub TaoSelectedClear()
+        ListView1.SelectedItems.Clear()
+    End Sub
+
 
 #End Region
 
