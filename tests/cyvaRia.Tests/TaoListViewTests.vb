@@ -1,0 +1,72 @@
+Imports System.Windows.Forms
+Imports cyvaRia
+Imports Xunit
+
+Public Class TaoListViewTests
+
+    ''' <summary>
+    ''' 履歴付きのリスト(名前・値の2列)に3行を入れる
+    ''' </summary>
+    Private Function NewList() As TaoListView
+        Dim tv As New TaoListView
+        tv.TaoListViewUndoNew(True)
+        tv.TaoDataSet({"No.", "名前", "値"}, {"l", "t", "s"}, {4, 10, 6}, {"A,3", "B,1", "C,2"})
+        Return tv
+    End Function
+
+    <Fact>
+    Public Sub DataSetFillsNumberedRows()
+        Dim tv As TaoListView = NewList()
+        Assert.Equal(3, tv.TaoItemsCount)
+        Assert.Equal("B,1", tv.GetOneLineData(1))
+        Assert.Equal("  2", tv.taoItems(1).Text)
+    End Sub
+
+    <Fact>
+    Public Sub EditIsUndoneAndRedoneFromTheButtons()
+        Dim tv As TaoListView = NewList()
+        Assert.False(tv.TaoUndoButtonEnabled)
+
+        tv.DataEdit("B,9", 1)
+        Assert.Equal("B,9", tv.GetOneLineData(1))
+        Assert.True(tv.TaoUndoButtonEnabled)
+        Assert.False(tv.TaoRedoButtonEnabled)
+
+        tv.ButtonUndoObj.PerformClick()
+        Assert.Equal("B,1", tv.GetOneLineData(1))
+        Assert.False(tv.TaoUndoButtonEnabled)
+        Assert.True(tv.TaoRedoButtonEnabled)
+
+        tv.ButtonRedoObj.PerformClick()
+        Assert.Equal("B,9", tv.GetOneLineData(1))
+        Assert.True(tv.TaoUndoButtonEnabled)
+        Assert.False(tv.TaoRedoButtonEnabled)
+    End Sub
+
+    <Fact>
+    Public Sub DeletedRowComesBackOnUndo()
+        Dim tv As TaoListView = NewList()
+        tv.taoItems(0).Selected = True
+        tv.DelButtonObj.PerformClick()
+        Assert.Equal({"B,1", "C,2"}, tv.GetItemDataes())
+        Assert.Equal("  1", tv.taoItems(0).Text)
+
+        tv.ButtonUndoObj.PerformClick()
+        Assert.Equal({"A,3", "B,1", "C,2"}, tv.GetItemDataes())
+
+        tv.ButtonRedoObj.PerformClick()
+        Assert.Equal({"B,1", "C,2"}, tv.GetItemDataes())
+    End Sub
+
+    <Fact>
+    Public Sub SortByValueColumnAndUndo()
+        Dim tv As TaoListView = NewList()
+        tv.ListViewSort(2, ListViewItemComparer.ComparerMode.Single, SortOrder.Descending)
+        Assert.Equal({"A,3", "C,2", "B,1"}, tv.GetItemDataes())
+        Assert.Equal("  2", tv.taoItems(1).Text)
+
+        tv.ButtonUndoObj.PerformClick()
+        Assert.Equal({"A,3", "B,1", "C,2"}, tv.GetItemDataes())
+    End Sub
+
+End Class
