@@ -157,6 +157,13 @@ Partial Public Class TaoListView
         e.Graphics.FillRectangle(brs, e.Bounds)
     End Sub
 
+    ''' <summary>
+    ''' OwnerDraw のときヘッダーは標準の描画に任せる
+    ''' </summary>
+    Private Sub ListView1_DrawColumnHeader(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles ListView1.DrawColumnHeader
+        e.DrawDefault = True
+    End Sub
+
     'indexs color change
     Public Sub ItemsSelectedColor(ByVal indexs As System.Collections.ArrayList)
         ' Each entry must convert to Integer. Indexes outside 0 to Items.Count - 1 are skipped

@@ -94,7 +94,7 @@ Partial Public Class TaoListView
         ListView1.Font = Me.Font
         ' This collection is bound to ListView1 and reads its current selection, not a snapshot
         ' taken here.
-        m_indexes = New System.Windows.Forms.ListView.SelectedIndexCollection(ListView1)
+        m_indexes = ListView1.SelectedIndices
         TaoFullRowSelectChecked = m_fullselect
         TaoMulutiSelectChecked = m_multi
         TaoLableMsgVisible = m_lblmsgvisible
