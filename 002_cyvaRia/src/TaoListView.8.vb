@@ -157,6 +157,13 @@ Partial Public Class TaoListView
         e.Graphics.FillRectangle(brs, e.Bounds)
     End Sub
 
+    ''' <summary>
+    ''' OwnerDraw のときヘッダーは標準の描画に任せる
+    ''' </summary>
+    Private Sub ListView1_DrawColumnHeader(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawListViewColumnHeaderEventArgs) Handles ListView1.DrawColumnHeader
+        e.DrawDefault = True
+    End Sub
+
     'indexs color change
     Public Sub ItemsSelectedColor(ByVal indexs As System.Collections.ArrayList)
         ' Each entry must convert to Integer. Indexes outside 0 to Items.Count - 1 are skipped
@@ -237,7 +244,7 @@ Partial Public Class TaoListView
     Public Delegate Sub TaoButtonEClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub TaoButtonEMouseUpEventHandler(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     Public Delegate Sub TaoColumnSelectEventHandler(ByVal sender As Object, ByVal column As Integer)
-    Private Delegate Sub TaoDeleteClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Delegate Sub TaoDeleteClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub TaoEditClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
     Public Delegate Sub TaoFullRowSelectCheckedChangeEventHandler(ByVal sender As Object, ByVal e As Boolean)
     Public Delegate Sub TaoInsertClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)

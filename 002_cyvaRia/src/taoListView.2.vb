@@ -5,7 +5,7 @@ Partial Public Class TaoListView
 
     Private backcoloritems As New ArrayList
     Private coloritems As New ArrayList
-    Private grayitems As New ArrayList
+    Public grayitems As New ArrayList
     Private greenitems As New ArrayList
 
     Private m_lblmsgvisible As Boolean = False
@@ -94,7 +94,7 @@ Partial Public Class TaoListView
         ListView1.Font = Me.Font
         ' This collection is bound to ListView1 and reads its current selection, not a snapshot
         ' taken here.
-        m_indexes = New System.Windows.Forms.ListView.SelectedIndexCollection(ListView1)
+        m_indexes = ListView1.SelectedIndices
         TaoFullRowSelectChecked = m_fullselect
         TaoMulutiSelectChecked = m_multi
         TaoLableMsgVisible = m_lblmsgvisible
@@ -159,7 +159,7 @@ Partial Public Class TaoListView
             m_UseItemStyle = value
         End Set
     End Property
-    Default Public Property StripButton(ByVal name As String) As ToolStripButton
+    Public Property StripButton(ByVal name As String) As ToolStripButton
         Get
             Return SearchStripButton(name)
         End Get
