@@ -736,7 +736,7 @@ Partial Public Class Taomainin
         frm.ShowDialog(Me)
         ' The application font is re-applied after every options dialog, whether or not it
         ' changed.
-        Dim newfont As Font = zenteNix.taocommon.GetAppFont()
+        Dim newfont As Font = taocommon.GetAppFont()
         MeFontChange(newfont)
         ' The save timer restarts only when the GetBackUpPit value differs from its value before
         ' the dialog.

@@ -812,7 +812,7 @@ Partial Public Class Frmdesign
 		
 		tabCount = _tabPageManager.TabPagesCount - 1
 		For i = 0 To tabCount
-			tabOn = _tabPageManager.tabPageTag(i)
+			tabOn = _tabPageManager.TabPageVisible(i)
 			If tabOn = True Then
 				tabname = _tabPageManager.TabPageName(i)
 				Select Case tabname
@@ -844,7 +844,7 @@ Partial Public Class Frmdesign
 						TabNeda()
 					Case "merikomi"
 						TabMerikomi()
-					Case "special"
+					Case "spesial"
 						TabSpecial()
 					Case "zone"
 						TabDeformPlan()
@@ -870,7 +870,7 @@ Partial Public Class Frmdesign
 		
 		tabCount = _tabPageManager.TabPagesCount - 1
 		For i = 0 To tabCount
-			tabOn = _tabPageManager.tabPageTag(i)
+			tabOn = _tabPageManager.TabPageVisible(i)
 			If tabOn = True Then
 				tabname = _tabPageManager.TabPageName(i)
 				Select Case tabname
@@ -905,7 +905,7 @@ Partial Public Class Frmdesign
 						ProjectNeda()
 					Case "merikomi"
 						ProjectMerikomi()
-					Case "special"
+					Case "spesial"
 						ProjectSpecial()
 					Case "zone"
 						ProjectDeformPlan()

@@ -86,8 +86,8 @@ Public Class frmsearch
             Dim n As Integer = searchdata(i).index
             For j As Integer = 0 To m_searchdata.Length - 1
                 If k = m_searchdata(j).kaiindex Then
-                    ' Member is matched by reference, not by value.
-                    If m Is m_searchdata(j).member Then
+                    ' Member is matched by value.
+                    If m = m_searchdata(j).member Then
                         If n = m_searchdata(j).index Then
                             aryList.Add(j)
                         End If
