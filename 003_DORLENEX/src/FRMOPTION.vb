@@ -572,7 +572,7 @@ Public Class Frmoption
 
         Call FormFontSet(Me, 0, 0)
         dorlenex.FormSizeSet(Me)
-        telnetradata.FormPosSet(Me, 5)
+        taowooddata.FormPosSet(Me, 5)
 
         CombBoxList()
         lblmsg.Text = ""

@@ -47,18 +47,10 @@ Public Class clsIni
         ' the default. A value longer than the buffer capacity comes back cut short to fit. If the
         ' call itself throws, the default is returned instead.
         Try
-            ' APIを使用して読み出します
-            Dim ret As UInt32 = GetPrivateProfileString(astrSection,
-                                                        astrKey,
-                                                        astrDefault,
-                                                        builder,
-                                                        CUInt(builder.Capacity),
-                                                        apathTarget)
-
-            ' エラーが発生しなかった場合
-            If (ret >= 0) Then
-                ' 読みだした値で上書きします
-                strReturn = builder.ToString()
+            ' APIを使用して読み出します（kernel32 の無い環境でも読めるよう clsIniProf で読む）
+            strReturn = New clsIniProf(apathTarget).GetIniString(astrSection, astrKey, astrDefault)
+            If strReturn.Length > builder.Capacity - 1 Then
+                strReturn = strReturn.Substring(0, builder.Capacity - 1)
             End If
         Catch
             ' 初期値で返却します

@@ -126,7 +126,6 @@ Public Class Clsregisry
     End Function
     Sub ValueType(ByVal key As String, ByVal valuename As String)
         Dim RegKey As String = m_mainkey & key
-        Dim ValueName As String = valuename
         Try
             Dim reg As RegistryKey = Registry.LocalMachine.OpenSubKey(RegKey)
 

@@ -9,7 +9,7 @@ Public Class Frmelavation
 
         FormFontSet(Me, 0, 0)
         FormSizeSet(Me)
-        telnetradata.FormPosSet(Me, 5)
+        taowooddata.FormPosSet(Me, 5)
 
 
         Label1.Visible = False

@@ -121,7 +121,7 @@ Public Class frmyanedebug
         ' returns True. DebugClose and the exit button set the flag so their close always goes
         ' through.
         If m_close = False Then
-            If taofile.FormClosingReason(e) Then
+            If ZenteNix.FormClosingReason(e) Then
                 e.Cancel = True
             End If
         End If

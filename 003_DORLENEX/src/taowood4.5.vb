@@ -646,14 +646,14 @@ Partial Public Module taowood4
     Friend Function BackUpuFolderFileExist() As String()
         Dim bff As String = taofile.OptionFolder(TaoFileType.taoBackupfile)
         Dim afile() As String
-        afile = taofile.GetFiles(bff, "*", IO.SearchOption.TopDirectoryOnly)
+        afile = taofilesys.GetFiles(bff, "*", IO.SearchOption.TopDirectoryOnly)
         Return afile
     End Function
     'バックアップファイル一覧
     '作成タイムスタンプはバックアップファイル名の後半
     Friend Function BackUpDiffDelete(ByVal dayes As Integer) As String()
         Dim bff As String = taofile.OptionFolder(TaoFileType.taoBackupfile)
-        Dim orgr() As String = taofile.GetFiles(bff, "*", IO.SearchOption.TopDirectoryOnly)
+        Dim orgr() As String = taofilesys.GetFiles(bff, "*", IO.SearchOption.TopDirectoryOnly)
         Dim failf As Integer = orgr.Length
         Dim orgt As Date
         Dim accs As Long

@@ -745,7 +745,7 @@ Module taowooddata
         ' Only JOINT is handled; other kinds return an empty array.
         Select Case siyou
             Case TaoSiyou.JOINT
-                kstr = {taowood4.KEY_COLMJOINT}
+                kstr = {KEY_COLMJOINT}
                 Return SiyouDataRead(filename, kstr)
         End Select
         Return retstr
@@ -876,6 +876,184 @@ Module taowooddata
         End Select
         Return retstr
     End Function
+
+#Region "仕様データ編集"
+    ''' <summary>
+    ''' 仕様編集フォームの表題（編集対象を示す）
+    ''' </summary>
+    Friend Function SiyouEditTitle(ByVal siyou As TaoSiyou, ByVal edittype As Integer) As String
+        If edittype = 1 AndAlso g_appdata IsNot Nothing Then
+            Return taoSiyouTitle(siyou) & "（プロジェクト）"
+        End If
+        Return taoSiyouTitle(siyou) & "（" & taofile.OptionSiyouFile(siyou) & "）"
+    End Function
+    ''' <summary>
+    ''' 仕様編集フォームのリストに見出しと行データを設定
+    ''' </summary>
+    Friend Sub SiyouEditListSet(ByVal siyou As TaoSiyou, ByVal edittype As Integer, ByVal lv As cyvaRia.TaoListView)
+        Dim header() As String = SiyouEditHeader(siyou)
+        Dim align(header.Length - 1) As String
+        Dim width(header.Length - 1) As Integer
+        For i As Integer = 0 To header.Length - 1
+            align(i) = "l"
+            width(i) = 8
+        Next
+        width(0) = 4
+        ' 仕様（説明）の欄は残りの幅
+        align(header.Length - 1) = "t"
+        width(header.Length - 1) = -1000
+        lv.TaoDataSet(header, align, width, SiyouEditRows(siyou, edittype))
+    End Sub
+    ''' <summary>
+    ''' 仕様編集フォームのリスト見出し
+    ''' </summary>
+    Friend Function SiyouEditHeader(ByVal siyou As TaoSiyou) As String()
+        Select Case siyou
+            Case TaoSiyou.EWALL
+                Return {"No", "略称", "壁倍率", "筋かい等", "方向", "ボード類", "仕様", "1/120壁倍率"}
+            Case TaoSiyou.HINWALL
+                Return {"No", "略称", "壁倍率", "区分", "開口高", "下地高", "横架材内法高", "仕様"}
+            Case TaoSiyou.HORIZON
+                Return {"No", "略称", "区分", "⊿Qa", "仕様"}
+            Case TaoSiyou.JOINT
+                Return {"No", "略称", "Nの値", "許容引張耐力", "告示区分", "仕様"}
+            Case TaoSiyou.WOOD
+                Return {"No", "樹種名", "Fc", "Ft", "Fb", "Fs", "Fm", "E", "規格", "樹種区分", "強度等級", "樹種名", "y_Fb"}
+        End Select
+        Return {"No", "データ"}
+    End Function
+    ''' <summary>
+    ''' 仕様編集の行データ。edittype 1 はプロジェクトの仕様、それ以外は仕様ファイルの仕様
+    ''' </summary>
+    Friend Function SiyouEditRows(ByVal siyou As TaoSiyou, ByVal edittype As Integer) As String()
+        Dim rows(-1) As String
+        If edittype = 1 AndAlso g_appdata IsNot Nothing Then
+            Select Case siyou
+                Case TaoSiyou.EWALL
+                    rows = g_appdata.g_clsewall.EwallData
+                Case TaoSiyou.HINWALL
+                    rows = g_appdata.g_clshinwall.HinWallData
+                Case TaoSiyou.HORIZON
+                    rows = g_appdata.g_clshorizon.SiyouSaveData
+                Case TaoSiyou.JOINT
+                    rows = g_appdata.g_clscolmjoint.ColmJointData
+                Case TaoSiyou.WOOD
+                    rows = g_appdata.g_clsjyusyu.WoodDataes
+            End Select
+            Return rows
+        End If
+        Dim filename As String = taofile.OptionSiyouFile(siyou)
+        If filename = "" OrElse IO.File.Exists(filename) = False Then Return rows
+        Dim filedata As String = TaoSiyouFileDataRead(filename)
+        If filedata = "" Then Return rows
+        Dim data() As String = Split(filedata, vbCrLf)
+        Select Case siyou
+            Case TaoSiyou.EWALL
+                Dim cls As New clsewall
+                cls.Add(data)
+                rows = cls.EwallData
+                cls.Dispose()
+            Case TaoSiyou.HINWALL
+                Dim cls As New clshinwall
+                cls.Add(data)
+                rows = cls.HinWallData
+                cls.Dispose()
+            Case TaoSiyou.HORIZON
+                Dim cls As New clshorizon
+                cls.Add(data)
+                rows = cls.SiyouSaveData
+                cls.Dispose()
+            Case TaoSiyou.JOINT
+                Dim cls As New clscolmjoint
+                cls.Add(data)
+                rows = cls.ColmJointData
+                cls.Dispose()
+            Case TaoSiyou.WOOD
+                Dim cls As New clswooddb
+                cls.Add(data)
+                rows = cls.WoodDataes
+                cls.Dispose()
+        End Select
+        Return rows
+    End Function
+    ''' <summary>
+    ''' 仕様編集の保存。edittype 1 はプロジェクトの仕様を置き換え、それ以外は仕様ファイルへ書き込む
+    ''' </summary>
+    Friend Function SiyouEditSave(ByVal siyou As TaoSiyou, ByVal edittype As Integer, ByVal rows() As String, ByVal owner As Form) As Boolean
+        If edittype = 1 AndAlso g_appdata IsNot Nothing Then
+            Select Case siyou
+                Case TaoSiyou.EWALL
+                    g_appdata.g_clsewall.Add(rows)
+                Case TaoSiyou.HINWALL
+                    g_appdata.g_clshinwall.Add(rows)
+                Case TaoSiyou.HORIZON
+                    g_appdata.g_clshorizon.Add(rows)
+                Case TaoSiyou.JOINT
+                    g_appdata.g_clscolmjoint.Add(rows)
+                Case TaoSiyou.WOOD
+                    g_appdata.g_clsjyusyu.Add(rows)
+                Case Else
+                    Return False
+            End Select
+            g_appdata.g_modify = True
+            Return True
+        End If
+        Dim filename As String = SiyouEditFileName(siyou, owner)
+        If filename = "" Then Return False
+        Dim memo As String = SiyouFileMemo(filename)
+        Dim ret As Boolean = False
+        Select Case siyou
+            Case TaoSiyou.EWALL
+                Dim cls As New clsewall
+                cls.Add(rows)
+                ret = cls.Save(filename, memo)
+                cls.Dispose()
+            Case TaoSiyou.HINWALL
+                Dim cls As New clshinwall
+                cls.Add(rows)
+                ret = cls.Save(filename, memo)
+                cls.Dispose()
+            Case TaoSiyou.HORIZON
+                Dim cls As New clshorizon
+                cls.Add(rows)
+                ret = cls.Save(filename, memo)
+                cls.Dispose()
+            Case TaoSiyou.JOINT
+                Dim cls As New clscolmjoint
+                cls.Add(rows)
+                ret = cls.Save(filename, memo)
+                cls.Dispose()
+            Case TaoSiyou.WOOD
+                Dim cls As New clswooddb
+                cls.Add(rows)
+                ret = cls.Save(filename, memo)
+                cls.Dispose()
+        End Select
+        Return ret
+    End Function
+    ''' <summary>
+    ''' 保存先の仕様ファイル。設定が無い時はファイル選択で指定する
+    ''' </summary>
+    Friend Function SiyouEditFileName(ByVal siyou As TaoSiyou, ByVal owner As Form) As String
+        Dim filename As String = taofile.OptionSiyouFile(siyou)
+        If filename <> "" Then Return filename
+        Dim fsp As taofile.Appfiletype = Nothing
+        fsp.ext = taofile.SiyouFileExt(siyou)
+        fsp.filter = taoSiyouTitle(siyou) & "ファイル(*" & fsp.ext & ")|*" & fsp.ext
+        fsp.filterindex = 1
+        fsp.initdir = taofile.OptionFolder(TaoFileType.taoSiyou)
+        fsp.title = taoSiyouTitle(siyou) & "の保存ファイル名を設定してください"
+        fsp.name = taoSiyouTitle(siyou)
+        Return taofile.GetFileTypeFileName(owner, fsp, taofile.GetFileMode._SAVE, False, False)
+    End Function
+    ''' <summary>
+    ''' 仕様ファイルの [Header] Memo
+    ''' </summary>
+    Friend Function SiyouFileMemo(ByVal filename As String) As String
+        If IO.File.Exists(filename) = False Then Return ""
+        Return g_appini.GetIniString("Header", "Memo", "", filename)
+    End Function
+#End Region
 
 #Region "フォーム操作　初期・Close時フォーム移動とメッセージ"
     '*******************************************************************************

@@ -1,0 +1,105 @@
+Imports System.IO
+Imports Xunit
+Imports DORLENEX
+
+''' <summary>
+''' Project files and settings: project save/open, INI read/write, relative paths.
+''' Run under xvfb-run with MONO_IOMAP=all (ProjectSave stamps the ID through the main form's licence object).
+''' </summary>
+Public Class FileTests
+
+    Private Shared Function TempDir() As String
+        Dim d As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>the repository's sample house, found from the test assembly upwards</summary>
+    Private Shared Function SampleHouse() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do While d IsNot Nothing
+            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
+            If File.Exists(f) Then Return f
+            d = Path.GetDirectoryName(d)
+        Loop
+        Throw New FileNotFoundException("sample_2.twh")
+    End Function
+
+    Private Shared Function CountColm(member As taowood4.TaoMember) As Integer
+        Dim n As Integer = 0
+        For Each c As taowood4.TaoColm In taowood4.ColmMemberData(member)
+            If c.Pos.X <> 0 Then n += 1
+        Next
+        Return n
+    End Function
+
+    Private Shared Function CountLine(member As taowood4.TaoMember) As Integer
+        Dim n As Integer = 0
+        For Each l As taowood4.TaoLoadMember In taowood4.LoadMemberData(member)
+            If l.Pos1.X <> 0 Then n += 1
+        Next
+        Return n
+    End Function
+
+    Private Shared Sub OpenProject(filename As String)
+        taowood4.g_apptype = taowooddata.ProjFileAppTag(filename)
+        taowood4.g_appdata = New clstaoproject(filename)
+        taowood4.g_appdata.NewJob(filename)
+        taowooddata.TaoMemberRead(filename)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectSavedAndOpenedAgainKeepsMembersAndSettings()
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        OpenProject(SampleHouse())
+        Dim name As String = taowood4.g_appdata.g_housename
+        Dim floors As Integer = taowood4.g_appdata.g_kaisuu
+        Dim ewallspec As Integer = taowood4.g_appdata.g_clsewall.Count
+        Dim colms As Integer = CountColm(taowood4.TaoMember.HASIRA)
+        Dim walls As Integer = CountLine(taowood4.TaoMember.EWALL)
+        Assert.True(colms > 0 AndAlso walls > 0)
+
+        Dim saved As String = Path.Combine(dir, "saved.twh")
+        Assert.True(taowooddata.ProjectSave(saved, ".twh"))
+
+        OpenProject(saved)
+        Assert.Equal(taowood4.APPTYPE.APPJW, taowood4.g_apptype)
+        Assert.Equal(name, taowood4.g_appdata.g_housename)
+        Assert.Equal(floors, taowood4.g_appdata.g_kaisuu)
+        Assert.Equal(ewallspec, taowood4.g_appdata.g_clsewall.Count)
+        Assert.Equal(colms, CountColm(taowood4.TaoMember.HASIRA))
+        Assert.Equal(walls, CountLine(taowood4.TaoMember.EWALL))
+    End Sub
+
+    <Fact>
+    Public Sub IniValueWrittenIsReadBackAndOtherLinesStay()
+        Dim dir As String = TempDir()
+        Dim ini As String = Path.Combine(dir, "a.ini")
+        File.WriteAllText(ini, "[Project]" & vbCrLf & "TAOWOOD4=J-WOOD" & vbCrLf & "=continued" & vbCrLf & "[Gene]" & vbCrLf & "PROJECTNAME=x" & vbCrLf,
+                          Text.Encoding.GetEncoding(932))
+        Dim p As New clsIniProf(ini)
+        p.WriteIniString("Project", "MEMO", "軽い屋根", "")
+        Assert.Equal("軽い屋根", p.GetIniString("project", "memo", "", ""))
+        Assert.Equal("J-WOOD", p("Project", "TAOWOOD4"))
+        Assert.Equal("x", p.GetIniString("Gene", "PROJECTNAME"))
+        ' the new key goes into its own section, the continuation line is kept
+        Dim lines() As String = File.ReadAllLines(ini, Text.Encoding.GetEncoding(932))
+        Assert.Equal({"[Project]", "TAOWOOD4=J-WOOD", "=continued", "MEMO=軽い屋根", "[Gene]", "PROJECTNAME=x"}, lines)
+        Assert.Equal(7, p.GetIniInteger("Project", "none", 7, ""))
+        p.IniSectionKeyDel("Project")
+        Assert.False(p.IsSection("Project"))
+    End Sub
+
+    <Fact>
+    Public Sub RelativeAndFullPathTurnIntoEachOther()
+        taowood4.g_apppath = "C:\app"
+        Assert.Equal("...\sample\a.twh", taofile.taoRelativePath("C:\app\sample\a.twh"))
+        Assert.Equal("C:\app\sample\a.twh", taofile.taoRelative2FullPath("...\sample\a.twh"))
+        ' a path outside the application folder stays as it is, both ways
+        Assert.Equal("C:\application\a.twh", taofile.taoRelativePath("C:\application\a.twh"))
+        Assert.Equal("D:\x.twh", taofile.taoRelative2FullPath("D:\x.twh"))
+    End Sub
+
+End Class
