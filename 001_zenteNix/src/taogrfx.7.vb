@@ -940,6 +940,11 @@ Partial Public Module taogrfx
         Return CSng(degree * Math.PI / 180.0#)
     End Function
 
+    '角度(度)のCos
+    Public Function DegreeCos(ByVal degree As Single) As Single
+        Return CSng(Math.Cos(DegreeToRadian(degree)))
+    End Function
+
     '======================================================================================
     '平行線　pos1→pos2の進行方向の右側(Y上向き座標)へdistance、負なら左側
     '戻り値　1:作成した　0:長さのない線

@@ -750,6 +750,14 @@ Partial Public Class TaoListView
     End Sub
 
     ''' <summary>
+    ''' 外部の履歴(Undo/Redoスタック)に同期する。Undo/Redoボタンの有効・無効をその件数に合わせる
+    ''' </summary>
+    Public Sub UndoSyncro(ByVal undostack As Stack, ByVal redostack As Stack)
+        undoButton.Enabled = (undostack.Count > 0)
+        redoButton.Enabled = (redostack.Count > 0)
+    End Sub
+
+    ''' <summary>
     ''' 選択をすべて解除する
     ''' </summary>
     Public Sub TaoSelectedClear()

@@ -2410,7 +2410,7 @@ Public Class clshorizoncalc
             mituarr = mitu.poly
             kake = taopolygon.PolygonIntersect(kukan, mituarr, ckArr)
             If kake > 0 Then
-                xx = taogrfx.ArrayListArea(ckArr, msg)
+                xx = taogrfx.PolyArea(ckArr, msg)
                 sum += xx
             End If
 

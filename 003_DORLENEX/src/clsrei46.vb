@@ -580,7 +580,7 @@ Public Class clsrei46
             If arrarr.Count > 0 Then
                 For i As Integer = 0 To arrarr.Count - 1
                     polydata = taovalue.ArrayList2PointF(arrarr(i), 0)
-                    area = taogrfx.PolyCutArea(polydata, resultsiki)
+                    area = taogrfx.PolyArea(polydata, resultsiki)
                     totalarea = totalarea + area
                     If siki = "" Then
                         siki = resultsiki
@@ -622,7 +622,7 @@ Public Class clsrei46
             If arrarr.Count > 0 Then
                 For i As Integer = 0 To arrarr.Count - 1
                     polydata = taovalue.ArrayList2PointF(arrarr(i), 0)
-                    area = taogrfx.PolyCutArea(polydata, resultsiki)
+                    area = taogrfx.PolyArea(polydata, resultsiki)
                     totalarea = totalarea + area
                     If siki = "" Then
                         siki = resultsiki
@@ -680,7 +680,7 @@ Public Class clsrei46
                     m_quater(kaiindex, zone).overarray.Add(resultaray)
                     For j As Integer = 0 To crosscount - 1
                         crossdata = taovalue.ArrayList2PointF(resultaray(j), 0)
-                        area = taogrfx.PolyCutArea(crossdata, resultsiki)
+                        area = taogrfx.PolyArea(crossdata, resultsiki)
                         If siki = "" Then
                             siki = resultsiki
                         Else
@@ -736,7 +736,7 @@ Public Class clsrei46
                         m_quater(kaiindex, zone).monookiarray.Add(crosspoly)
                         For j As Integer = 0 To crosscount - 1
                             crossdata = taovalue.ArrayList2PointF(crosspoly.Item(j), 0)
-                            area = taogrfx.PolyCutArea(crossdata, resultsiki)
+                            area = taogrfx.PolyArea(crossdata, resultsiki)
                             totalarea = totalarea + area
                             If siki = "" Then
                                 siki = resultsiki

@@ -2173,7 +2173,7 @@ Public Class Clswind
             If a < 0 Then
                 PolyAntiRotate(newcutpoly)
             End If
-            a = PolyCutArea(newcutpoly, areasiki)
+            a = PolyArea(newcutpoly, areasiki)
             If a <> 0 Then
                 a = To45Adust(a, 3)
                 If areasiki = "" Then
@@ -2235,7 +2235,7 @@ Public Class Clswind
                 Case 0
                     a = PolyArea(newcutpoly, gxy.X, gxy.Y)
                     If (a < 0) Then PolyAntiRotate(newcutpoly)
-                    a = PolyCutArea(newcutpoly, areasiki)
+                    a = PolyArea(newcutpoly, areasiki)
 
                     If a <> 0 Then
 
@@ -2289,7 +2289,7 @@ Public Class Clswind
                 End If
                 If a <> 0 Then
 
-                    a = PolyCutArea(newcutpoly, areasiki)
+                    a = PolyArea(newcutpoly, areasiki)
                     a = To45Adust(a, 3)
                     If areasiki = "" Then
 

@@ -20,7 +20,7 @@ Public Class frmXYcheck
 
     Private Sub TaoListViewX_TaoButtonBClick(sender As Object, e As EventArgs) Handles TaoListViewX.TaoButtonBClick
         '修正
-        Dim index As Integer = TaoListViewX.SelectedItemIndex
+        Dim index As Integer = TaoListViewX.GetSelectedIndex()
         Dim posc As String = TaoListViewX.taoItems(index).SubItems(1).Text
         ' pos is parsed back from four-decimal text, so it matches the stored Single exactly only
         ' when that value has at most four decimals.
@@ -36,7 +36,7 @@ Public Class frmXYcheck
 
     Private Sub TaoListViewY_TaoButtonBClick(sender As Object, e As EventArgs) Handles TaoListViewY.TaoButtonBClick
         '修正
-        Dim index As Integer = TaoListViewY.SelectedItemIndex
+        Dim index As Integer = TaoListViewY.GetSelectedIndex()
         Dim posc As String = TaoListViewY.taoItems(index).SubItems(1).Text
         Dim pos As Single = CSng(posc)
         Dim mempos As String = TaoListViewY.taoItems(index).SubItems(3).Text

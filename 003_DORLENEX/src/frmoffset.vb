@@ -372,7 +372,7 @@ Public Class frmoffset
         OffsetValueSet()
     End Sub
     Private Sub OffsetValueSet()
-        Dim selectn As Integer = TaoListView2.SelectedCount
+        Dim selectn As Integer = TaoListView2.TaoSelectedCount
         If selectn = 0 Then Return
         Dim value As Single = zenteNix.taovalue.taoCSng(txtoffset.Text)
         ' Row i of the line list maps to offsetvalue(i) and m_orglines(i).

@@ -131,7 +131,7 @@ Partial Public Module taowood4
     '   つねにX値が先でY値は後の位置座標のみ受け入れる
     '同じ方向ならY
     Friend Function HoukouTime2XYJiku(ByVal pos1 As PointF, ByVal pos2 As PointF) As JikuXY
-        Dim th As zenteNix.taogrfx.TaoHoukou
+        Dim th As TaoHoukou
         th = zenteNix.taogrfx.HoukouTime(pos1, pos2)
         Select Case (th)
             Case 0, 1, 11, 12

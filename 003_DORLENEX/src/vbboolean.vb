@@ -2,7 +2,7 @@ Imports zenteNix
 Imports zenteNix.taogrfx
 Imports zenteNix.taovalue
 
-Module vbboolean
+Module taopolygon
 
     ''' <summary>
     ''' One piece of an edge clipped to a single band. pos1 to pos2 follows the outline direction,
