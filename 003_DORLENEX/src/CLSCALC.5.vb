@@ -801,4 +801,71 @@ Partial Public Class Clscalc
 
     End Sub
 
+    ''' <summary>
+    ''' めり込み用の存在応力低減の前に耐力壁線の検定比を求め、
+    ''' 各階・方向の検定比(地震・風圧)がすべて1以下ならTrue
+    ''' </summary>
+    Private Function EwallRatioCheck() As Boolean
+        EwallRatioCalc()
+        '検定比が求まっていない時は低減できない
+        If m_jisinewratio.Length = 0 Then Return False
+        For kai As Integer = m_kaimin - 1 To m_kaisuu - 1
+            For xy As XYHoukou = XYHoukou.XHoukou To XYHoukou.YHoukou
+                If JisinMaxRatio(kai, xy) > 1 Then Return False
+                If m_windewratio.Length > 0 AndAlso WindMaxRatio(kai, xy) > 1 Then Return False
+            Next
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' 1柱分の軸力内訳(柱no.は1から)  enn に合計を返す。該当なしは ""
+    ''' </summary>
+    Private Function OneColmEwallN(ByVal kaino As Integer, ByVal arr As ArrayList, ByVal ph As ForceDirection, ByVal colmno As Integer _
+                                   , ByRef enn As Integer, ByVal xy As XYHoukou, ByVal m As Integer) As String
+        Dim tablist() As Integer = {15, 7, 10, 8, 10, 10}
+        Dim stt As String = ""
+        Dim ew As Xyew
+        Dim cx As Integer
+        enn = 0
+        For i As Integer = 0 To arr.Count - 1
+            ew = CType(arr(i), Xyew)
+            Select Case ew.member
+                Case TaoMember.EWALL, TaoMember.PEWALL
+                    '壁端部の柱
+                    If ew.cno1 = colmno Then
+                        stt &= EwallNString(ew, ew.beta1, ew.pn1, tablist) & vbCrLf
+                        enn += ew.pn1
+                    End If
+                    If ew.cno2 = colmno Then
+                        stt &= EwallNString(ew, ew.beta2, ew.pn2, tablist) & vbCrLf
+                        enn += ew.pn2
+                    End If
+                Case Else
+                    '上階柱からの梁反力
+                    If ew.isupmember = TaoMember.HASIRA AndAlso ew.isupindex = colmno - 1 Then
+                        cx = 0
+                        stt &= XyewString(ew, 1, cx)
+                        enn += cx
+                    End If
+                    If ew.jsupmember = TaoMember.HASIRA AndAlso ew.jsupindex = colmno - 1 Then
+                        cx = 0
+                        stt &= XyewString(ew, 2, cx)
+                        enn += cx
+                    End If
+            End Select
+        Next
+        Return stt
+    End Function
+    Private Function EwallNString(ByVal ew As Xyew, ByVal beta As Single, ByVal pn As Integer, ByVal tablist() As Integer) As String
+        Dim strtype As String = "EW-"
+        If ew.member = TaoMember.PEWALL Then strtype = "PW-"
+        Dim sf As String = taostring.LeftAdjust(String.Format("  {0}F {1}No.{2}", ew.kaino.ToString, strtype, ew.memberno.ToString), tablist(0))
+        sf &= taostring.RightAdjust(ew.ewvalue.ToString("0.00"), tablist(1))
+        sf &= taostring.RightAdjust(ew.wallheight.ToString("0.000"), tablist(2))
+        sf &= taostring.RightAdjust(ew.alph.ToString("0.00"), tablist(3))
+        sf &= taostring.RightAdjust(beta.ToString("0.00"), tablist(4))
+        sf &= taostring.RightAdjust(pn.ToString, tablist(5))
+        Return sf
+    End Function
 End Class

@@ -1894,6 +1894,56 @@ Public Class Clsbend
         Return templist
     End Function
 
+    ''' <summary>
+    ''' 柱に取り付く耐力壁の軸力 N = 1960 * 壁倍率 * 階高(m) を集計する(kN)
+    ''' walllist は ColmNWallList の値(-:壁の始点 +:壁の終点)。
+    ''' 正方向加力で始点側は上向き(負)、終点側は下向き(正)。戻り値は(0)正方向、(1)逆方向の式
+    ''' 正逆で壁倍率が異なる壁(片筋かい)があるとき sujikai = True
+    ''' </summary>
+    Private Function ColmNValueCalc(ByVal walllist() As Integer, ByVal kaino As Integer, ByRef n1val As Single, ByRef n2val As Single, ByRef sujikai As Boolean) As String()
+        Dim siki(1) As String
+        Dim hei As Single = g_height(kaino)
+        Dim kabeno As Integer, sign As Integer
+        Dim bw As BendWall
+        Dim v1, v2 As Single
+        Dim arr As ArrayList
+        n1val = 0 : n2val = 0
+        siki(0) = "" : siki(1) = ""
+        For i As Integer = 0 To walllist.Length - 1
+            kabeno = walllist(i)
+            If kabeno < 0 Then
+                kabeno = -kabeno - 1 : sign = -1
+            Else
+                kabeno = kabeno - 1 : sign = 1
+            End If
+            bw = m_bendewall(kabeno)
+            v1 = 0 : v2 = 0
+            If bw.ewall > 0 Then
+                arr = BearingWallValue(bw.kaino, g_ewall(bw.kaino - 1, bw.ewall - 1), bw.pwall - 1)
+                If arr.Count > 1 Then v1 = CSng(arr(0)) : v2 = CSng(arr(1))
+            ElseIf bw.pwall > 0 Then
+                v1 = PEwallValue(bw.kaino, bw.pwall - 1) : v2 = v1
+            End If
+            If SingleCompare(v1, v2) <> 0 Then sujikai = True
+            n1val += sign * 1.96F * v1 * hei
+            n2val -= sign * 1.96F * v2 * hei
+            siki(0) = ColmNSikiAdd(siki(0), sign, v1, hei)
+            siki(1) = ColmNSikiAdd(siki(1), -sign, v2, hei)
+        Next
+        If siki(0) = "" Then siki(0) = "0"
+        If siki(1) = "" Then siki(1) = "0"
+        Return siki
+    End Function
+    Private Function ColmNSikiAdd(ByVal siki As String, ByVal sign As Integer, ByVal value As Single, ByVal hei As Single) As String
+        Dim s As String = "1.96 * " & value.ToString("0.00") & " * " & hei.ToString("0.000")
+        If sign < 0 Then
+            s = " - " & s
+        ElseIf siki <> "" Then
+            s = " + " & s
+        End If
+        Return siki & s
+    End Function
+
     'たわみ計算-----------------------------------------
     Private Sub TawamiCalc()
         Dim i As Integer

@@ -1516,4 +1516,11 @@ Public Class Clsjisin
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' g_nejireindex の値(ねじれの考慮方法)
+    ''' NaloadNejire: Ce = 0.5 + 10/3*偏心率 で、標準せん断力係数 Co を 0.3 以上とする方法
+    ''' </summary>
+    Friend Enum NejireW As Integer
+        NaloadNejire = 4
+    End Enum
 End Class

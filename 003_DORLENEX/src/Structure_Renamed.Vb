@@ -1228,7 +1228,7 @@ Module Structure_Renamed
             wFb = .WoodFb(Jyusyu)
             wFs = .WoodFs(Jyusyu)
             wEyoung = .WoodYoung(Jyusyu)
-            Juname = .Wname(Jyusyu)
+            Juname = .WoodName(Jyusyu)
         End With
         Dim si As Integer
         Dim sii As Integer

@@ -1,4 +1,4 @@
-Imports dorlenex.dorlenex
+﻿Imports dorlenex.dorlenex
 Imports dorlenex.dorlenexprint
 Imports dorlenex.taocaddata
 Imports zenteNix.taogrfx
@@ -155,11 +155,27 @@ Partial Public Class Clscalc
         EwallTension(v1, v2, beta1, beta2, ratio, ew, m)
     End Sub
 
+    ''' <summary>
+    ''' 壁端部の柱に軸力を加算し、内訳用にレコードを書き出す
+    ''' v1, v2 は壁頭部の力(正は引抜き)、beta は柱位置による負担率、alpha は低減率
+    ''' </summary>
+    Private Sub EwallTension(ByVal v1 As Integer, ByVal v2 As Integer, ByVal beta1 As Single, ByVal beta2 As Single _
+                              , ByVal alpha As Single, ByVal ew As Xyew, ByVal m As Integer)
+        ew.alph = alpha
+        ew.pn1 = CInt(v1 * beta1 * alpha)
+        ew.pn2 = CInt(v2 * beta2 * alpha)
+        Dim kaiindex As Integer = ew.kaino - 1
+        '柱no.は1から(0は柱なし)
+        If ew.cno1 > 0 Then m_ewalln(m, ew.xy, ew.ph, kaiindex, ew.cno1 - 1) += ew.pn1
+        If ew.cno2 > 0 Then m_ewalln(m, ew.xy, ew.ph, kaiindex, ew.cno2 - 1) += ew.pn2
+        PutXyew(ew)
+    End Sub
+
     Private Sub OnePEWallCalc(ByVal kaino As Integer, ByVal poly As PointF(), ByVal e As TaoLoadMember, ByVal index As Integer, ByVal m As Integer _
                               , ByVal alphx As Single, ByVal alphy As Single)
         ' Sums the brace values on the A and B sides. A brace with no value adds nothing to any
         ' column.
-        Dim wallvalue As Single = g_appdata.g_clshinwall.BraceValue(kaino, e.A, index) + g_appdata.g_clshinwall.BraceValue(kaino, e.B, index)
+        Dim wallvalue As Single = g_appdata.g_clshinwall.BraceValue(kaino, e.A, index, "") + g_appdata.g_clshinwall.BraceValue(kaino, e.B, index, "")
         If wallvalue = 0 Then Return    '筋違倍率のない筋違は計算しない150120
         Dim c As Integer = Houkou(e.Pos1, e.Pos2)
         Dim kakudo As Single = 1 : Dim kakudo2 As Single = 1

@@ -903,4 +903,152 @@ Partial Public Class Clscalc
 
     End Sub
 
+    ''' <summary>
+    ''' 通し柱かを調べる(階no.、柱no.は1から)
+    ''' 上階または下階の同じ位置に通し柱があるときはその階の組(1:1-2F 2:2-3F)を返す。ないときは0
+    ''' </summary>
+    Private Function ToosiHasiraTrue(ByVal kaino As Integer, ByVal colmno As Integer) As Integer
+        Dim kaiindex As Integer = kaino - 1
+        Dim pos As PointF = g_colm(kaiindex, colmno - 1).Pos
+        Dim c As Integer
+        '上階に続く
+        If kaiindex + 1 < g_colm.GetLength(0) Then
+            c = SearchColm(kaiindex + 1, pos)
+            If c >= 0 AndAlso g_colm(kaiindex + 1, c).A > 0 Then Return kaino
+        End If
+        '下階から続く
+        If kaiindex > 0 Then
+            c = SearchColm(kaiindex - 1, pos)
+            If c >= 0 AndAlso g_colm(kaiindex - 1, c).A > 0 Then Return kaino - 1
+        End If
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' 各階・加力方向毎の偏心率と耐力壁線毎のねじり補正率を求める
+    ''' </summary>
+    Private Sub HensinRituCalc()
+        If Not g_appdata.g_clsjisin.JisinCalcFlag Then g_appdata.g_clsjisin.JisinPCalc()
+        Dim KAZUGEN As Integer = 1
+        If m_powercalc Then KAZUGEN = 0
+        Dim rex, rey As Single
+        Dim ax() As Single = {}, ay() As Single = {}
+        Dim ans As String = ""
+        m_nejireflag = True
+        For kai As Integer = m_kaimin - 1 To m_kaisuu - 1
+            For power As Integer = 0 To 1 - KAZUGEN
+                If HensinRituKai(kai, power, power, rex, rey, ax, ay, ans) = 0 Then
+                    m_hensinritu(kai, XYHoukou.XHoukou, power) = rex
+                    m_hensinritu(kai, XYHoukou.YHoukou, power) = rey
+                    For k As Integer = 0 To m_ewalllen.GetLength(3) - 1
+                        m_ewalllen(power, kai, XYHoukou.XHoukou, k).nejire = ax(k + 1)
+                        m_ewalllen(power, kai, XYHoukou.YHoukou, k).nejire = ay(k + 1)
+                    Next
+                Else
+                    '壁のない方向がある
+                    m_nejireflag = False
+                End If
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 1階分の偏心率計算(X方向の壁は xpower、Y方向の壁は ypower の壁長さ)
+    ''' 戻り値 0:正常 それ以外は Gousin/HensinRitu/NejireHosei のエラー
+    ''' </summary>
+    Private Function HensinRituKai(ByVal kaiindex As Integer, ByVal xpower As Integer, ByVal ypower As Integer _
+                                   , ByRef rex As Single, ByRef rey As Single, ByRef ax() As Single, ByRef ay() As Single _
+                                   , ByRef ans As String) As Integer
+        Dim n As Integer = m_ewalllen.GetLength(3)
+        Dim kx(n), sy(n), ky(n), sx(n) As Single
+        Dim skx, sky As Single
+        For k As Integer = 0 To n - 1
+            kx(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).len
+            sy(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).pos
+            ky(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).len
+            sx(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).pos
+            skx += kx(k + 1) : sky += ky(k + 1)
+        Next
+        Dim lx, ly, nx, ny As Single
+        ans = ""
+        Dim ret As Integer = Gousin(kx, ky, sx, sy, lx, ly, nx, ny)
+        If ret <> 0 Then Return ret
+        Dim gx As Single = g_appdata.g_clsjisin.KaiJisinGx(kaiindex)
+        Dim gy As Single = g_appdata.g_clsjisin.KaiJisinGy(kaiindex)
+        Dim kr As Single = nx + ny
+        Dim dx, dy As Single
+        ret = Structure_Renamed.HensinRitu(gx, gy, lx, ly, skx, sky, kr, dx, dy, rex, rey)
+        If ret <> 0 Then Return ret + 10
+        ret = NejireHosei(gx, gy, lx, ly, dx, dy, sx, sy, ax, ay)
+        If ret <> 0 Then Return ret + 20
+        ans = "重心      gx = " & gx.ToString("0.000") & "  gy = " & gy.ToString("0.000") & vbCrLf
+        ans &= "剛心      Lx = ΣKy*X/ΣKy = " & lx.ToString("0.000") & "  Ly = ΣKx*Y/ΣKx = " & ly.ToString("0.000") & vbCrLf
+        ans &= "ねじり剛性 KR = Σ(Kx*(Y-Ly)^2) + Σ(Ky*(X-Lx)^2) = " & nx.ToString("0.000") & " + " & ny.ToString("0.000") & " = " & kr.ToString("0.000") & vbCrLf
+        ans &= "弾力半径  rex = √(KR/ΣKx) = √(" & kr.ToString("0.000") & " / " & skx.ToString("0.000") & ") = " & dx.ToString("0.000") & vbCrLf
+        ans &= "          rey = √(KR/ΣKy) = √(" & kr.ToString("0.000") & " / " & sky.ToString("0.000") & ") = " & dy.ToString("0.000") & vbCrLf
+        ans &= "偏心率    Rex = |gy-Ly|/rex = " & Math.Abs(gy - ly).ToString("0.000") & " / " & dx.ToString("0.000") & " = " & rex.ToString("0.000") & vbCrLf
+        ans &= "          Rey = |gx-Lx|/rey = " & Math.Abs(gx - lx).ToString("0.000") & " / " & dy.ToString("0.000") & " = " & rey.ToString("0.000") & vbCrLf
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' N値計算法による柱接合部金物の選定(耐力壁による柱軸力を求める)
+    ''' </summary>
+    Friend Sub ColmNValueCalc()
+        If Not m_ewallcalc Then EWallLenCalc()
+        CalcEwallP()
+    End Sub
+
+    ''' <summary>
+    ''' N値 = Σ(A*B) - L   A*B = 耐力壁による柱軸力 / (1960 * 階高)
+    ''' L は最上階(平屋)で 0.6 (出隅 0.4)、その他の階で 1.6 (出隅 1.0)
+    ''' </summary>
+    Private Function ColmNValue(ByVal kaiindex As Integer, ByVal colmindex As Integer, ByRef ab As Single, ByRef l As Single) As Single
+        Dim hei As Single = g_height(kaiindex + 1)
+        Dim pos As PointF = g_colm(kaiindex, colmindex).Pos
+        Dim corner1 As Boolean = (Corner(KaiOutline2Poly(kaiindex), pos) = 1)
+        If kaiindex + 1 >= m_kaisuu Then
+            l = If(corner1, 0.4F, 0.6F)
+        Else
+            l = If(corner1, 1.0F, 1.6F)
+        End If
+        Dim pn As Integer = 0
+        For xy As Integer = 0 To 1
+            For ph As Integer = 0 To 1
+                pn = Math.Max(pn, m_ewalln(0, xy, ph, kaiindex, colmindex))
+            Next
+        Next
+        ab = 0
+        If hei > 0 Then ab = CSng(Math.Round(pn / (1960 * hei), 2))
+        Return ab - l
+    End Function
+
+    ''' <summary>
+    ''' N値計算の結果(階no.は1から)
+    ''' </summary>
+    Friend Function NValueAns(ByVal kaino As Integer) As String
+        Dim kaiindex As Integer = kaino - 1
+        If m_ewalln Is Nothing OrElse kaiindex < m_kaimin - 1 OrElse kaiindex > m_kaisuu - 1 Then Return ""
+        Dim buf As String = ""
+        If kaino = m_kaisuu Then
+            buf = "N値 = Σ(A*B) - L    A*B = 耐力壁による柱軸力 / (1960 * 階高)" & vbCrLf
+            buf &= "L = 0.6 (出隅 0.4) 最上階,  1.6 (出隅 1.0) その他の階" & vbCrLf & vbCrLf
+        End If
+        buf &= kaino.ToString & "階" & vbCrLf
+        buf &= taostring.LeftAdjust("柱", 10) & taostring.RightAdjust("Σ(A*B)", 10) & taostring.RightAdjust("L", 8) _
+            & taostring.RightAdjust("N", 8) & "   金物" & vbCrLf
+        Dim ab, l, nv As Single
+        Dim name As String
+        For i As Integer = 0 To g_colm.GetLength(1) - 1
+            If g_colm(kaiindex, i).Pos.X = 0 Then Exit For
+            nv = ColmNValue(kaiindex, i, ab, l)
+            name = g_appdata.g_clscolmjoint.NvalueName(nv, 0)
+            If name = "****" Then
+                ErrorMsgSet("N値法柱金物", clstaoError.ERRTYPE.WARNING, kaino.ToString & " F No. " & (i + 1).ToString & " 登録金物以上のN値")
+            End If
+            buf &= taostring.LeftAdjust("No. " & (i + 1).ToString, 10) & taostring.RightAdjust(ab.ToString("0.00"), 10) _
+                & taostring.RightAdjust(l.ToString("0.0"), 8) & taostring.RightAdjust(nv.ToString("0.00"), 8) & "   " & name & vbCrLf
+        Next
+        Return buf
+    End Function
 End Class

@@ -1091,4 +1091,47 @@ Partial Public Class Clscalc
 
 #End Region
 
+    '************************************************
+    'Function　：EwallLineWq
+    '機能　　　：指定の耐力壁線ごとの風圧力を求める
+    '返り値　　：風圧力の合計
+    '備考　　　:
+    '************************************************
+    Friend Function EwallLineWq(ByVal xy As XYHoukou, ByVal kaino As Integer, ByVal posarr As ArrayList, ByRef qw() As Single) As Single
+        Dim resqw As Single = 0
+        Dim index As Integer
+        Dim wind As Single
+        Dim arr As New ArrayList
+        Dim kaiindex As Integer = kaino - 1
+
+        For wi2 As Integer = 0 To posarr.Count - 1
+            index = EwalllineIndex(kaiindex, xy, CSng(posarr(wi2)))
+            If index >= 0 Then
+                wind = m_ewalllen(0, kaiindex, xy, index).windp / 1000
+                arr.Add(wind)
+                resqw += wind
+            Else
+                arr.Add(0.0F)
+            End If
+        Next
+        qw = ArrayList2SingleArray(arr)
+        Return resqw
+    End Function
+
+    '************************************************
+    'Function　：HensinRitu
+    '機能　　　：偏心率の計算式(X方向は power、Y方向は reverse の加力方向の壁)
+    '返り値　　：計算式
+    '************************************************
+    Private Function HensinRitu(ByVal kaiindex As Integer, ByVal power As ForceDirection, ByVal reverse As ForceDirection) As String
+        Dim rex, rey As Single
+        Dim ax() As Single = {}, ay() As Single = {}
+        Dim ans As String = ""
+        If Not g_appdata.g_clsjisin.JisinCalcFlag Then g_appdata.g_clsjisin.JisinPCalc()
+        If HensinRituKai(kaiindex, power, reverse, rex, rey, ax, ay, ans) <> 0 Then
+            Return "耐力壁のない方向があるため偏心率は計算できません" & vbCrLf
+        End If
+        Return ans
+    End Function
+
 End Class

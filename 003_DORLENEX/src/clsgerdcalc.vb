@@ -2100,6 +2100,53 @@ Partial Public Class clsgerdcalc : Implements IDisposable
 
     End Sub
     ''' <summary>
+    ''' 梁スパン上に載る柱(下階に柱のない柱)の鉛直荷重 G,P1,P2,S を集中荷重として加える
+    ''' </summary>
+    Private Sub ColmNSet()
+        If g_appdata.g_clscalc Is Nothing Then Exit Sub
+        For kaino As Integer = m_kaisuu To m_minkai Step -1
+            ColmSpanLoadSet(kaino, False)
+        Next
+    End Sub
+    ''' <summary>
+    ''' 梁スパン上に載る柱の水平荷重時軸力 KX1,KX2,KY1,KY2 を集中荷重として加える
+    ''' </summary>
+    Private Sub EnPSet()
+        If g_appdata.g_clscalc Is Nothing Then Exit Sub
+        If Not g_appdata.g_clscalc.CalcPECalc Then Exit Sub
+        For kaino As Integer = m_kaisuu To m_minkai Step -1
+            ColmSpanLoadSet(kaino, True)
+        Next
+    End Sub
+    Private Sub ColmSpanLoadSet(ByVal kaino As Integer, ByVal horizon As Boolean)
+        Dim kai As Integer = kaino - m_minkai
+        If kaino >= g_colm.GetLength(0) Then Exit Sub
+        Dim sparr As ArrayList
+        Dim gs As GerdSpan
+        Dim pos As PointF
+        Dim a, b As Single
+        For gindex As Integer = 0 To m_gerdcount - 1
+            sparr = m_calcdata(kai, gindex).spandata
+            If sparr Is Nothing Then Continue For
+            For si As Integer = 0 To sparr.Count - 1
+                gs = CType(sparr(si), GerdSpan)
+                If gs.clmno Is Nothing OrElse gs.clmno.Count = 0 Then Continue For
+                For Each cn As Integer In gs.clmno
+                    pos = g_colm(kaino, cn - 1).Pos
+                    a = PointPointLength(gs.pos1, pos)
+                    b = gs.span - a
+                    If horizon Then
+                        EnPSet(g_appdata.g_clscalc.ColmKXKY(kaino, cn - 1), cn, a, b, gs)
+                    Else
+                        ColmNSet(g_appdata.g_clscalc.ColmN(kaino, cn - 1), cn, a, b, gs)
+                    End If
+                Next
+                ' GerdSpan is a structure, so the changed copy is written back
+                sparr(si) = gs
+            Next
+        Next
+    End Sub
+    ''' <summary>
     ''' v holds KX1, KX2, KY1 and KY2. When only the first force of a direction is non-zero it is
     ''' stored as its absolute value; when both are non-zero, each is stored negated. Example: {300,
     ''' 0} gives 300; {300, -200} gives -300 and 200.

@@ -325,7 +325,7 @@ Public Class clshorizoncalc
     ''' pos2 side 2.0*5.0 = 10.0 give Qa = 10.0.
     ''' </summary>
     Private Function HorizonQa(ByVal kaino As Integer, ByVal xy As XYHoukou, ByVal pos1 As Single, ByVal pos2 As Single) As Single
-        Dim kaiindex As Integer = kaino - g_MemberProp(KgTao.CpType.Kaidan).FirstKai
+        Dim kaiindex As Integer = kaino - g_MemberProp(TaoMember.KAIDAN).FirstKai
         Dim offset As Single = 0.001
         Dim p1, p2 As New PointF
         Dim sp As Single
@@ -492,7 +492,7 @@ Public Class clshorizoncalc
     ''' measured exactly at pos1 and pos2. Result {pos1 side, pos2 side}.
     ''' </summary>
     Private Function KukanDepth(ByVal kaino As Integer, ByVal pos1 As Single, ByVal pos2 As Single, ByVal xy As XYHoukou) As Single()
-        Dim kaiindex As Integer = kaino - g_MemberProp(KgTao.CpType.Kaidan).FirstKai
+        Dim kaiindex As Integer = kaino - g_MemberProp(TaoMember.KAIDAN).FirstKai
         Dim offset As Single = 0.01
         Dim p1, p2 As New PointF
         Dim tdp1, tdp2, ndp1, ndp2 As Single
@@ -592,7 +592,7 @@ Public Class clshorizoncalc
     ''' 7.28 on the other give 7.28. The rough span then takes the smaller of its two lines' depths.
     ''' </summary>
     Private Function HorizonDepth(ByVal kaino As Integer, ByVal xy As XYHoukou, ByVal pos As Single) As Single
-        Dim kaiindex As Integer = kaino - g_MemberProp(KgTao.CpType.Kaidan).FirstKai
+        Dim kaiindex As Integer = kaino - g_MemberProp(TaoMember.KAIDAN).FirstKai
         Dim tategawapa, yokogawapa, offset As Single
 
 
@@ -1054,7 +1054,7 @@ Public Class clshorizoncalc
     ''' </summary>
     Friend Function LineQaLength(ByVal kaino As Integer, ByVal xy As XYHoukou, ByVal pos1 As Single, ByVal pos2 As Single, _
                                    ByRef depth1 As Single, ByRef depth2 As Single, ByRef siki1 As String, ByRef siki2 As String) As Single()
-        Dim kaiindex As Integer = kaino - g_MemberProp(KgTao.CpType.Kaidan).FirstKai
+        Dim kaiindex As Integer = kaino - g_MemberProp(TaoMember.KAIDAN).FirstKai
         Dim judge1, judge2 As Integer
         Dim p1, p2 As PointF
         Dim sp, mtc, areaqa As Single
@@ -3588,4 +3588,11 @@ Public Class clshorizoncalc
     End Structure
 
 #End Region
+    ''' <summary>
+    ''' 検定の荷重種別 0:地震力(kando) 1:風圧力(huuatu)
+    ''' </summary>
+    Friend Enum WoodRatio As Integer
+        kando = 0
+        huuatu = 1
+    End Enum
 End Class

@@ -272,6 +272,14 @@ NEXTSTEP:
     End Function
 
 
+    ''' <summary>
+    ''' 1階大梁(布基礎)ごとの布巾と偏心量
+    ''' </summary>
+    Friend Structure NunoWidthHensin
+        Dim width As Single
+        Dim hensin As Single
+    End Structure
+
     '布基礎区間より　基礎幅の水平型の大梁と偏心のある大梁がいくつ存在するか？ 
     Friend Function GetNunoWidthHensin() As NunoWidthHensin()
         Dim hensinlist As ArrayList = HensinIndex()

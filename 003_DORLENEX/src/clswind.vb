@@ -1988,7 +1988,7 @@ Public Class Clswind
         Dim newpoly() As PointF
         Dim ap As ArrayList
         For cpstep = 0 To 1
-            cutpoly = CutPoly(kaino, xy, cpstep)
+            cutpoly = Me.CutPoly(kaino, xy, cpstep)
             nm = PolygonIntersect(poly, cutpoly)
             For j As Integer = 0 To nm.Count - 1
                 ap = nm(j)
@@ -3965,7 +3965,7 @@ Public Class Clswind
                             Case taowind.WindNews.東面, taowind.WindNews.南面
                                 ' A sloped roof takes RoofCpe(slope) - 0.5 on the windward side
                                 ' and 0.5 on the leeward side.
-                                c = RoofCpe(mituke.koubai) - 0.5!
+                                c = RoofCpe(mituke.koubai, "") - 0.5!
                             Case taowind.WindNews.北面, taowind.WindNews.西面
                                 c = 0.5!
                         End Select
@@ -3975,7 +3975,7 @@ Public Class Clswind
                             Case taowind.WindNews.東面, taowind.WindNews.南面
                                 c = 0.5!
                             Case taowind.WindNews.北面, taowind.WindNews.西面
-                                c = RoofCpe(mituke.koubai) - 0.5!
+                                c = RoofCpe(mituke.koubai, "") - 0.5!
                         End Select
 
                     End If

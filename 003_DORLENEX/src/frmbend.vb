@@ -416,4 +416,33 @@ Public Class frmbend
             cmbwoodname.SelectedIndex = textint - 1
         End If
     End Sub
+    ''' <summary>
+    ''' 梁一覧の梁巾・梁せい・樹種を梁データに戻す
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub GerdDataReSet()
+        Dim gerds() As String
+        Dim b, h, jyusyu As Integer
+        For i As Integer = 0 To TaoListViewGerd.taoItems.Count - 1
+            ''行データ(0:階 1:梁No 2～5:座標 6:梁巾 7:梁せい 8:樹種)
+            gerds = TaoListViewGerd.GetOneLineDataes(i)
+            b = zenteNix.taovalue.taoCInt(gerds(6))
+            h = zenteNix.taovalue.taoCInt(gerds(7))
+            jyusyu = zenteNix.taovalue.taoCInt(gerds(8))
+            g_appdata.g_clsbend.BendGirdPropSet(i, b, h, jyusyu)
+        Next
+        m_memberchange = False
+    End Sub
+    ''' <summary>
+    ''' 梁一覧の指定行の梁巾・梁せいを変更する(空文字は変更しない)
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub GerdDataEditSet(index As Integer, newgerdb As String, newgerdd As String)
+        Dim gerds() As String = TaoListViewGerd.GetOneLineDataes(index)
+        If newgerdb <> "" Then gerds(6) = newgerdb
+        If newgerdd <> "" Then gerds(7) = newgerdd
+        TaoListViewGerd.DataEdit(gerds, index)
+        g_appdata.g_clsbend.BendGirdPropSet(index, zenteNix.taovalue.taoCInt(gerds(6)), zenteNix.taovalue.taoCInt(gerds(7)), zenteNix.taovalue.taoCInt(gerds(8)))
+        m_memberchange = True
+    End Sub
 End Class

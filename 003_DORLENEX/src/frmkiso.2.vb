@@ -579,7 +579,7 @@ Partial Public Class frmkiso
 
         Dim ss As String = g_appdata.g_clskiso.NunoDataAns(index, 0)
         txtnunoans.Text = ss
-        CustomNuno()
+        g_appdata.g_clskiso.CustomNuno = TaoListViewNuno.TaoCheckedDataes()
 
 
     End Sub

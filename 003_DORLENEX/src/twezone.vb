@@ -171,3 +171,9 @@ Public Class twezone
 
 #End Region
 End Class
+''' <summary>
+''' 地域区分のインデックス(g_ezoneindex)  ETCZONE:特定行政庁の指定(Zs * I * その他係数)
+''' </summary>
+Public Enum EZONE As Integer
+    ETCZONE = 6
+End Enum
