@@ -198,8 +198,8 @@ Partial Public Class frmkiso
 
     End Sub
     ''' <summary>
-    ''' The item order fixes the meaning of the 1-based g_kisofindex. These defaults are not written
-    ''' back to g_clskiso, unlike those of the other lists.
+    ''' The item order fixes the meaning of the 1-based g_kisofindex. The defaults are written back
+    ''' to g_clskiso, as for the other lists, since KisoFe reads them from there.
     ''' </summary>
     Private Sub KisoFListSet()
         Dim s() As TwNameAndValue
@@ -225,7 +225,7 @@ Partial Public Class frmkiso
 
             s(4).Name = "20 kN/m^2 ( 長期 )"
             s(4).Value = 20
-
+            g_appdata.g_clskiso.KisoFAllData = s
         End If
         cmbKisoF.Items.Clear()
         For i As Integer = 0 To s.Length - 1
@@ -263,6 +263,7 @@ Partial Public Class frmkiso
             ReDim s(0)
             s(0).Name = "SD295A"
             s(0).Value = 295
+            g_appdata.g_clskiso.BarAllData = s
         End If
         cmbBar.Items.Clear()
         For i As Integer = 0 To s.Length - 1
@@ -525,7 +526,7 @@ Partial Public Class frmkiso
         Next
     End Sub
     Private Sub TaoListViewNuno_TaoEditClick(sender As Object, e As EventArgs) Handles TaoListViewNuno.TaoEditClick
-        Dim index As Integer = TaoListViewNuno.SelectedItemIndex
+        Dim index As Integer = TaoListViewNuno.GetSelectedIndex()
         If index = -1 Then
             TaoListViewNuno.TaoWarnigMsg("布巾変更再計算する行を選択ください")
             Return
@@ -614,9 +615,9 @@ Partial Public Class frmkiso
         If bstandmark Then
 
             If btn = MouseButtons.Left AndAlso subindex = 0 Then
-                TaoListViewNuno.CheckMarkDraw(index, True, True)
+                TaoListViewNuno.TaoCheckedMark(index, True)
             Else
-                TaoListViewNuno.CheckMarkDraw(index, False, True)
+                TaoListViewNuno.TaoCheckedMark(index, False)
 
             End If
 
@@ -625,10 +626,10 @@ Partial Public Class frmkiso
             ' On a non-standard row, a left click marks it. Any other button clears the mark and
             ' resets width, thickness and offset to the standard values.
             If btn = MouseButtons.Left Then
-                TaoListViewNuno.CheckMarkDraw(index, True, True)
+                TaoListViewNuno.TaoCheckedMark(index, True)
 
             Else
-                TaoListViewNuno.CheckMarkDraw(index, False, True)
+                TaoListViewNuno.TaoCheckedMark(index, False)
 
                 ' Gives three parts, width, thickness and "0", in the same order as columns 7, 8
                 ' and 9.
