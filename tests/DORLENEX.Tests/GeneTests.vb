@@ -1,0 +1,66 @@
+Imports System.IO
+Imports Xunit
+Imports DORLENEX
+
+''' <summary>
+''' General settings form frmgene: OK writes the controls back into the project, Cancel leaves it.
+''' Run under xvfb-run with MONO_IOMAP=all (the form is shown).
+''' </summary>
+Public Class GeneTests
+
+    Private Shared Sub OpenSample()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim f As String = ""
+        Do While d IsNot Nothing
+            f = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
+            If File.Exists(f) Then Exit Do
+            d = Path.GetDirectoryName(d)
+        Loop
+        taowood4.g_apptype = taowooddata.ProjFileAppTag(f)
+        taowood4.g_appdata = New clstaoproject(f)
+        taowood4.g_appdata.NewJob(f)
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>name on the 一般事項 tab, floors and module on the 規模・構造 tab</summary>
+    Private Shared Function EditAndClose(ok As Boolean) As DialogResult
+        Using frm As New frmgene
+            frm.m_gene = taowood4.g_appdata
+            frm.GeneEditType = 1
+            frm.Show()
+            frm.txtHouseName.Text = "テスト邸"
+            frm.cmbKaisuu.SelectedIndex = 2
+            frm.txtModule.Text = "1.000"
+            If ok Then frm.mnuFileOK.PerformClick() Else frm.mnuFileCancel.PerformClick()
+            Return frm.Result
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub OkWritesTheChangedValuesIntoTheProject()
+        OpenSample()
+        Assert.Equal(DialogResult.OK, EditAndClose(True))
+        Assert.Equal("テスト邸", taowood4.g_appdata.g_housename)
+        Assert.Equal(3, taowood4.g_kaisuu)
+        Assert.Equal(1.0!, taowood4.g_module)
+        Assert.True(taowood4.g_appdata.g_modify)
+    End Sub
+
+    <Fact>
+    Public Sub CancelLeavesTheProjectAsItWas()
+        OpenSample()
+        Dim name As String = taowood4.g_appdata.g_housename
+        Dim floors As Integer = taowood4.g_kaisuu
+        Dim md As Single = taowood4.g_module
+        Assert.Equal(DialogResult.Cancel, EditAndClose(False))
+        Assert.Equal(name, taowood4.g_appdata.g_housename)
+        Assert.Equal(floors, taowood4.g_kaisuu)
+        Assert.Equal(md, taowood4.g_module)
+        Assert.False(taowood4.g_appdata.g_modify)
+    End Sub
+
+End Class
