@@ -1548,7 +1548,7 @@ Public Class clsdxf
         ss = ss & vbCrLf
         ss = ss & DimData(axisdim, taocaddata.DrawObj.JIKU, layername) & vbCrLf
         ss = ss & JikuName(axisdim, 1, layername) & vbCrLf
-        Dim flor As String = taocaddata.FlorData(floorh, axish, maxlen, axisdim, florname, gh)
+        Dim flor As String = taocaddata.FlorData(floorh, axish, maxlen / 1000, axisdim, florname, gh)
         flor = taocaddata.jwwLineData(flor)
         ss = ss & DXFLine(flor, taocaddata.DrawObj.JIKU, layername) & vbCrLf
         Dim floorgh As Single

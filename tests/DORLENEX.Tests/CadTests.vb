@@ -1,0 +1,91 @@
+Imports System.IO
+Imports Xunit
+Imports DORLENEX
+
+''' <summary>
+''' Drawing export (DXF / JW-CAD). The Tools menu opens frmsakuzu only with the drawing licence;
+''' the test calls the form's export routine directly. Run under xvfb-run with MONO_IOMAP=all.
+''' </summary>
+Public Class CadTests
+
+    Private Shared Function SampleHouse() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do While d IsNot Nothing
+            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
+            If File.Exists(f) Then Return f
+            d = Path.GetDirectoryName(d)
+        Loop
+        Throw New FileNotFoundException("sample_2.twh")
+    End Function
+
+    <Fact>
+    Public Sub FramingPlanExportsAsWellFormedDxfWithAxesColumnsAndWalls()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_cad_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        Dim twh As String = SampleHouse()
+        taowood4.g_apptype = taowooddata.ProjFileAppTag(twh)
+        taowood4.g_appdata = New clstaoproject(twh)
+        taowood4.g_appdata.NewJob(twh)
+        taowooddata.TaoMemberRead(twh)
+
+        Dim file As String = Path.Combine(dir, "fusezu1.dxf")
+        Using frm As New frmsakuzu
+            Assert.True(frm.SakuzuWrite(file, 1, True))
+        End Using
+        Dim lines() As String = System.IO.File.ReadAllLines(file, System.Text.Encoding.GetEncoding("shift_jis"))
+
+        ' group code / value pairs, sections opened and closed, EOF last
+        Assert.Equal(0, lines.Length Mod 2)
+        Dim code As Integer
+        For i As Integer = 0 To lines.Length - 1 Step 2
+            Assert.True(Integer.TryParse(lines(i).Trim, code), "line " & (i + 1).ToString & ": " & lines(i))
+        Next
+        Dim open As Integer = 0
+        Dim sections As New List(Of String)
+        Dim layers As New List(Of String)
+        Dim lineLayer As New Dictionary(Of String, Integer)
+        Dim texts As New List(Of String)
+        Dim ent As String = ""
+        For i As Integer = 0 To lines.Length - 2 Step 2
+            Dim c As String = lines(i).Trim
+            Dim v As String = lines(i + 1)
+            If c = "0" Then
+                ent = v
+                If v = "SECTION" Then open += 1 : sections.Add(lines(i + 3))
+                If v = "ENDSEC" Then open -= 1
+            ElseIf c = "2" AndAlso ent = "LAYER" Then
+                layers.Add(v)
+            ElseIf c = "8" AndAlso ent = "LINE" Then
+                lineLayer(v) = If(lineLayer.ContainsKey(v), lineLayer(v), 0) + 1
+            ElseIf c = "1" AndAlso ent = "TEXT" Then
+                texts.Add(v)
+            End If
+        Next
+        Assert.Equal(0, open)
+        Assert.Equal(New String() {"HEADER", "TABLES", "ENTITIES"}, sections.ToArray)
+        Assert.Equal("EOF", lines(lines.Length - 1))
+
+        ' the house's columns, walls and axes, each on its own layer
+        Assert.Contains("HASIRA1F", layers)
+        Assert.Contains("EWALL1F", layers)
+        Assert.Contains("AXIS1F", layers)
+        Dim colms As Integer = 0
+        For Each c As taowood4.TaoColm In taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)
+            If c.Pos.X <> 0 Then colms += 1
+        Next
+        Assert.True(colms > 0)
+        Dim ind As Integer = 1 - taowood4.g_MemberProp(2).FirstKai
+        Dim n1 As Integer = 0
+        For n As Integer = 0 To taowood4.g_colm.GetLength(1) - 1
+            If taowood4.g_colm(ind, n).Pos.X = 0 Then Exit For
+            n1 += 1
+        Next
+        Assert.Equal(4 * n1, lineLayer("HASIRA1F"))
+        Assert.True(lineLayer("EWALL1F") > 0)
+        Assert.True(lineLayer("AXIS1F") > 0)
+        Dim xname As String = taowood4.JikuNameX(taowood4.JikuNoX(taowood4.g_projmaxarea.pos1.X))
+        Assert.Contains(xname, texts)
+    End Sub
+End Class
