@@ -162,7 +162,7 @@ Public Class Clsjisin
         Select Case g_appdata.g_mixstruct
             ' Only these wood structure types fill the storey entries; for KOZOBUNRI they stay
             ' zero. The calculated flag is set in either case.
-            Case MIXSTRUCT.WOODONLY, MIXSTRUCT.WOODHARF, MIXSTRUCT.WOODMOST
+            Case MIXSTRUCT.WOOD To MIXSTRUCT.RCRC
                 For i = 0 To kaisuu - 1
                     qei = m_kaiweight(i).kaiweight
                     alfak1 = qei / qe0
@@ -185,7 +185,7 @@ Public Class Clsjisin
                     m_jisinp(i).wei = m_kaiweight(i).weight
                     m_jisinp(i).kaiwei = m_kaiweight(i).kaiweight
                 Next
-            Case MIXSTRUCT.KOZOBUNRI
+            Case Else
 
         End Select
         m_jisincalc = True

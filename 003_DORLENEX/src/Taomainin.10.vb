@@ -539,7 +539,7 @@ Partial Public Class Taomainin
     Private Sub UtiwakeOut()
         ' The default indexed property is read here. An empty path means there is no vertical
         ' result, so no dialog or print follows.
-        Dim path As String = g_appdata.g_clscalc(0)
+        Dim path As String = g_appdata.g_clscalc.VerticalColmValueFile(0)
         If path = "" Then Exit Sub
         Dim errmsg As String = "全荷重種別を選択ください"
         errmsg += vbCrLf

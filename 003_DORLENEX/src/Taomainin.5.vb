@@ -433,7 +433,7 @@ Partial Public Class Taomainin
 
         Dim mem As TaoMember = g_curmember
         If mem > TaoMember.HINWALL Then
-            mem = mem - TaoMember.EYUKA
+            mem = PareMember(mem)
         End If
 
         For i As Integer = 0 To m_btnmem.Length - 1

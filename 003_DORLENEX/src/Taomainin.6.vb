@@ -111,7 +111,7 @@ Partial Public Class Taomainin
             originalpos = Point2Poly(data.Pos1, data.Pos2)
         End If
         Dim kaioutline() As PointF
-        kaioutline = KaiOutLine(m_deformmember, g_curkai, rectindex, polyindex)
+        kaioutline = taowind.KaiOutLine(m_deformmember, g_curkai, rectindex, polyindex)
         Dim non_molt As New ArrayList
         ' Zero or fewer pieces left means no change: nothing is deleted, no undo is written and
         ' the pick stays set.

@@ -677,7 +677,7 @@ Partial Public Class Taomainin
             ' PointArrange instead of the plain point search.
             If m_clickcount >= 1 Then
                 Select Case m_linemode
-                    Case LineMode.RIGHT, LineMode.LEFT, LineMode.AUTO
+                    Case LineMode.Horizon, LineMode.Vetical, LineMode.Quater
                         p = PointArrange(rp)
                         rp2 = ClientValue(p, 3)
                     Case Else

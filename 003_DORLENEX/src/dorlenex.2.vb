@@ -821,6 +821,22 @@ Partial Public Module taowood4
         APPHIN
         APPJW
         APPTW
+        ' 別名（旧名）: 同じ番号を指す
+        APPUP = APPTW            '最上位の種別（ループの上限）
+        APPTWL = APPTW           'TWWOOD 以上
+        HINBAN = APPJW           '.twh と水平構面・準耐力壁仕様を使う種別
+        C = APPJW                'J-WOOD 以上（梁外枠データーが必要）
+        Ｗ黄純 = APPJW           'J-WOOD 以上（壁の曲げ計算あり）
+        WOODTYPE2 = APPHIN
+        WOODTYPE3 = APPJW
+        WOODTYPE4 = APPTW
+        APP_TAOWOOD4 = APPTW
+        APP_TW4ZAI = APPZAI
+        ' 本プログラムにない種別（既存診断・仕口・TAOWOOD3）: どこからも設定されない
+        KIZON = 5
+        SIGUTI = 6
+        TAOWOOD3_HOUSE = 7
+        TAOWOOD3_OFFICE = 8
     End Enum
     Public Enum TaoMemberType As Integer
         NON = 0
@@ -829,6 +845,7 @@ Partial Public Module taowood4
         RECT
         LINERECT
         POLY
+        OPENING     '開口（本プログラムの部材にはない）
     End Enum
     Public Enum TaoMember As Integer
         NONMEM = 0
@@ -878,6 +895,25 @@ Partial Public Module taowood4
         KAIDAN3
         NOKIKOUBAI
         FREE = 100
+        ' 旧名: 同じ番号の部材を指す（KeyName は g_MemberProp を参照）
+        GERD = HARI
+        COLM = HASIRA
+        MENLOAD = MEMLOAD
+        TANPO = MEMLOAD         '追加荷重（面荷重の追加仕様 B）
+        EYANEMEN = YANEMEN
+        EMONOOKI2 = EYUKA       '物置は地震床データーから読む
+        EASTR = KAIDAN
+        NEDA = YUKA             '根太は床の階から
+        HBALC = TUKA
+        THUKAB = TUKA
+        RCARI = RCHARI
+        HINWALL = KAIDAN        'これより上の番号は多角形部材(+9)と軒先勾配
+        YANEMENUE = EYUKA       'EYUKA～KAIDAN: 多角形は +9 の部材に保存
+        YANEMENMIGI = KAIDAN
+        ' 旧版の自動分割入力の部材: 本プログラムのデーター・ボタンにはない
+        BREAM = 101
+        JIKU = 102
+        JIKU2 = 103
     End Enum
     Public Enum ForceDirection As Integer
         Positive = 0
@@ -887,6 +923,7 @@ Partial Public Module taowood4
         ''' compared. Reverse is 1.
         ''' </summary>
         Non = 0
+        TensionBrace = Reverse
     End Enum
     Public Enum VType As Integer
         vTypeNull
@@ -925,6 +962,25 @@ Partial Public Module taowood4
         HoukouUPLeft
         HoukouPoint
     End Enum   '部材の諸元 入力・チェック形式
+    ''' <summary>
+    ''' Houkou() の値の別名。A=正方向、B=逆方向。AN/BS は縦、AW/BE は横。
+    ''' </summary>
+    Public Enum TaoHouko As Integer
+        AN = TaoHoukou.HoukouUP
+        AW = TaoHoukou.HoukouRight
+        BS = TaoHoukou.HoukouDN
+        BE = TaoHoukou.HoukouLeft
+    End Enum
+    ''' <summary>
+    ''' LoadMemberHoukou() の値（線部材は上・右向きに揃えて保存）。
+    ''' X=X通り上（縦）、Y=Y通り上（横）、MIX・ZERO=斜め。
+    ''' </summary>
+    Public Enum LoadMemberDirection As Integer
+        X = TaoHoukou.HoukouUP
+        Y = TaoHoukou.HoukouRight
+        MIX = TaoHoukou.HoukouUPRIGHT
+        ZERO = TaoHoukou.HoukouDNRight
+    End Enum
     Public Enum TaoSiyou As Integer
         NON = 0
         FINISH
@@ -951,6 +1007,11 @@ Partial Public Module taowood4
         NEDATFACTOR
         HIUTIFACTOR
         WOODBUI
+        ' 旧名
+        JUSYU = WOOD
+        TAIRYOKUHEKI = EWALL
+        JYUNTAIRYOKUHEKI = HINWALL
+        KANAMONO = JOINT
     End Enum
     Public Enum MIXSTRUCT As Integer
         WOOD
@@ -994,6 +1055,7 @@ Partial Public Module taowood4
         ''' StressTypeMax has the same value as GPYS1, which counts to 10.
         ''' </summary>
         StressTypeMax = 10
+        GPYRS = GPYS1   '短期積雪 Y(逆)
     End Enum
     Public Enum StressType As Integer
         StressFc = 0
@@ -1085,6 +1147,8 @@ Partial Public Module taowood4
         Ytoori
         Xnaname
         Ynaname
+        XYSASHI_NAGA = Xnaname
+        XYSASHI_MIZIKA = Ynaname
     End Enum
     Public Enum TaoFileType As Integer
         taoProject = 1
@@ -1095,7 +1159,58 @@ Partial Public Module taowood4
         taoDrawfile
         taoWorkFile
         taoDataFile
+        taoTehai = taoDataFile  '最後のフォルダー種別
     End Enum
+#End Region
+#Region "メイン画面の作業モード"
+    ''' <summary>
+    ''' Taomainin.m_jobmode の値（Taomainin の JOB_* と同じ番号）。
+    ''' </summary>
+    Friend Enum T4JOB As Integer
+        INPUTKIND = 0       'JOB_INPUT 通常入力
+        SELECTMEMBER = 1    'JOB_SEARCH 対象部材選択
+        REGIST = 2          'JOB_ORIGIN 原点（配置点）入力
+        BRACEDEFORM = 6     'JOB_EWALLCOPY 耐力壁複写（複写先のラバー）
+        MEMMOVE = 7         'JOB_MOVE 部材の移動
+        MEMPARAMETRIC = 8   'JOB_PARAMETRIC パラメトリック入力
+        DEFORM = 9          'JOB_DEFORMRUN 部材変形
+        GRIDGERDMOVE = 16   'JOB_SEARCHCOPY 選択された部材の複写（移動と同じラバー）
+        AREADRAG = 18       'JOB_LINE 線分入力
+    End Enum
+    Friend Enum _jobmode As Integer
+        zeroclick = T4JOB.INPUTKIND
+    End Enum
+    Friend Const NON_JOB As Integer = T4JOB.INPUTKIND
+    Friend Const SEARCH_POINT_SET As Integer = T4JOB.REGIST
+    'MenuSelectInMode の引数
+    Friend Const INPUT_IN_MODE As Integer = 0
+    Friend Const INPUT_SELECT_POINT As Integer = 1
+    'm_jobmode の値
+    Friend Const INPUT_COPY As Integer = T4JOB.GRIDGERDMOVE
+    Friend Const INPUT_HENKEI As Integer = T4JOB.MEMPARAMETRIC
+    'clssearch.Job の値 (1=移動 2=パラメトリック 3=複写 4=削除)
+    Friend Const SEARCH_JOB_MOVE As Integer = 1
+    Friend Const SEARCH_JOB_HENKEI As Integer = 2
+    Friend Const SEARCH_JOB_COPY As Integer = 3
+    Friend Const SEARCH_JOB_DELETE As Integer = 4
+    '入力画面のコントロールボックスを隠すか（閉じるボタンは CreateParams で無効）
+    Friend Const INPUT_CONTROL_CLOSE As Boolean = False
+    '画面移動の量（モジュール数）
+    Friend Const MoverStep As Integer = 4
+    ''' <summary>全体表示の余白（1モジュール）</summary>
+    Friend ReadOnly Property CARDINAL_POINT As Single
+        Get
+            Return g_module
+        End Get
+    End Property
+    ''' <summary>
+    ''' 通芯配列のインデックスと表示番号の差（表示番号 = インデックス - JikuModuleNoStep）。
+    ''' </summary>
+    Friend ReadOnly Property JikuModuleNoStep As Integer
+        Get
+            Return g_OFFSETN - g_xybase
+        End Get
+    End Property
 #End Region
 #Region "types and const varialbles"
     Structure SuportClipMember
@@ -1146,6 +1261,22 @@ Partial Public Module taowood4
 
 End Module '*** dorlenex Module
 
+
+''' <summary>
+''' 座標の単位（PosChange の変換元・変換先）。同じ番号が同じ単位。
+''' </summary>
+Friend Module taoRegister
+    Friend Enum OldUnitType As Integer
+        MM = 0
+        Enshu = 1
+        Coordinate = 2
+    End Enum
+    Friend Enum NewUnitType As Integer
+        MM = OldUnitType.MM
+        EnshuEn = OldUnitType.Enshu
+        Coordinate = OldUnitType.Coordinate
+    End Enum
+End Module
 
 Friend Module dorlenexhelp  '2020/12/27 dorlenex と同じ名前空間とする
     ''' <summary>

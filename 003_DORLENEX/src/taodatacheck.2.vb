@@ -461,7 +461,7 @@ Partial Module taodatacheck
                 If g_ewall(i, j).Pos1.X = 0 Then Exit For
                 ' A wall whose direction is X adds to the Y count, and a Y wall adds to the X
                 ' count. MIX and ZERO walls add to both.
-                Select Case LoadMemberHoukou(g_ewall(i, j))
+                Select Case CInt(LoadMemberHoukou(g_ewall(i, j)))
                     Case LoadMemberDirection.X
                         cy += 1
                     Case LoadMemberDirection.Y
@@ -490,7 +490,7 @@ Partial Module taodatacheck
             cy = 0
             For j As Integer = 0 To g_pewall.GetLength(1) - 1
                 If g_pewall(i, j).Pos1.X = 0 Then Exit For
-                Select Case LoadMemberHoukou(g_pewall(i, j))
+                Select Case CInt(LoadMemberHoukou(g_pewall(i, j)))
                     Case LoadMemberDirection.X
                         cy += 1
                     Case LoadMemberDirection.Y

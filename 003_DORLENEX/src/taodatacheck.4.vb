@@ -388,7 +388,7 @@ Partial Module taodatacheck
                 rmem = RectMemberData(TaoMember.EBALC)
                 ppmem = PolyMemberData(TaoMember.EBALC3)
                 memfkai = g_MemberProp(member).FirstKai
-                rmemfkai = g_MemberProp(TaoMember.RMEMBER).FirstKai
+                rmemfkai = g_MemberProp(TaoMember.EBALC).FirstKai
             Case TaoMember.YANE
                 membername = g_MemberProp(member).Name
                 loadnum = g_appdata.g_yaneload.Count
@@ -406,7 +406,7 @@ Partial Module taodatacheck
                 rmem = RectMemberData(TaoMember.EYUKA)
                 ppmem = PolyMemberData(TaoMember.EYUKA3)
                 memfkai = g_MemberProp(member).FirstKai
-                rmemfkai = g_MemberProp(TaoMember.YUKAMEN).FirstKai
+                rmemfkai = g_MemberProp(TaoMember.EYUKA).FirstKai
         End Select
         ' Starting at the later first floor keeps both kai - memfkai and kai - rmemfkai
         ' non-negative.

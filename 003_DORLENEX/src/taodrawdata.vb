@@ -38,6 +38,7 @@ Module taodrawdata
         Cross
         CrossH
         CroosV
+        Non = Free   'スナップなし
 
     End Enum
 

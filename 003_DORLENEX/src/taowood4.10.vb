@@ -785,12 +785,12 @@ Partial Public Module taowood4
     Friend Function GetEyaneLines(ByVal kaino As Integer) As TaoLine()
         Dim nanko1num As Integer,
             nanko2num As Integer
-        Dim kai As Integer = kaino - g_MemberProp(TaoMember.NANKO1).FirstKai
+        Dim kai As Integer = kaino - g_MemberProp(TaoMember.EYANE).FirstKai
         Dim nanko1lines() As TaoLine = {},
         nanko2lines() As TaoLine = {}
 
-        nanko1num = GetLines(kaino, TaoMember.NANKO1, nanko1lines, 0)
-        nanko2num = GetLines(kaino, TaoMember.NANKO2, nanko2lines, 0)
+        nanko1num = GetLines(kaino, TaoMember.EYANE, nanko1lines, 0)
+        nanko2num = GetLines(kaino, TaoMember.EYANE3, nanko2lines, 0)
         Dim num As Integer = nanko1num + nanko2num
         ' No roof lines on either member gives an empty array.
         If num = 0 Then Return nanko1lines

@@ -103,7 +103,7 @@ Partial Public Module taowood4
         Dim c2 As Integer
 
         c1 = GetLines(kaino, TaoMember.MOYA, lst1)
-        c2 = GetLines(kaino, TaoMember.YAGURA, lst2)
+        c2 = GetLines(kaino, TaoMember.GOUSEI, lst2)
 
         If c1 + c2 = 0 Then Return 0
 
@@ -693,6 +693,7 @@ Partial Public Module taowood4
         Return nary
 
     End Function
+    <System.Runtime.CompilerServices.Extension()>
     Friend Function SuportClipMemberClean(sup() As SuportMember) As SuportMember()
 
         Dim kcnt As Integer = 0

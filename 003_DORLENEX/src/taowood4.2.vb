@@ -37,6 +37,16 @@ Partial Public Module taowood4
         Dim sy As Integer = SingleCompare(pos1.Y, pos2.Y)
         Return Houkou(sx, sy)
     End Function
+    ''' <summary>
+    ''' pos1 から pos2 への向きを時計の分（0～60）で返す。0=上 15=右 30=下 45=左。同じ点は 0。
+    ''' </summary>
+    Public Function HoukouMinite(ByVal pos1 As PointF, ByVal pos2 As PointF) As Integer
+        Dim dx As Double = pos2.X - pos1.X
+        Dim dy As Double = pos2.Y - pos1.Y
+        Dim deg As Double = Math.Atan2(dx, dy) * 180.0 / Math.PI
+        If deg < 0 Then deg += 360.0
+        Return CInt(Math.Round(deg / 6.0))
+    End Function
 
     ''' <summary>
     ''' Roof loads (YANE) try purlins before beams. supmemindex receives triples of member type, row
@@ -250,7 +260,7 @@ Partial Public Module taowood4
         Return res
     End Function
     ''' <summary>
-    ''' YANEMEN and YANE3 search purlins and then beams. YANE and YANE2 search beams only. Any other
+    ''' YANEMEN and YANE3 search purlins and then beams. YANE, YUKA3 and BALC3 search beams only. Any other
     ''' load type returns an empty array.
     ''' </summary>
     Public Function PolyLoadSuportMember(ByVal polymember As TaoPolyLoad, ByVal loadtype As TaoMember, ByVal kaino As Integer) As SuportMember()
@@ -259,7 +269,7 @@ Partial Public Module taowood4
         Select Case loadtype
             Case TaoMember.YANEMEN, TaoMember.YANE3
                 searchmem.Add(TaoMember.MOYA)
-            Case TaoMember.YANE, TaoMember.YANE2
+            Case TaoMember.YANE, TaoMember.YUKA3, TaoMember.BALC3
             Case Else
                 Return res
         End Select
@@ -494,12 +504,12 @@ Partial Public Module taowood4
     End Function
     ''' <summary>
     ''' Returns the 1-based index of the first g_gerd segment on storey kaino + upper that contains
-    ''' pos, with LineAndPoint codes 2 to 6. Returns 0 when none does. The row offset uses HOKOU's
+    ''' pos, with LineAndPoint codes 2 to 6. Returns 0 when none does. The row offset uses HARI's
     ''' first storey.
     ''' </summary>
     Public Function ColmSupportMember(ByVal pos As PointF, ByVal kaino As Integer, ByVal upper As Integer) As Integer
-        Dim kaiexist As Integer = kaino - g_MemberProp(TaoMember.KIHON).FirstKai
-        Dim kaiupperexist As Integer = kaino + upper - g_MemberProp(TaoMember.HOKOU).FirstKai
+        Dim kaiexist As Integer = kaino - g_MemberProp(TaoMember.HASIRA).FirstKai
+        Dim kaiupperexist As Integer = kaino + upper - g_MemberProp(TaoMember.HARI).FirstKai
         Dim lol As TaoLINEPOINT
         Dim pos1 As PointF
         Dim pos2 As PointF

@@ -735,7 +735,7 @@ Partial Public Module taowood4
             j = Houkou(epos1, epos2)
             ' Members at or beyond the 45-degree directions are reordered with HoukouChange, so
             ' the box test below works on a normalized box.
-            If j < TaoLINEHOUKOU.Houkou45HidariueStar Then
+            If j < TaoHoukou.HoukouDNRight Then
             Else
                 HoukouChange(epos1, epos2, True)
             End If

@@ -622,7 +622,7 @@ Partial Public Module taowood4
             Case TaoMember.YUKA3
                 g_3yuka(dim1, dim2) = member
             ' This type and any type not listed are not stored in polygon tables.
-            Case TaoMember.KAI上床梁
+            Case Else
                 Exit Sub
         End Select
 

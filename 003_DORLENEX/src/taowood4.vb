@@ -140,9 +140,9 @@ Partial Public Module taowood4
         Get
             Plus3Member = False
             Select Case member
-                ' This relies on the TaoMember order: every value from ENGAKU to NGAKU and from
-                ' _3YUKA to _3YANE counts.
-                Case TaoMember.ENGAKU To TaoMember.NGAKU, TaoMember._3YUKA To TaoMember._3YANE
+                ' This relies on the TaoMember order: the rectangle members whose polygon twin is
+                ' nine higher (EYUKA to GOUSEI and YUKA to KAIDAN) count.
+                Case TaoMember.EYUKA To TaoMember.GOUSEI, TaoMember.YUKA To TaoMember.KAIDAN
                     Plus3Member = True
             End Select
         End Get
