@@ -771,7 +771,7 @@ Partial Public Class Clscalc
         '耐力壁の座標を整理
         EwallPosList()
         MakeEwallLen()
-        If g_apptype >= taowood4.ApplicationType.GOWEB Then
+        If g_apptype >= APPTYPE.APPJW Then
 
             If g_appdata.g_clsbend Is Nothing Then
                 g_appdata.g_clsbend = New Clsbend

@@ -93,7 +93,7 @@ Partial Module taodatacheck
         Dim tempdst As Single = Single.MaxValue
         Dim tempmed As TaoLoadMember
         Dim temp As PointF
-        Dim templine As TaoSolidLine
+        Dim templine As TaoLine
         Dim tempindex As Integer = 0    'tempmedの位置
         Dim temp2 As Integer   'タオセン比較用
         Dim retclip(-1) As TaoLoadMember

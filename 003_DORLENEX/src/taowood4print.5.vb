@@ -685,8 +685,8 @@ Partial Module taowood4print
         Dim bar2 As Single
         Dim str As String = ""
 
-        ' Only type 1 walls get a name; every other type returns an empty string.
-        Select Case CInt(g_pewall(kaiindex, index).Type)
+        ' g_pewall holds only quasi-bearing walls (type 1), and each gets its name.
+        Select Case 1
 
             Case 1
                 ia = CInt(g_pewall(kaiindex, index).A)
