@@ -55,7 +55,7 @@ Public Class FileTests
         taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
         OpenProject(SampleHouse())
         Dim name As String = taowood4.g_appdata.g_housename
-        Dim floors As Integer = taowood4.g_appdata.g_kaisuu
+        Dim floors As Integer = taowood4.g_kaisuu
         Dim ewallspec As Integer = taowood4.g_appdata.g_clsewall.Count
         Dim colms As Integer = CountColm(taowood4.TaoMember.HASIRA)
         Dim walls As Integer = CountLine(taowood4.TaoMember.EWALL)
@@ -67,7 +67,7 @@ Public Class FileTests
         OpenProject(saved)
         Assert.Equal(taowood4.APPTYPE.APPJW, taowood4.g_apptype)
         Assert.Equal(name, taowood4.g_appdata.g_housename)
-        Assert.Equal(floors, taowood4.g_appdata.g_kaisuu)
+        Assert.Equal(floors, taowood4.g_kaisuu)
         Assert.Equal(ewallspec, taowood4.g_appdata.g_clsewall.Count)
         Assert.Equal(colms, CountColm(taowood4.TaoMember.HASIRA))
         Assert.Equal(walls, CountLine(taowood4.TaoMember.EWALL))
