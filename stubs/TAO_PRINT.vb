@@ -579,11 +579,14 @@ Namespace TAO_PRINT
             If text Is Nothing Then text = ""
             Dim lines() As String = SplitLines(text)
             Dim w As Single = 0
+            ' Mono's MeasureString answers in pixels whatever the page unit: measure in pixels, turn into mm.
+            Measure.PageUnit = GraphicsUnit.Pixel
             Using sf As StringFormat = MakeFormat(StringAlignment.Near, StringAlignment.Near)
                 For Each ln As String In lines
-                    If ln <> "" Then w = Math.Max(w, Measure.MeasureString(ln, fnt, PointF.Empty, sf).Width)
+                    If ln <> "" Then w = Math.Max(w, Measure.MeasureString(ln, fnt, PointF.Empty, sf).Width * 25.4F / Measure.DpiX)
                 Next
             End Using
+            Measure.PageUnit = GraphicsUnit.Millimeter
             Return New SizeF(w, lines.Length * fnt.GetHeight(Measure))
         End Function
 
