@@ -2,6 +2,10 @@ Imports System.IO
 Imports Xunit
 Imports DORLENEX
 
+' The program keeps its project in module globals (g_appdata, g_apppath, g_MemberProp...), so
+' tests that open projects must not run at the same time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Project files and settings: project save/open, INI read/write, relative paths.
 ''' Run under xvfb-run with MONO_IOMAP=all (ProjectSave stamps the ID through the main form's licence object).
@@ -50,6 +54,11 @@ Public Class FileTests
 
     <Fact>
     Public Sub ProjectSavedAndOpenedAgainKeepsMembersAndSettings()
+        ' As in the program, the main form (whose licence object stamps the save) is made before
+        ' any project is open, and its Load (LoadJob) gives it the licence object.
+        taowood4.g_appdata = Nothing
+        Dim main As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
+        main.m_taolicence = New zenteNix.taoLicence
         Dim dir As String = TempDir()
         taowood4.g_apppath = dir
         taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
