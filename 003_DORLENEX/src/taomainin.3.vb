@@ -823,6 +823,7 @@ Partial Public Class Taomainin
             ' m_datafile changes only after a successful save.
             m_datafile = newfile
             MeCaptionSet(m_datafile)
+            g_appdata.g_modify = False
 
             Call SetRecentProject()
         End If
