@@ -62,8 +62,11 @@ Public Class FileTests
         Dim dir As String = TempDir()
         taowood4.g_apppath = dir
         taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        ' the shipped sample has no [Project] section: any machine may open it
+        Assert.True(taowooddata.ProjectEditMachine(SampleHouse(), ""))
         OpenProject(SampleHouse())
         Dim name As String = taowood4.g_appdata.g_housename
+        Assert.NotEqual("", name)
         Dim floors As Integer = taowood4.g_kaisuu
         Dim ewallspec As Integer = taowood4.g_appdata.g_clsewall.Count
         Dim colms As Integer = CountColm(taowood4.TaoMember.HASIRA)
