@@ -604,6 +604,9 @@ Partial Public Class Taomainin
 
         PicResizeRedraw()
         FileSaveEnabled(True)
+        ' The new project has no file yet: Save asks for a name instead of writing over the last one.
+        m_datafile = ""
+        MeCaptionSet()
         NewProjectKaiMemberSet()
 
         iconf1.PerformClick()
