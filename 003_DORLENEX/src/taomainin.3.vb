@@ -807,7 +807,7 @@ Partial Public Class Taomainin
         Return 0
     End Function
 
-    Private Sub MnuFileSave_Click(sender As Object, e As EventArgs) Handles mnuFileSave.Click
+    Private Sub MnuFileSave_Click(sender As Object, e As EventArgs) Handles mnuFileSave.Click, iconsave.Click
 
         PictureBoxEvent(False)
         If ProjectDataSaveAs(m_datafile, Me) Then
@@ -819,7 +819,7 @@ Partial Public Class Taomainin
     End Sub
 
 
-    Private Sub MnuFileSaveAs_Click(sender As Object, e As EventArgs) Handles mnuFileSaveAs.Click
+    Private Sub MnuFileSaveAs_Click(sender As Object, e As EventArgs) Handles mnuFileSaveAs.Click, iconsaveas.Click
         PictureBoxEvent(False)
         Dim newfile As String = ""
         If ProjectDataSaveAs(newfile, Me) Then
