@@ -320,6 +320,40 @@ Partial Class Frmdesign
         Me.lblhorizonX = New System.Windows.Forms.Label()
         Me.GroupBox39 = New System.Windows.Forms.GroupBox()
         Me.chknokiura = New System.Windows.Forms.CheckBox()
+        ' Controls that Frmdesign.vb and Frmdesign.3.vb declare: made and set out like the ones above.
+        Me.chkmitukeauto = New System.Windows.Forms.CheckBox()
+        Me.chkwindhoukou = New System.Windows.Forms.CheckBox()
+        Me.chkKz = New System.Windows.Forms.CheckBox()
+        Me.chk_kokuji1791 = New System.Windows.Forms.CheckBox()
+        Me.grpquater = New System.Windows.Forms.GroupBox()
+        Me.optquater0 = New System.Windows.Forms.RadioButton()
+        Me.optquater1 = New System.Windows.Forms.RadioButton()
+        Me.grphensin = New System.Windows.Forms.GroupBox()
+        Me.opthensin0 = New System.Windows.Forms.RadioButton()
+        Me.opthensin1 = New System.Windows.Forms.RadioButton()
+        Me.opthensin2 = New System.Windows.Forms.RadioButton()
+        Me.opthensin3 = New System.Windows.Forms.RadioButton()
+        Me.opthensin4 = New System.Windows.Forms.RadioButton()
+        Me.optewallcalc2 = New System.Windows.Forms.RadioButton()
+        Me.chkzaipeall = New System.Windows.Forms.CheckBox()
+        Me.chkcolmmind = New System.Windows.Forms.CheckBox()
+        Me.txtcolmmind = New System.Windows.Forms.TextBox()
+        Me.chkroomzai = New System.Windows.Forms.CheckBox()
+        Me.txtroomzai = New System.Windows.Forms.TextBox()
+        Me.TaoListView2 = New cyvaRia.TaoListView()
+        Me.CheckBox2 = New System.Windows.Forms.CheckBox()
+        Me.chkquater = New System.Windows.Forms.CheckBox()
+        Me.chkcrossclm = New System.Windows.Forms.CheckBox()
+        Me.chkewallcolm2 = New System.Windows.Forms.CheckBox()
+        Me.opthozo4 = New System.Windows.Forms.RadioButton()
+        Me.txtotherfactor = New System.Windows.Forms.TextBox()
+        Me.txtcomment = New System.Windows.Forms.TextBox()
+        Me.chkprngerdno = New System.Windows.Forms.CheckBox()
+        Me.chkprnloadno = New System.Windows.Forms.CheckBox()
+        Me.chkprntukano = New System.Windows.Forms.CheckBox()
+        Me.chkroomname = New System.Windows.Forms.CheckBox()
+        Me.txtroomname = New System.Windows.Forms.TextBox()
+        Me.TaoListView1 = New cyvaRia.TaoListView()
         Dim pnlbutton As New System.Windows.Forms.FlowLayoutPanel()
         Me.SuspendLayout()
         Me.TabControl1.Dock = System.Windows.Forms.DockStyle.Fill
@@ -359,6 +393,9 @@ Partial Class Frmdesign
         Me.TabControl1.TabPages.Add(Me.neda)
         Dim flw_neda As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Fill, .AutoScroll = True, .FlowDirection = System.Windows.Forms.FlowDirection.LeftToRight, .WrapContents = True}
         Me.neda.Controls.Add(flw_neda)
+        ' Each group of option buttons gets its own container, so that checking one clears only its own group.
+        Dim flw_taruki As New System.Windows.Forms.FlowLayoutPanel With {.AutoSize = True}
+        flw_neda.Controls.Add(flw_taruki)
         Me.merikomi.Name = "merikomi"
         Me.merikomi.Text = "merikomi"
         Me.TabControl1.TabPages.Add(Me.merikomi)
@@ -576,15 +613,15 @@ Partial Class Frmdesign
         Me.opttaruki3.Name = "opttaruki3"
         Me.opttaruki3.AutoSize = True
         Me.opttaruki3.Text = "opttaruki3"
-        flw_neda.Controls.Add(Me.opttaruki3)
+        flw_taruki.Controls.Add(Me.opttaruki3)
         Me.opttaruki2.Name = "opttaruki2"
         Me.opttaruki2.AutoSize = True
         Me.opttaruki2.Text = "opttaruki2"
-        flw_neda.Controls.Add(Me.opttaruki2)
+        flw_taruki.Controls.Add(Me.opttaruki2)
         Me.opttaruki1.Name = "opttaruki1"
         Me.opttaruki1.AutoSize = True
         Me.opttaruki1.Text = "opttaruki1"
-        flw_neda.Controls.Add(Me.opttaruki1)
+        flw_taruki.Controls.Add(Me.opttaruki1)
         Me.GroupBox13.Name = "GroupBox13"
         Me.chknedacalc.Name = "chknedacalc"
         Me.chknedacalc.AutoSize = True
@@ -1295,6 +1332,135 @@ Partial Class Frmdesign
         Me.chknokiura.AutoSize = True
         Me.chknokiura.Text = "chknokiura"
         flw_mituke.Controls.Add(Me.chknokiura)
+        Me.chkmitukeauto.Name = "chkmitukeauto"
+        Me.chkmitukeauto.AutoSize = True
+        Me.chkmitukeauto.Text = "chkmitukeauto"
+        flw_mituke.Controls.Add(Me.chkmitukeauto)
+        Me.chkwindhoukou.Name = "chkwindhoukou"
+        Me.chkwindhoukou.AutoSize = True
+        Me.chkwindhoukou.Text = "chkwindhoukou"
+        flw_mituke.Controls.Add(Me.chkwindhoukou)
+        Me.chkKz.Name = "chkKz"
+        Me.chkKz.AutoSize = True
+        Me.chkKz.Text = "chkKz"
+        flw_mituke.Controls.Add(Me.chkKz)
+        Me.chk_kokuji1791.Name = "chk_kokuji1791"
+        Me.chk_kokuji1791.AutoSize = True
+        Me.chk_kokuji1791.Text = "chk_kokuji1791"
+        flw_gousei.Controls.Add(Me.chk_kokuji1791)
+        Me.grpquater.Name = "grpquater"
+        Me.grpquater.Text = "grpquater"
+        Me.grpquater.Size = New System.Drawing.Size(300, 60)
+        flw_gousei.Controls.Add(Me.grpquater)
+        Dim flw_grpquater As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Fill, .AutoSize = True}
+        Me.grpquater.Controls.Add(flw_grpquater)
+        Me.optquater0.Name = "optquater0"
+        Me.optquater0.AutoSize = True
+        Me.optquater0.Text = "optquater0"
+        flw_grpquater.Controls.Add(Me.optquater0)
+        Me.optquater1.Name = "optquater1"
+        Me.optquater1.AutoSize = True
+        Me.optquater1.Text = "optquater1"
+        flw_grpquater.Controls.Add(Me.optquater1)
+        Me.grphensin.Name = "grphensin"
+        Me.grphensin.Text = "grphensin"
+        Me.grphensin.Size = New System.Drawing.Size(560, 60)
+        flw_gousei.Controls.Add(Me.grphensin)
+        Dim flw_grphensin As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Fill, .AutoSize = True}
+        Me.grphensin.Controls.Add(flw_grphensin)
+        Me.opthensin0.Name = "opthensin0"
+        Me.opthensin0.AutoSize = True
+        Me.opthensin0.Text = "opthensin0"
+        flw_grphensin.Controls.Add(Me.opthensin0)
+        Me.opthensin1.Name = "opthensin1"
+        Me.opthensin1.AutoSize = True
+        Me.opthensin1.Text = "opthensin1"
+        flw_grphensin.Controls.Add(Me.opthensin1)
+        Me.opthensin2.Name = "opthensin2"
+        Me.opthensin2.AutoSize = True
+        Me.opthensin2.Text = "opthensin2"
+        flw_grphensin.Controls.Add(Me.opthensin2)
+        Me.opthensin3.Name = "opthensin3"
+        Me.opthensin3.AutoSize = True
+        Me.opthensin3.Text = "opthensin3"
+        flw_grphensin.Controls.Add(Me.opthensin3)
+        Me.opthensin4.Name = "opthensin4"
+        Me.opthensin4.AutoSize = True
+        Me.opthensin4.Text = "opthensin4"
+        flw_grphensin.Controls.Add(Me.opthensin4)
+        Me.optewallcalc2.Name = "optewallcalc2"
+        Me.optewallcalc2.AutoSize = True
+        Me.optewallcalc2.Text = "optewallcalc2"
+        flw_gousei.Controls.Add(Me.optewallcalc2)
+        Me.chkzaipeall.Name = "chkzaipeall"
+        Me.chkzaipeall.AutoSize = True
+        Me.chkzaipeall.Text = "chkzaipeall"
+        flw_zaihin.Controls.Add(Me.chkzaipeall)
+        Me.chkcolmmind.Name = "chkcolmmind"
+        Me.chkcolmmind.AutoSize = True
+        Me.chkcolmmind.Text = "chkcolmmind"
+        flw_zaihin.Controls.Add(Me.chkcolmmind)
+        Me.txtcolmmind.Name = "txtcolmmind"
+        Me.txtcolmmind.Size = New System.Drawing.Size(80, 20)
+        flw_zaihin.Controls.Add(Me.txtcolmmind)
+        Me.chkroomzai.Name = "chkroomzai"
+        Me.chkroomzai.AutoSize = True
+        Me.chkroomzai.Text = "chkroomzai"
+        flw_zaihin.Controls.Add(Me.chkroomzai)
+        Me.txtroomzai.Name = "txtroomzai"
+        Me.txtroomzai.Size = New System.Drawing.Size(80, 20)
+        flw_zaihin.Controls.Add(Me.txtroomzai)
+        Me.TaoListView2.Name = "TaoListView2"
+        Me.TaoListView2.Size = New System.Drawing.Size(400, 200)
+        flw_zaihin.Controls.Add(Me.TaoListView2)
+        Me.CheckBox2.Name = "CheckBox2"
+        Me.CheckBox2.AutoSize = True
+        Me.CheckBox2.Text = "CheckBox2"
+        flw_pewall.Controls.Add(Me.CheckBox2)
+        Me.chkquater.Name = "chkquater"
+        Me.chkquater.AutoSize = True
+        Me.chkquater.Text = "chkquater"
+        flw_pewall.Controls.Add(Me.chkquater)
+        Me.chkcrossclm.Name = "chkcrossclm"
+        Me.chkcrossclm.AutoSize = True
+        Me.chkcrossclm.Text = "chkcrossclm"
+        flw_colmjoint.Controls.Add(Me.chkcrossclm)
+        Me.chkewallcolm2.Name = "chkewallcolm2"
+        Me.chkewallcolm2.AutoSize = True
+        Me.chkewallcolm2.Text = "chkewallcolm2"
+        flw_merikomi.Controls.Add(Me.chkewallcolm2)
+        Me.opthozo4.Name = "opthozo4"
+        Me.opthozo4.AutoSize = True
+        Me.opthozo4.Text = "opthozo4"
+        flw_merikomi.Controls.Add(Me.opthozo4)
+        Me.txtotherfactor.Name = "txtotherfactor"
+        Me.txtotherfactor.Size = New System.Drawing.Size(80, 20)
+        flw_spesial.Controls.Add(Me.txtotherfactor)
+        Me.txtcomment.Name = "txtcomment"
+        Me.txtcomment.Size = New System.Drawing.Size(80, 20)
+        flw_spesial.Controls.Add(Me.txtcomment)
+        Me.chkprngerdno.Name = "chkprngerdno"
+        Me.chkprngerdno.AutoSize = True
+        Me.chkprngerdno.Text = "chkprngerdno"
+        flw_print2.Controls.Add(Me.chkprngerdno)
+        Me.chkprnloadno.Name = "chkprnloadno"
+        Me.chkprnloadno.AutoSize = True
+        Me.chkprnloadno.Text = "chkprnloadno"
+        flw_print2.Controls.Add(Me.chkprnloadno)
+        Me.chkprntukano.Name = "chkprntukano"
+        Me.chkprntukano.AutoSize = True
+        Me.chkprntukano.Text = "chkprntukano"
+        flw_print2.Controls.Add(Me.chkprntukano)
+        Me.chkroomname.Name = "chkroomname"
+        Me.chkroomname.AutoSize = True
+        Me.chkroomname.Text = "chkroomname"
+        flw_print2.Controls.Add(Me.chkroomname)
+        Me.txtroomname.Name = "txtroomname"
+        Me.txtroomname.Size = New System.Drawing.Size(80, 20)
+        flw_print2.Controls.Add(Me.txtroomname)
+        Me.TaoListView1.Name = "TaoListView1"
+        Me.TaoListView1.Size = New System.Drawing.Size(400, 200)
+        flw_print2.Controls.Add(Me.TaoListView1)
         Me.butOK.Text = "OK"
         Me.butCancel.Text = "キャンセル"
         pnlbutton.Dock = System.Windows.Forms.DockStyle.Bottom
