@@ -1077,6 +1077,8 @@ Partial Class Frmdesign
         flw_vertical.Controls.Add(Me.Label69)
         Me.txtNejire.Name = "txtNejire"
         Me.txtNejire.Size = New System.Drawing.Size(80, 20)
+        ' No code fills this box; its value starts at the initial value its Tag gives (SngTextBoxList).
+        Me.txtNejire.Text = "0"
         flw_vertical.Controls.Add(Me.txtNejire)
         Me.Label87.Name = "Label87"
         Me.Label87.AutoSize = True
