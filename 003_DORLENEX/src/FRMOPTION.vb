@@ -485,6 +485,8 @@ Public Class Frmoption
         ar.Add(5)
         ar.Add(60)
         txtbackuppit.Tag = ar
+        ' An empty list: IntegerValueCheck reads the Tag as a list and skips the range for an empty one.
+        txtdiffdayes.Tag = New ArrayList
         Call taoeventhandler.IntegerTextBoxHandlerSet({txtbackuppit, txtdiffdayes})
         Call taoeventhandler.IntegerValueCheckHandlerSet({txtbackuppit, txtdiffdayes})
     End Sub
