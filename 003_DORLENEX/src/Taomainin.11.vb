@@ -59,8 +59,8 @@ Partial Public Class Taomainin
             m_propfrm.Dispose()
             '初期化後のフォントの変更
             FormFontChange(Me, fnt)
-            ' The property form is disposed above and this call still goes to m_propfrm, so the
-            ' order of the dispose, the font change and this call must stay as it is.
+            ' The disposed property form is made again in the new font before it is refilled.
+            PropFormDocking()
             m_propfrm.KaiMemberChange(g_curkai, g_curmember)
 
         End If
