@@ -639,8 +639,8 @@ Partial Public Module taowood4
             End If
         Else
             taofilesys.DirEmpty(wf)
-            g_workdir = wf
         End If
+        g_workdir = wf
     End Sub
     'バックアップファイル一覧
     Friend Function BackUpuFolderFileExist() As String()
