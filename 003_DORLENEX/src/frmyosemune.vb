@@ -148,4 +148,12 @@ Public Class frmyosemune
     Private Sub cmdclose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdclose.Click
         Me.Close()
     End Sub
+
+    Private Sub TaoListViewReg_TaoUndoClick(sender As Object, e As EventArgs) Handles TaoListViewReg.TaoUndoClick
+        taoUndoRedoJob(Clshistory.Job.UndoJob)
+    End Sub
+
+    Private Sub TaoListViewReg_TaoRedoClick(sender As Object, e As EventArgs) Handles TaoListViewReg.TaoRedoClick
+        taoUndoRedoJob(Clshistory.Job.RedoJob)
+    End Sub
 End Class
