@@ -37,10 +37,8 @@ Public Class frmyosemune
         m_nokistart = New ArrayList
         Dim rows As New ArrayList
         Dim kaiindex As Integer = g_curkai - 2
+        ' 軒高は下階の上端からの高さ(立面図は階高の和に足す)
         Dim level As Single = 0
-        For i As Integer = 0 To Math.Min(kaiindex, g_height.Length - 1)
-            level += g_height(i)
-        Next
         txtlevel.Text = level.ToString("0.000")
         If kaiindex >= 0 Then
             Dim outline As ArrayList = MakeYaneOutLine(kaiindex)
@@ -107,6 +105,7 @@ Public Class frmyosemune
             For i As Integer = 0 To ys.YanemenCount - 1
                 Dim yan As Clsyanemen.Yanemen = ys.YanemenData(i)
                 Dim data As TaoPolyLoad = YanemenMember(yan)
+                data.F = gi + 1    'グループ番号(1から連続)
                 If data.pos Is Nothing OrElse data.Area = 0 Then Continue For
                 If PolyMemberlap(g_curkai, TaoMember.YANEMEN, data) >= 0 Then Continue For
                 TaoPolyMemberAdd(TaoMember.YANEMEN, g_curkai, data)
