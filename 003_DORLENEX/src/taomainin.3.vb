@@ -604,6 +604,9 @@ Partial Public Class Taomainin
 
         PicResizeRedraw()
         FileSaveEnabled(True)
+        ' The new project has no file yet: Save asks for a name instead of writing over the last one.
+        m_datafile = ""
+        MeCaptionSet()
         NewProjectKaiMemberSet()
 
         iconf1.PerformClick()
@@ -804,7 +807,7 @@ Partial Public Class Taomainin
         Return 0
     End Function
 
-    Private Sub MnuFileSave_Click(sender As Object, e As EventArgs) Handles mnuFileSave.Click
+    Private Sub MnuFileSave_Click(sender As Object, e As EventArgs) Handles mnuFileSave.Click, iconsave.Click
 
         PictureBoxEvent(False)
         If ProjectDataSaveAs(m_datafile, Me) Then
@@ -816,13 +819,14 @@ Partial Public Class Taomainin
     End Sub
 
 
-    Private Sub MnuFileSaveAs_Click(sender As Object, e As EventArgs) Handles mnuFileSaveAs.Click
+    Private Sub MnuFileSaveAs_Click(sender As Object, e As EventArgs) Handles mnuFileSaveAs.Click, iconsaveas.Click
         PictureBoxEvent(False)
         Dim newfile As String = ""
         If ProjectDataSaveAs(newfile, Me) Then
             ' m_datafile changes only after a successful save.
             m_datafile = newfile
             MeCaptionSet(m_datafile)
+            g_appdata.g_modify = False
 
             Call SetRecentProject()
         End If
