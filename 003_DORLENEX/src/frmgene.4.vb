@@ -141,6 +141,45 @@ Partial Public Class frmgene
 #End Region
 
 #Region "基礎"
+    ''' <summary>
+    ''' 積載荷重と基礎の材料の一覧を編集する（基礎の設計と同じ編集画面）
+    ''' </summary>
+    Private Sub cmdlledit_Click(sender As Object, e As EventArgs) Handles cmdlledit.Click, cmdkisofedit.Click,
+        cmdconcreteedit.Click, cmdsteelbaredit.Click, cmdfgbaredit.Click, cmdbasebaredit.Click
+        Dim btn As Button = CType(sender, Button)
+        Dim k As clskiso = m_gene.g_clskiso
+        Dim lines() As String
+        If btn Is cmdlledit Then
+            lines = m_gene.g_liveload.DataList
+        ElseIf btn Is cmdkisofedit Then
+            lines = k.KisoFDataList
+        ElseIf btn Is cmdconcreteedit Then
+            lines = k.ConcreteDatalist
+        ElseIf btn Is cmdsteelbaredit Then
+            lines = k.SteelBarDataList
+        ElseIf btn Is cmdfgbaredit Then
+            lines = k.FGbarDataList
+        Else
+            lines = k.BaseBarDataList
+        End If
+        lines = frmkiso.KisoMaterialEdit(btn.Text, lines, Me)
+        If lines Is Nothing OrElse lines.Length = 0 Then Return
+        If btn Is cmdlledit Then
+            m_gene.g_liveload.Add(lines)
+        ElseIf btn Is cmdkisofedit Then
+            k.KisoFValueSet(lines) : TabKiso()
+        ElseIf btn Is cmdconcreteedit Then
+            k.ConcreteSet(lines)
+        ElseIf btn Is cmdsteelbaredit Then
+            k.SteelBarSet(lines)
+        ElseIf btn Is cmdfgbaredit Then
+            k.FgBarSet(lines)
+        Else
+            k.BaseBarSet(lines)
+        End If
+        m_gene.g_modify = True
+    End Sub
+
     Private Sub TabKiso()
         Dim k As clskiso = m_gene.g_clskiso
         cmbKisoF.Items.Clear()

@@ -149,7 +149,7 @@ Partial Public Class frmkiso
             Else
                 title = Label86.Text : lines = .BaseBarDataList
             End If
-            lines = KisoMaterialEdit(title, lines)
+            lines = KisoMaterialEdit(title, lines, Me)
             If lines Is Nothing OrElse lines.Length = 0 Then Return
             If btn Is cmdEditKf Then
                 .KisoFValueSet(lines) : KisoFListSet() : ComboIndexSet(cmbKisoF, .g_kisofindex)
@@ -185,7 +185,7 @@ Partial Public Class frmkiso
     ''' <summary>
     ''' 材料一覧(保存ファイルと同じ1行1項目の形式)を編集する。取消はNothing
     ''' </summary>
-    Private Function KisoMaterialEdit(title As String, lines() As String) As String()
+    Friend Shared Function KisoMaterialEdit(title As String, lines() As String, owner As Form) As String()
         Using frm As New Form, txt As New TextBox, ok As New Button, cancel As New Button
             frm.Text = title
             frm.ClientSize = New Size(420, 260)
@@ -200,7 +200,7 @@ Partial Public Class frmkiso
             frm.Controls.AddRange(New Control() {txt, ok, cancel})
             frm.AcceptButton = Nothing
             frm.CancelButton = cancel
-            If frm.ShowDialog(Me) <> DialogResult.OK Then Return Nothing
+            If frm.ShowDialog(owner) <> DialogResult.OK Then Return Nothing
             Dim rtn As New List(Of String)
             For Each s As String In Split(txt.Text, vbCrLf)
                 If s.Trim <> "" Then rtn.Add(s.Trim)
