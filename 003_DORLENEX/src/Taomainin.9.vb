@@ -535,7 +535,7 @@ Partial Public Class Taomainin
         areaitem.errcmd = "床面積"
         ' With cnt at 0 the result is a one-element array.
         ReDim Preserve YukaAreaItems(cnt)
-        YukaAreaItems(cnt) = areaitem
+        YukaAreaItems.SetValue(areaitem, cnt)
     End Function
 
     Private Function Rei46Items() As Printitemlist()
@@ -546,7 +546,7 @@ Partial Public Class Taomainin
         firstitem.order = 0
         firstitem.errcmd = "耐力壁壁長"
         ReDim Preserve Rei46Items(cnt)
-        Rei46Items(cnt) = firstitem
+        Rei46Items.SetValue(firstitem, cnt)
 
         Return Rei46Items
     End Function
@@ -561,7 +561,7 @@ Partial Public Class Taomainin
         zehitem.errcmd = "令46条"
         ReDim Preserve ReiZEHItems(cnt)
         ' The result is the array assigned to the function name; no Return is needed.
-        ReiZEHItems(cnt) = zehitem
+        ReiZEHItems.SetValue(zehitem, cnt)
 
     End Function
 
