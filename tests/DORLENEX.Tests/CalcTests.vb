@@ -1,0 +1,107 @@
+Imports System.IO
+Imports Xunit
+Imports DORLENEX
+
+' The tests share the program's globals (the open project, g_print): one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Calculations of the Calc menu on the sample house (two floors, 7.28 m x 5.46 m, four 1.82 m
+''' plywood bearing walls (multiplier 2.5) per direction and floor, slate roof 900 N/㎡ over
+''' 8.19 m x 6.37 m), each through its own print item as the menu runs it (JobCalc, then the
+''' report laid on the TAO_PRINT stand-in's pages). Run under xvfb-run with MONO_IOMAP=all.
+''' </summary>
+Public Class CalcTests
+
+    Friend Shared Function SampleHouse() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do While d IsNot Nothing
+            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
+            If File.Exists(f) Then Return f
+            d = Path.GetDirectoryName(d)
+        Loop
+        Throw New FileNotFoundException("sample_2.twh")
+    End Function
+
+    ''' <summary>the main window first (EndDoc calls it; made with a project open it redraws), then the sample house</summary>
+    Friend Shared Sub OpenSample()
+        Dim main As Taomainin = DORLENEX.My.MyProject.Forms.Taomainin
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        Dim filename As String = SampleHouse()
+        taowood4.g_apptype = taowooddata.ProjFileAppTag(filename)
+        taowood4.g_appdata = New clstaoproject(filename)
+        taowood4.g_appdata.NewJob(filename)
+        taowooddata.TaoMemberRead(filename)
+    End Sub
+
+    ''' <summary>prints one item as the Calc menu does and returns the text of all its pages</summary>
+    Friend Shared Function PrintText(ty As taowood4print.Printtype, title As String) As String
+        Dim item As taowood4print.Printitemlist = taowood4print.MakePrintFusezuItem(ty, title)
+        item.errcmd = title
+        taowood4print.ItemsPrint(title, {item}, New Form)
+        Dim sb As New System.Text.StringBuilder
+        For Each p As String() In taowood4print.g_print.Pages
+            sb.AppendLine(String.Join(vbLf, p))
+        Next
+        Return sb.ToString
+    End Function
+
+    ''' <summary>
+    ''' Bearing-wall length present (Clscalc.EWallLenCalc): per floor and direction two wall lines,
+    ''' each 2 walls × 1.82 m × 2.5 = 9.100, total 18.200.
+    ''' </summary>
+    <Fact>
+    Public Sub BearingWallLengthPerDirection()
+        OpenSample()
+        Dim text As String = PrintText(taowood4print.Printtype.EwallValue, "耐力壁長さ計算")
+        Dim line As String = (2.5 * 1.82 * 2).ToString("0.000")
+        Dim total As String = (2 * 2.5 * 1.82 * 2).ToString("0.000")
+        Assert.Contains("2.50 * 1.820 * 2", text)
+        Assert.Contains("=   " & line, text)
+        ' X and Y direction on each of the two floors
+        Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(text, "-{100}\s+" & total.Replace(".", "\.")).Count)
+    End Sub
+
+    ''' <summary>
+    ''' Seismic weight (Clsjisin): 2F = roof 8.19 × 6.37 × 900 = 46953; 1F = floor 7.28 × 5.46 × 1200
+    ''' plus the perimeter walls' halves 2 × (7.28 + 5.46) × 1.35 × 1200, summed with 2F.
+    ''' </summary>
+    <Fact>
+    Public Sub SeismicWeightOfBothFloors()
+        OpenSample()
+        Dim text As String = PrintText(taowood4print.Printtype.EarthWeight, "地震重量の算定")
+        Dim w2 As Integer = CInt(Math.Round(8.19 * 6.37 * 900))
+        ' each row is rounded before the sum
+        Dim w1 As Integer = CInt(Math.Round(7.28 * 5.46 * 1200)) + 2 * CInt(Math.Round(7.28 * 1.35 * 1200)) + 2 * CInt(Math.Round(5.46 * 1.35 * 1200))
+        Assert.Matches("2F\s+" & w2 & "\s", text)
+        Assert.Matches("1F\s+" & w1 & "\s", text)
+        Assert.Matches("\s" & (w1 + w2) & "\s", text)
+    End Sub
+
+    ''' <summary>
+    ''' Column N-value (N-value method): a top-floor corner column with a 2.5 wall on each side,
+    ''' A·B = 2.5 × 0.8 = 2.00, L = 0.4, N = 1.60 → hardware ほ; a wall-end column on a side,
+    ''' 2.5 × 0.5 = 1.25, L = 0.6, N = 0.65 → ろ.
+    ''' </summary>
+    <Fact>
+    Public Sub ColumnNValueOfTopFloor()
+        OpenSample()
+        Dim text As String = PrintText(taowood4print.Printtype.Colm_NValue, "N値法柱金物")
+        Assert.Matches("No\. 1\s+2\.00\s+0\.4\s+1\.60\s+ほ", text)
+        Assert.Matches("No\. 7\s+1\.25\s+0\.6\s+0\.65\s+ろ", text)
+    End Sub
+
+    ''' <summary>error path: a floor without bearing walls is reported and lists no wall line</summary>
+    <Fact>
+    Public Sub FloorWithoutBearingWallIsReported()
+        OpenSample()
+        For i As Integer = 0 To taowood4.g_ewall.GetLength(1) - 1
+            taowood4.g_ewall(1, i) = New taowood4.TaoLoadMember        ' 2F: no bearing wall
+        Next
+        Dim msg As String = taodatacheck.JobCalcDataCheck(taowood4print.Printtype.EwallValue)
+        Assert.Contains("2F", msg)
+    End Sub
+End Class

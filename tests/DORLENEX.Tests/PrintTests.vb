@@ -1,0 +1,31 @@
+Imports Xunit
+Imports DORLENEX
+
+''' <summary>
+''' The print stand-in through the program's own print routine (ItemsPrint) for one short report,
+''' the floor area: its pages and the text laid on them, recorded by TAO_PRINT.TAOPrint.Pages.
+''' Run under xvfb-run with MONO_IOMAP=all (the preview is shown).
+''' </summary>
+Public Class PrintTests
+
+    ''' <summary>
+    ''' Floor area of the sample house: one page with both floors (7.280 × 5.460 = 39.749 each),
+    ''' the house name as header and "Page 1" in the footer, then the contents page.
+    ''' </summary>
+    <Fact>
+    Public Sub FloorAreaReportPages()
+        CalcTests.OpenSample()
+        CalcTests.PrintText(taowood4print.Printtype.YukaMemseki, "床面積の算定")
+        Dim pages = taowood4print.g_print.Pages
+        Assert.Equal(2, pages.Count)
+        Dim first As String = String.Join(vbLf, pages(0))
+        Assert.Contains("床面積の算定", first)
+        Assert.Contains("[ 2階 ]", first)
+        Assert.Contains("[ 1階 ]", first)
+        Assert.Matches("ﾕｶ\(1\)\s+7\.280\s+5\.460\s+39\.749", first)
+        Assert.Contains(taowood4.g_appdata.g_housename, pages(0))
+        Assert.Contains(pages(0), Function(t) t.StartsWith("TAOWOOD4") AndAlso t.EndsWith("Page 1"))
+        Assert.Contains("目　次", pages(1))
+        Assert.Contains(pages(1), Function(t) t.EndsWith("Page 2"))
+    End Sub
+End Class
