@@ -2,7 +2,6 @@ Imports System.IO
 Imports Xunit
 Imports DORLENEX
 
-' The tests share the program's globals (the open project, g_print): one at a time.
 
 ''' <summary>
 ''' Calculations of the Calc menu on the sample house (two floors, 7.28 m x 5.46 m, four 1.82 m
