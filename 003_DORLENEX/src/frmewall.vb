@@ -3,14 +3,16 @@ Imports zenteNix
 
 ''' <summary>
 ''' 耐力壁仕様の編集。m_edittype 1 はプロジェクトの仕様、0 は仕様ファイル（プロジェクト無し）
+''' 準耐力壁・水平構面・柱接合金物・樹種の仕様も、m_siyou を替えたこの画面で編集する
 ''' </summary>
 Public Class frmewall
     Friend m_edittype As Integer = 0
     Friend m_modify As Boolean = False
-    Private Const m_siyou As TaoSiyou = TaoSiyou.EWALL
+    Protected m_siyou As TaoSiyou = TaoSiyou.EWALL
 
     Private Sub frmewall_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Call FormFontSet(Me, 0, 0)
+        Me.Text = taoSiyouTitle(m_siyou) & "仕様"
         lbltitle.Text = SiyouEditTitle(m_siyou, m_edittype)
         lblmsg.Text = ""
         TaoListView1.TaoListViewUndoNew(True)

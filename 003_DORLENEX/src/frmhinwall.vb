@@ -2,51 +2,12 @@ Option Compare Text
 Imports zenteNix
 
 ''' <summary>
-''' 準耐力壁仕様の編集。m_edittype 1 はプロジェクトの仕様、0 は仕様ファイル（プロジェクト無し）
+''' 準耐力壁仕様の編集（耐力壁仕様と同じ画面）
 ''' </summary>
 Public Class frmhinwall
-    Friend m_edittype As Integer = 0
-    Friend m_modify As Boolean = False
-    Private Const m_siyou As TaoSiyou = TaoSiyou.HINWALL
+    Inherits frmewall
 
-    Private Sub frmhinwall_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Call FormFontSet(Me, 0, 0)
-        lbltitle.Text = SiyouEditTitle(m_siyou, m_edittype)
-        lblmsg.Text = ""
-        TaoListView1.TaoListViewUndoNew(True)
-        SiyouEditListSet(m_siyou, m_edittype, TaoListView1)
-    End Sub
-
-    Private Sub TaoListView1_TaoAddClick(sender As Object, e As EventArgs) Handles TaoListView1.TaoAddClick
-        If txtdata.Text = "" Then Exit Sub
-        TaoListView1.DataAdd(txtdata.Text)
-    End Sub
-
-    Private Sub TaoListView1_TaoEditClick(sender As Object, e As EventArgs) Handles TaoListView1.TaoEditClick
-        If txtdata.Text = "" Then Exit Sub
-        Dim list As ArrayList = TaoListView1.SelectedIndexes2Array
-        If list Is Nothing OrElse list.Count = 0 Then Exit Sub
-        TaoListView1.DataEdit(txtdata.Text, CInt(list(0)))
-    End Sub
-
-    Private Sub TaoListView1_taoItemsSelectedIndexCollection(sender As Object, indexs As ListView.SelectedIndexCollection) Handles TaoListView1.taoItemsSelectedIndexCollection
-        If indexs.Count = 0 Then Exit Sub
-        txtdata.Text = TaoListView1.GetOneLineData(indexs.Item(0))
-    End Sub
-
-    Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        ' 変更がある時だけ保存する
-        If TaoListView1.GettaoModify Then
-            If SiyouEditSave(m_siyou, m_edittype, TaoListView1.GetItemDataes, Me) = False Then
-                lblmsg.Text = "保存できませんでした"
-                Exit Sub
-            End If
-            m_modify = True
-        End If
-        Close()
-    End Sub
-
-    Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
-        Close()
+    Public Sub New()
+        m_siyou = TaoSiyou.HINWALL
     End Sub
 End Class
