@@ -18,7 +18,7 @@ Namespace zenteNix
         End Function
 
         ''' <summary>
-        ''' 8 upper-case hex digits, like a volume serial number (e.g. 2CD4E2A6). On Windows the
+        ''' 8 upper-case hex digits, like a volume serial number. On Windows the
         ''' serial of the given drive; elsewhere (Mono) there are no drive letters, so the
         ''' machine id of the system is used, the same on every call.
         ''' </summary>
