@@ -313,7 +313,8 @@ Partial Public Class clskiso
             str(li) = "FS" & (li + 1).ToString & "："
             str(li) &= BetaOne(m_betadata(li))
         Next
-        Return StringCut(Join(str, vbCrLf), len, " + ")
+        ' Join of no panels gives Nothing, which StringCut cannot take.
+        Return StringCut(Join(str, vbCrLf) & "", len, " + ")
     End Function
     ''' <summary>
     ''' ByRef on an array element means glweigp1, glweistress and ratio are written into the
