@@ -566,6 +566,9 @@ Partial Public Class clskiso
         Dim areax As Single     'Ixを計算するためのX方向中心
         Dim areay As Single     'Iyを計算するためのY方向中心
 
+        ' As EWallLenCalc and clsrei46 do: the seismic weights are worked out before they are read.
+        If g_appdata.g_clsjisin Is Nothing Then g_appdata.g_clsjisin = New Clsjisin
+        g_appdata.g_clsjisin.JisinWeightCalc()
         ' The weight is divided by 1000 to give kN for the tables.
         jisin1fweight = g_appdata.g_clsjisin.Jisin1FWeight / 1000.0F '地震用１F荷重 kN
         jisin1fwgx = g_appdata.g_clsjisin.Jisin1FWeightGx
