@@ -64,16 +64,19 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
-    ''' Seismic weight (Clsjisin): 2F = roof 8.19 × 6.37 × 900 = 46953; 1F = floor 7.28 × 5.46 × 1200
-    ''' plus the perimeter walls' halves 2 × (7.28 + 5.46) × 1.35 × 1200, summed with 2F.
+    ''' Seismic weight (Clsjisin): 2F = roof 8.19 × 6.37 × 900 = 46953 plus the upper halves of the
+    ''' 2F perimeter walls (2.7 m) 2 × (7.28 + 5.46) × 1.35 × 1200; 1F = floor 7.28 × 5.46 × 1200 plus
+    ''' the lower halves of the 2F walls and the upper halves of the 1F walls (2.8 m, × 1.4).
     ''' </summary>
     <Fact>
     Public Sub SeismicWeightOfBothFloors()
         OpenSample()
         Dim text As String = PrintText(taowood4print.Printtype.EarthWeight, "地震重量の算定")
-        Dim w2 As Integer = CInt(Math.Round(8.19 * 6.37 * 900))
         ' each row is rounded before the sum
-        Dim w1 As Integer = CInt(Math.Round(7.28 * 5.46 * 1200)) + 2 * CInt(Math.Round(7.28 * 1.35 * 1200)) + 2 * CInt(Math.Round(5.46 * 1.35 * 1200))
+        Dim walls2 As Integer = 2 * CInt(Math.Round(7.28 * 1.35 * 1200)) + 2 * CInt(Math.Round(5.46 * 1.35 * 1200))
+        Dim walls1 As Integer = 2 * CInt(Math.Round(7.28 * 1.4 * 1200)) + 2 * CInt(Math.Round(5.46 * 1.4 * 1200))
+        Dim w2 As Integer = CInt(Math.Round(8.19 * 6.37 * 900)) + walls2
+        Dim w1 As Integer = CInt(Math.Round(7.28 * 5.46 * 1200)) + walls2 + walls1
         Assert.Matches("2F\s+" & w2 & "\s", text)
         Assert.Matches("1F\s+" & w1 & "\s", text)
         Assert.Matches("\s" & (w1 + w2) & "\s", text)
@@ -90,6 +93,46 @@ Public Class CalcTests
         Dim text As String = PrintText(taowood4print.Printtype.Colm_NValue, "N値法柱金物")
         Assert.Matches("No\. 1\s+2\.00\s+0\.4\s+1\.60\s+ほ", text)
         Assert.Matches("No\. 7\s+1\.25\s+0\.6\s+0\.65\s+ろ", text)
+    End Sub
+
+    ''' <summary>
+    ''' the roof planes as Aid → 屋根面作成 makes them on the seismic roof's outline: every eave at the
+    ''' design slope 4/10, eaves on the storey below (the sample's old file layout cannot hold them)
+    ''' </summary>
+    Private Shared Sub MakeRoofPlanes()
+        Dim outline As ArrayList = taowind.MakeYaneOutLine(1)
+        If TypeName(outline(0)) <> "PointF" Then outline = outline(0)
+        Dim ys As New Clsyanemen
+        ys.GroupDataSet(outline, taowood4.g_appdata.g_yanekoubai)
+        ys.StanderdLevel = 0
+        ys.YanemenCalc()
+        For i As Integer = 0 To ys.YanemenCount - 1
+            Dim yan As Clsyanemen.Yanemen = ys.YanemenData(i)
+            Dim data As New taowood4.TaoPolyLoad
+            data.pos = yan.pos.Concat({yan.pos(0)}).ToArray
+            data.B = yan.koubai
+            data.C = yan.nokilevel
+            data.E = yan.yanetype
+            data.F = 1
+            taowood4.YanemenLevelCalc(data)
+            taowood4.TaoPolyMemberAdd(taowood4.TaoMember.YANEMEN, 3, data)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Wind pressure area (Clswind), X direction, 2F east face: the hip end of the roof, a triangle
+    ''' 6.37 wide and 3.185 × 0.4 = 1.274 high, 6.37 × 1.274 / 2 = 4.058, plus the upper half of the
+    ''' 2F wall, 5.46 × 2.7 / 2 = 7.371: ΣA = 11.429.
+    ''' </summary>
+    <Fact>
+    Public Sub WindPressureAreaOfTopFloor()
+        OpenSample()
+        MakeRoofPlanes()
+        Dim item As taowood4print.Printitemlist = taowood4print.WindValueItem("")
+        taowood4print.ItemsPrint(item.title, {item}, New Form)
+        Dim text As String = String.Join(vbLf, taowood4print.g_print.Pages.SelectMany(Function(p) p))
+        Assert.Contains("6.370 * 1.274 / 2", text)
+        Assert.Matches("2F\s+22\.858\s+\d+\s+東面ΣA = 11\.429", text)
     End Sub
 
     ''' <summary>error path: a floor without bearing walls is reported and lists no wall line</summary>
