@@ -330,17 +330,19 @@ Partial Public Class Clscalc
         Get
             '検討用法適用条件
             Dim cnt As Integer = 0 : Dim vt As Integer() = {1, g_appdata.g_jwcolmjointratio, g_appdata.g_merikomivalue, g_appdata.g_clskiso.g_kisovtcheck}
-            EwallColmValueFile = New String() {}
+            ' the files go in a local array: EwallColmValueFile(cnt) inside the Get calls the property again
+            Dim files As String() = New String() {}
             Dim p As String = g_workdir & "\hql.20" : Dim fn As String
             ' Index i selects file hql.20i: 0 is always wanted, and 1 to 3 follow the joint ratio,
             ' bearing-into-sill and foundation settings. Only files that exist are returned.
             For i As Integer = 0 To vt.Length - 1
                 If vt(i) = 1 Then
                     fn = p & i.ToString : If FileExists(fn) Then
-                        ReDim Preserve EwallColmValueFile(cnt) : EwallColmValueFile(cnt) = fn : cnt += 1
+                        ReDim Preserve files(cnt) : files(cnt) = fn : cnt += 1
                     End If
                 End If
             Next
+            Return files
         End Get
         Set(ByVal value As String())
         End Set
