@@ -99,7 +99,7 @@ Public Class CalcTests
     ''' the roof planes as Aid → 屋根面作成 makes them on the seismic roof's outline: every eave at the
     ''' design slope 4/10, eaves on the storey below (the sample's old file layout cannot hold them)
     ''' </summary>
-    Private Shared Sub MakeRoofPlanes()
+    Friend Shared Sub MakeRoofPlanes()
         Dim outline As ArrayList = taowind.MakeYaneOutLine(1)
         If TypeName(outline(0)) <> "PointF" Then outline = outline(0)
         Dim ys As New Clsyanemen

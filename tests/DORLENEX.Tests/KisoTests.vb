@@ -35,6 +35,7 @@ Public Class KisoTests
         taowood4.g_appdata = New clstaoproject(filename)
         taowood4.g_appdata.NewJob(filename)
         taowooddata.TaoMemberRead(filename)
+        CalcTests.MakeRoofPlanes()           ' Aid → 屋根面作成 (the sample's file layout holds none)
         If taowood4.g_appdata.g_clskiso Is Nothing Then taowood4.g_appdata.g_clskiso = New clskiso
         ' Calc → member (foundation) is enabled after Calc → vertical and horizontal N, which the
         ' program runs as below (Mnucalcpnn_Click: support checks, then the calc).
