@@ -558,7 +558,7 @@ Partial Public Module taowood4
         Return result
     End Function
     Friend Function OptionIniFile(apptype As APPTYPE) As String
-        Dim sampleinifile As String = SampleIniFile(apptype)
+        Dim sampleinifile As String = taowood4.SampleIniFile(apptype)
         Dim twiinifile As String = taoIniFile.GetTwiFile(apptype)
         ' The sample file is the fallback when IniFileTrue does not accept the twi file. It
         ' can itself be "" when no sample exists.
