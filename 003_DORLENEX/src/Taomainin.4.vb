@@ -645,6 +645,8 @@ Partial Public Class Taomainin
         m_deformmember = TaoMember.NONMEM
         m_deformindex = -1
         m_raberpos1.X = 0
+        ' With no deform target held, the deform steps go back to picking a member.
+        If m_jobmode = 5 OrElse m_jobmode = T4JOB.DEFORM Then m_jobmode = T4JOB.SELECTMEMBER
     End Sub
     Private Sub SearchJobNext()
         m_crossview = False
