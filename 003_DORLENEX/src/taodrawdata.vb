@@ -349,7 +349,7 @@ Module taodrawdata
 
             ' PareMember gives the pair partner. After the swap, mem is the lower enum value,
             ' filled as a rect member, and pmember is the higher one, filled as a polygon member.
-            Case TaoMember.YUKA, TaoMember.BALC, TaoMember.YANE
+            Case TaoMember.YUKA, TaoMember.BALC, TaoMember.YANE, TaoMember.YUKA3, TaoMember.BALC3, TaoMember.YANE3
 
                 Dim mem = g_curmember
                 Dim pmember = PareMember(mem)
@@ -361,7 +361,7 @@ Module taodrawdata
 
                 BoxMemberLineDraw(grfx, kai, g_curmember)
 
-            Case TaoMember.EYUKA, TaoMember.GOUSEI, TaoMember.KAIDAN
+            Case TaoMember.EYUKA, TaoMember.GOUSEI, TaoMember.KAIDAN, TaoMember.EYUKA3, TaoMember.GOUSEI3, TaoMember.KAIDAN3
 
                 Dim mem = g_curmember
                 Dim pmember = PareMember(mem)
