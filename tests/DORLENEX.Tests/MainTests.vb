@@ -26,7 +26,9 @@ Public Class MainTests
 
     <Fact>
     Public Sub NewHouseColumnWallUndoRedo()
-        ' as OnCreateMainForm does: the default instance, which the code also reaches as Taomainin.X
+        ' as at the program's start (no project yet; other tests may have left one) and as
+        ' OnCreateMainForm does: the default instance, which the code also reaches as Taomainin.X
+        taowood4.g_appdata = Nothing
         Using frm As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
             ' MyAppPath took the test host's folder: point it at the one holding database\ and sample\
             taowood4.g_apppath = IO.Path.GetDirectoryName(New Uri(GetType(MainTests).Assembly.CodeBase).LocalPath)
