@@ -8,15 +8,6 @@ Imports DORLENEX
 ''' </summary>
 Public Class CadTests
 
-    Private Shared Function SampleHouse() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do While d IsNot Nothing
-            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
-            If File.Exists(f) Then Return f
-            d = Path.GetDirectoryName(d)
-        Loop
-        Throw New FileNotFoundException("sample_2.twh")
-    End Function
 
     <Fact>
     Public Sub FramingPlanExportsAsWellFormedDxfWithAxesColumnsAndWalls()
@@ -24,7 +15,7 @@ Public Class CadTests
         Directory.CreateDirectory(dir)
         taowood4.g_apppath = dir
         taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
-        Dim twh As String = SampleHouse()
+        Dim twh As String = CalcTests.SampleHouse()
         taowood4.g_apptype = taowooddata.ProjFileAppTag(twh)
         taowood4.g_appdata = New clstaoproject(twh)
         taowood4.g_appdata.NewJob(twh)

@@ -23,6 +23,7 @@ Public Class CalcTests
 
     ''' <summary>the main window first (EndDoc calls it; made with a project open it redraws), then the sample house</summary>
     Friend Shared Sub OpenSample()
+        taowood4.g_appdata = Nothing
         Dim main As Taomainin = DORLENEX.My.MyProject.Forms.Taomainin
         Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)

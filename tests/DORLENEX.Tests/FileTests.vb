@@ -18,16 +18,6 @@ Public Class FileTests
         Return d
     End Function
 
-    ''' <summary>the repository's sample house, found from the test assembly upwards</summary>
-    Private Shared Function SampleHouse() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do While d IsNot Nothing
-            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
-            If File.Exists(f) Then Return f
-            d = Path.GetDirectoryName(d)
-        Loop
-        Throw New FileNotFoundException("sample_2.twh")
-    End Function
 
     Private Shared Function CountColm(member As taowood4.TaoMember) As Integer
         Dim n As Integer = 0
@@ -63,8 +53,8 @@ Public Class FileTests
         taowood4.g_apppath = dir
         taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
         ' the shipped sample has no [Project] section: any machine may open it
-        Assert.True(taowooddata.ProjectEditMachine(SampleHouse(), ""))
-        OpenProject(SampleHouse())
+        Assert.True(taowooddata.ProjectEditMachine(CalcTests.SampleHouse(), ""))
+        OpenProject(CalcTests.SampleHouse())
         Dim name As String = taowood4.g_appdata.g_housename
         Assert.NotEqual("", name)
         Dim floors As Integer = taowood4.g_kaisuu

@@ -8,15 +8,6 @@ Imports DORLENEX
 ''' </summary>
 Public Class KisoTests
 
-    Private Shared Function SampleHouse() As String
-        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        Do While d IsNot Nothing
-            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
-            If File.Exists(f) Then Return f
-            d = Path.GetDirectoryName(d)
-        Loop
-        Throw New FileNotFoundException("sample_2.twh")
-    End Function
 
     ''' <summary>
     ''' Opens the sample house (foundation beams: floor-1 GERD rows under its perimeter walls,
@@ -24,17 +15,9 @@ Public Class KisoTests
     ''' does, and opens the form of Calc → foundation.
     ''' </summary>
     Private Shared Function OpenKiso(kisotypeindex As Integer) As frmkiso
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
-        Directory.CreateDirectory(dir)
-        taowood4.g_apppath = dir
-        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
-        taowood4.g_workdir = dir             ' the main window's start (before any house is open):
-        taoerrcheck.ErrclsInit()             ' work folder and error list
-        Dim filename As String = SampleHouse()
-        taowood4.g_apptype = taowooddata.ProjFileAppTag(filename)
-        taowood4.g_appdata = New clstaoproject(filename)
-        taowood4.g_appdata.NewJob(filename)
-        taowooddata.TaoMemberRead(filename)
+        taoerrcheck.ErrclsInit()             ' the main window's start (before any house is open): error list,
+        CalcTests.OpenSample()               ' the main window, then the sample house
+        taowood4.g_workdir = taowood4.g_apppath   ' and the work folder
         CalcTests.MakeRoofPlanes()           ' Aid → 屋根面作成 (the sample's file layout holds none)
         If taowood4.g_appdata.g_clskiso Is Nothing Then taowood4.g_appdata.g_clskiso = New clskiso
         ' Calc → member (foundation) is enabled after Calc → vertical and horizontal N, which the

@@ -29,7 +29,7 @@ Public Class MainTests
         ' as at the program's start (no project yet; other tests may have left one) and as
         ' OnCreateMainForm does: the default instance, which the code also reaches as Taomainin.X
         taowood4.g_appdata = Nothing
-        Using frm As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
+        Dim frm As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
             ' MyAppPath took the test host's folder: point it at the one holding database\ and sample\
             taowood4.g_apppath = IO.Path.GetDirectoryName(New Uri(GetType(MainTests).Assembly.CodeBase).LocalPath)
             taowood4.g_appinifile = taowood4.g_apppath & "\DORLENEX.ini"
@@ -72,7 +72,6 @@ Public Class MainTests
             t.Stop()
             Assert.True(shown = "", shown)
             taowood4.g_appdata.g_modify = False
-        End Using
     End Sub
 
 End Class
