@@ -107,8 +107,9 @@ Partial Public Module taowood4
 
         If c1 + c2 = 0 Then Return 0
 
-        ' Lists are merged only when both kinds exist; c1 takes the count AddLines returns.
-        If c1 * c2 > 0 Then
+        ' The rigidity lines are added to the purlin lines (either kind may be absent); c1 takes the
+        ' count AddLines returns.
+        If c2 > 0 Then
             c1 = AddLines(lst1, lst2)
         End If
 
