@@ -794,9 +794,9 @@ Partial Module taowood4print
                     ColmStressOut(iii, kailist, kaiind, footakasa, xy, w, disx)
                 Else
                     ' Beams in the first entry get no labels. Beam labels for a storey are placed
-                    ' 0.2 below its lower level line.
+                    ' 0.2 below its lower level line. The list holds beam numbers (index + 1).
                     If iii > 0 Then
-                        GerdStressOut(iii, kno, w, xy, disx, kaiscale + 0.2)
+                        GerdStressOut(iii, kno - 1, w, xy, disx, kaiscale + 0.2)
                     End If
                 End If
             Next
