@@ -831,7 +831,7 @@ Partial Public Module taowood4
         WOODTYPE3 = APPJW
         WOODTYPE4 = APPTW
         APP_TAOWOOD4 = APPTW
-        APP_TW4ZAI = APPZAI
+        APP_TW4ZAI = APPJW             'TAOWOOD4 の二つの種別は TW と JW（clstaoproject の仕様読込と同じ）
         ' 本プログラムにない種別（既存診断・仕口・TAOWOOD3）: どこからも設定されない
         KIZON = 5
         SIGUTI = 6
