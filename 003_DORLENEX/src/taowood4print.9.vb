@@ -300,7 +300,7 @@ Partial Module taowood4print
                 g_appdata.g_clskiso = New clskiso()
             End If
             ' g_kisofindex is 1-based.
-            Dim kisoF As String = g_appdata.g_clskiso.KisoFName(g_appdata.g_clskiso.g_kisofindex - 1)
+            Dim kisoF As String = g_appdata.g_clskiso.KisoFValue.ToString   ' "{0} kN/㎡" takes the value (the names carry their own unit); an empty table gets the defaults
             Dim kisoK As String = g_appdata.g_clskiso.KisoTypeName
             opstr = "6) 地盤　　　: 　{0} kN/㎡" & vbCrLf & vbCrLf
             opstr &= "7) 地業　　　: 　{1}" & vbCrLf & vbCrLf
