@@ -101,14 +101,14 @@ Partial Public Class clskiso
         Dim concreind As Integer = g_concretindex - 1
         fs = ConAllowFs(concreind, StressTime.longtime) * 100
         ans += GerdShearCalc(m0, width, girder, dt2, fs, "長期せん断力", barindex)
-        barshear = m_shearbar(barindex).Name
+        barshear = If(barindex >= 0, m_shearbar(barindex).Name, "")
         ans += "　" & barshear & vbCrLf & vbCrLf
         flist.Add(barindex)
 
         m0 = val(8) * 1000
         fs = ConAllowFs(concreind, StressTime.shorttime) * 100
         ans += GerdShearCalc(m0, width, girder, dt2, fs, "短期せん断力", barindex)
-        barshear = m_shearbar(barindex).Name
+        barshear = If(barindex >= 0, m_shearbar(barindex).Name, "")
         ans += "　" & barshear & vbCrLf
         flist.Add(barindex)
         flist.Reverse()

@@ -28,4 +28,21 @@ Public Class PrintTests
         Assert.Contains("目　次", pages(1))
         Assert.Contains(pages(1), Function(t) t.EndsWith("Page 2"))
     End Sub
+
+    ''' <summary>
+    ''' File → 一覧印刷 (Frmtaoprint): every listed item of the sample house (roof planes made) runs from
+    ''' StartDoc to EndDoc; the foundation items read the material tables of the house file.
+    ''' </summary>
+    <Fact>
+    Public Sub BatchPrintOfAllItems()
+        CalcTests.OpenSample()
+        CalcTests.MakeRoofPlanes()
+        Dim items = taowood4print.PrintItemSet()
+        taowood4print.ItemsPrint(taowood4.g_appdata.g_housename, items, New Form)
+        Dim pages = taowood4print.g_print.Pages
+        ' the contents page last, through the foundation beams (8.5), whose check sits on a page before it
+        Assert.Contains("目　次", pages(pages.Count - 1))
+        Assert.Contains(pages(pages.Count - 1), Function(t) t.Contains("8.5 基礎ばり"))
+        Assert.Contains(pages, Function(p) p.Any(Function(t) t.Contains("短期せん断力")))
+    End Sub
 End Class
