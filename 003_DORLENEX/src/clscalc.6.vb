@@ -1,4 +1,4 @@
-﻿Imports dorlenex.dorlenex
+Imports dorlenex.dorlenex
 Imports dorlenex.dorlenexprint
 Imports dorlenex.taocaddata
 Imports zenteNix.taogrfx
