@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports Xunit
 Imports DORLENEX
 
@@ -145,5 +146,38 @@ Public Class CalcTests
         Next
         Dim msg As String = taodatacheck.JobCalcDataCheck(taowood4print.Printtype.EwallValue)
         Assert.Contains("2F", msg)
+    End Sub
+
+    ''' <summary>
+    ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.9 on
+    ''' wall line X = 0.91 from Y = 0.91 to 2.73, parallel to the floor joists: a simple span L = 1.82 m
+    ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
+    ''' すぎ無等級 105 × 240: Z = 10.5 × 24² / 6 = 1008 cm³ (no notch), fb = 22.2 × 1.1/3 = 8.14 N/mm²
+    ''' = 814 N/c㎡: σb/fb = 139120 / (1008 × 814) = 0.17.
+    ''' </summary>
+    <Fact>
+    Public Sub BendingRatioOf2FBeamUnderWall()
+        taoerrcheck.ErrclsInit()
+        OpenSample()
+        taowood4.g_workdir = taowood4.g_apppath
+        MakeRoofPlanes()
+        taoerrcheck.g_clserr = New clstaoError
+        Assert.Equal("", taodatacheck.AllMemberSupportCheck() & taodatacheck.GerdSecCheck())
+        taowood4.g_appdata.g_clscalc = New Clscalc
+        taowood4.g_appdata.g_clscalc.CalcPnn()               ' Calc → vertical N: the loads the beams read
+        taowood4.g_appdata.g_clsgerdcalc = New clsgerdcalc
+        Using frm As New frmgerd(0)
+            frm.Show()                                       ' Load runs the calculation
+            Dim m As Double = 3360 * 1.82 ^ 2 / 8 * 100
+            Dim z As Double = 10.5 * 24 ^ 2 / 6
+            Dim fb As Double = 2220 * 1.1 / 3
+            Dim text As String = taowood4.g_appdata.g_clsgerdcalc.GerdOneCalcB(1, 8, 0)
+            Dim hit As Match = Regex.Match(text, "σb = (\d+) / \( (\d+) \* 1\.00 \* (\d+) \) = ([\d.]+)")
+            Assert.True(hit.Success, text)
+            Assert.InRange(CDbl(hit.Groups(1).Value), m - 1, m + 1)
+            Assert.Equal(z.ToString("0"), hit.Groups(2).Value)
+            Assert.Equal(fb.ToString("0"), hit.Groups(3).Value)
+            Assert.Equal((m / (z * fb)).ToString("0.00"), hit.Groups(4).Value)
+        End Using
     End Sub
 End Class
