@@ -117,6 +117,17 @@ Partial Public Class frmgene
     End Sub
 
     ''' <summary>
+    ''' 梁の許容荷重表を作る・登録する（ツールの梁許容荷重表と同じ画面）
+    ''' </summary>
+    Private Sub cmdAllowNew_Click(sender As Object, e As EventArgs) Handles cmdAllowNew.Click
+        m_gene.g_woodallowvaluefile = txtWoodFile.Text
+        Using frm As New frmbeam
+            frm.ShowDialog(Me)
+        End Using
+        txtWoodFile.Text = m_gene.g_woodallowvaluefile
+    End Sub
+
+    ''' <summary>
     ''' 参考フォルダーの樹種ファイルを選んで、プロジェクトの樹種にする（「追加」なら今の樹種に加える）
     ''' </summary>
     Private Sub cmdwoodsankou_Click(sender As Object, e As EventArgs) Handles cmdwoodsankou.Click
