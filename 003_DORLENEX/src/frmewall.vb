@@ -3,7 +3,7 @@ Imports zenteNix
 
 ''' <summary>
 ''' 耐力壁仕様の編集。m_edittype 1 はプロジェクトの仕様、0 は仕様ファイル（プロジェクト無し）
-''' 準耐力壁・水平構面・柱接合金物・樹種の仕様も、m_siyou を替えたこの画面で編集する
+''' 仕上げ・準耐力壁・水平構面・柱接合金物・樹種の仕様も、m_siyou を替えたこの画面で編集する
 ''' </summary>
 Public Class frmewall
     Friend m_edittype As Integer = 0
@@ -16,8 +16,22 @@ Public Class frmewall
         lbltitle.Text = SiyouEditTitle(m_siyou, m_edittype)
         lblmsg.Text = ""
         TaoListView1.TaoListViewUndoNew(True)
+        RowsLoad()
+    End Sub
+
+    ''' <summary>
+    ''' 見出しと行をリストに入れる（仕上げ仕様は仕上げクラスで入れる）
+    ''' </summary>
+    Protected Overridable Sub RowsLoad()
         SiyouEditListSet(m_siyou, m_edittype, TaoListView1)
     End Sub
+
+    ''' <summary>
+    ''' リストの行を保存する。保存できなければFalse
+    ''' </summary>
+    Protected Overridable Function RowsSave(rows() As String) As Boolean
+        Return SiyouEditSave(m_siyou, m_edittype, rows, Me)
+    End Function
 
     Private Sub TaoListView1_TaoAddClick(sender As Object, e As EventArgs) Handles TaoListView1.TaoAddClick
         If txtdata.Text = "" Then Exit Sub
@@ -39,7 +53,7 @@ Public Class frmewall
     Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
         ' 変更がある時だけ保存する
         If TaoListView1.GettaoModify Then
-            If SiyouEditSave(m_siyou, m_edittype, TaoListView1.GetItemDataes, Me) = False Then
+            If RowsSave(TaoListView1.GetItemDataes) = False Then
                 lblmsg.Text = "保存できませんでした"
                 Exit Sub
             End If

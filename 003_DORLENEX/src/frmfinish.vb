@@ -6,14 +6,14 @@ Imports zenteNix
 ''' 行は「仕上げ区分,名称,データ（コンマは;）,TaoFinish番号」
 ''' </summary>
 Public Class frmfinish
-    Friend m_edittype As Integer = 0
-    Friend m_modify As Boolean = False
+    Inherits frmewall
     Private m_finish As clsfinish
 
-    Private Sub frmfinish_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Call FormFontSet(Me, 0, 0)
-        lbltitle.Text = SiyouEditTitle(TaoSiyou.FINISH, m_edittype)
-        lblmsg.Text = ""
+    Public Sub New()
+        m_siyou = TaoSiyou.FINISH
+    End Sub
+
+    Protected Overrides Sub RowsLoad()
         If m_edittype = 1 AndAlso g_appdata IsNot Nothing Then
             m_finish = g_appdata.g_finishcls
         Else
@@ -21,26 +21,8 @@ Public Class frmfinish
             Dim filename As String = taofile.OptionSiyouFile(TaoSiyou.FINISH)
             If filename <> "" AndAlso IO.File.Exists(filename) Then m_finish.DataFile2ClsAdd(filename)
         End If
-        TaoListView1.TaoListViewUndoNew(True)
         m_finish.HeaderSet(TaoListView1)
         m_finish.ClsDataToListView()
-    End Sub
-
-    Private Sub TaoListView1_TaoAddClick(sender As Object, e As EventArgs) Handles TaoListView1.TaoAddClick
-        If txtdata.Text = "" Then Exit Sub
-        TaoListView1.DataAdd(txtdata.Text)
-    End Sub
-
-    Private Sub TaoListView1_TaoEditClick(sender As Object, e As EventArgs) Handles TaoListView1.TaoEditClick
-        If txtdata.Text = "" Then Exit Sub
-        Dim list As ArrayList = TaoListView1.SelectedIndexes2Array
-        If list Is Nothing OrElse list.Count = 0 Then Exit Sub
-        TaoListView1.DataEdit(txtdata.Text, CInt(list(0)))
-    End Sub
-
-    Private Sub TaoListView1_taoItemsSelectedIndexCollection(sender As Object, indexs As ListView.SelectedIndexCollection) Handles TaoListView1.taoItemsSelectedIndexCollection
-        If indexs.Count = 0 Then Exit Sub
-        txtdata.Text = TaoListView1.GetOneLineData(indexs.Item(0))
     End Sub
 
     ''' <summary>
@@ -83,25 +65,13 @@ Public Class frmfinish
         Next
     End Sub
 
-    Private Sub cmdOK_Click(sender As Object, e As EventArgs) Handles cmdOK.Click
-        ' 変更がある時だけ保存する
-        If TaoListView1.GettaoModify Then
-            FinishRowsSet(TaoListView1.GetItemDataes)
-            If m_edittype = 1 AndAlso g_appdata IsNot Nothing Then
-                g_appdata.g_modify = True
-            Else
-                Dim filename As String = SiyouEditFileName(TaoSiyou.FINISH, Me)
-                If filename = "" OrElse m_finish.Save(filename, SiyouFileMemo(filename)) = False Then
-                    lblmsg.Text = "保存できませんでした"
-                    Exit Sub
-                End If
-            End If
-            m_modify = True
+    Protected Overrides Function RowsSave(rows() As String) As Boolean
+        FinishRowsSet(rows)
+        If m_edittype = 1 AndAlso g_appdata IsNot Nothing Then
+            g_appdata.g_modify = True
+            Return True
         End If
-        Close()
-    End Sub
-
-    Private Sub cmdCancel_Click(sender As Object, e As EventArgs) Handles cmdCancel.Click
-        Close()
-    End Sub
+        Dim filename As String = SiyouEditFileName(TaoSiyou.FINISH, Me)
+        Return filename <> "" AndAlso m_finish.Save(filename, SiyouFileMemo(filename))
+    End Function
 End Class
