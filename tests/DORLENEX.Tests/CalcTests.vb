@@ -67,8 +67,9 @@ Public Class CalcTests
 
     ''' <summary>
     ''' Seismic weight (Clsjisin): 2F = roof 8.19 × 6.37 × 900 = 46953 plus the upper halves of the
-    ''' 2F perimeter walls (2.7 m) 2 × (7.28 + 5.46) × 1.35 × 1200; 1F = floor 7.28 × 5.46 × 1200 plus
-    ''' the lower halves of the 2F walls and the upper halves of the 1F walls (2.8 m, × 1.4).
+    ''' 2F perimeter walls (2.7 m) 2 × (7.28 + 5.46) × 1.35 × 1200; 1F = the entrance canopy roof
+    ''' 1.82 × 0.455 × 900 = 745 and the floor 7.28 × 5.46 × 1200 plus the lower halves of the 2F walls
+    ''' and the upper halves of the 1F walls (2.8 m, × 1.4).
     ''' </summary>
     <Fact>
     Public Sub SeismicWeightOfBothFloors()
@@ -78,7 +79,7 @@ Public Class CalcTests
         Dim walls2 As Integer = 2 * CInt(Math.Round(7.28 * 1.35 * 1200)) + 2 * CInt(Math.Round(5.46 * 1.35 * 1200))
         Dim walls1 As Integer = 2 * CInt(Math.Round(7.28 * 1.4 * 1200)) + 2 * CInt(Math.Round(5.46 * 1.4 * 1200))
         Dim w2 As Integer = CInt(Math.Round(8.19 * 6.37 * 900)) + walls2
-        Dim w1 As Integer = CInt(Math.Round(7.28 * 5.46 * 1200)) + walls2 + walls1
+        Dim w1 As Integer = CInt(Math.Round(1.82 * 0.455 * 900)) + CInt(Math.Round(7.28 * 5.46 * 1200)) + walls2 + walls1
         Assert.Matches("2F\s+" & w2 & "\s", text)
         Assert.Matches("1F\s+" & w1 & "\s", text)
         Assert.Matches("\s" & (w1 + w2) & "\s", text)
@@ -102,22 +103,24 @@ Public Class CalcTests
     ''' design slope 4/10, eaves on the storey below (the sample's old file layout cannot hold them)
     ''' </summary>
     Friend Shared Sub MakeRoofPlanes()
-        Dim outline As ArrayList = taowind.MakeYaneOutLine(1)
-        If TypeName(outline(0)) <> "PointF" Then outline = outline(0)
-        Dim ys As New Clsyanemen
-        ys.GroupDataSet(outline, taowood4.g_appdata.g_yanekoubai)
-        ys.StanderdLevel = 0
-        ys.YanemenCalc()
-        For i As Integer = 0 To ys.YanemenCount - 1
-            Dim yan As Clsyanemen.Yanemen = ys.YanemenData(i)
-            Dim data As New taowood4.TaoPolyLoad
-            data.pos = yan.pos.Concat({yan.pos(0)}).ToArray
-            data.B = yan.koubai
-            data.C = yan.nokilevel
-            data.E = yan.yanetype
-            data.F = 1
-            taowood4.YanemenLevelCalc(data)
-            taowood4.TaoPolyMemberAdd(taowood4.TaoMember.YANEMEN, 3, data)
+        For kai As Integer = 2 To 3
+            Dim outline As ArrayList = taowind.MakeYaneOutLine(kai - 2)
+            If TypeName(outline(0)) <> "PointF" Then outline = outline(0)
+            Dim ys As New Clsyanemen
+            ys.GroupDataSet(outline, taowood4.g_appdata.g_yanekoubai)
+            ys.StanderdLevel = 0
+            ys.YanemenCalc()
+            For i As Integer = 0 To ys.YanemenCount - 1
+                Dim yan As Clsyanemen.Yanemen = ys.YanemenData(i)
+                Dim data As New taowood4.TaoPolyLoad
+                data.pos = yan.pos.Concat({yan.pos(0)}).ToArray
+                data.B = yan.koubai
+                data.C = yan.nokilevel
+                data.E = yan.yanetype
+                data.F = 1
+                taowood4.YanemenLevelCalc(data)
+                taowood4.TaoPolyMemberAdd(taowood4.TaoMember.YANEMEN, kai, data)
+            Next
         Next
     End Sub
 
@@ -150,13 +153,14 @@ Public Class CalcTests
 
     ''' <summary>
     ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.9 on
-    ''' wall line X = 0.91 from Y = 0.91 to 2.73, parallel to the floor joists: a simple span L = 1.82 m
+    ''' wall line X = 2.73 (X1) from Y = 2.73 to 4.55, parallel to the floor joists: a simple span L = 1.82 m
     ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
     ''' すぎ無等級 105 × 240: Z = 10.5 × 24² / 6 = 1008 cm³ (no notch), fb = 22.2 × 1.1/3 = 8.14 N/mm²
     ''' = 814 N/c㎡: σb/fb = 139120 / (1008 × 814) = 0.17.
     ''' </summary>
     <Fact>
     Public Sub BendingRatioOf2FBeamUnderWall()
+        taowood4.g_appdata = Nothing          ' no house yet (another test may have left one)
         taoerrcheck.ErrclsInit()
         OpenSample()
         taowood4.g_workdir = taowood4.g_apppath
@@ -179,5 +183,25 @@ Public Class CalcTests
             Assert.Equal(fb.ToString("0"), hit.Groups(3).Value)
             Assert.Equal((m / (z * fb)).ToString("0.00"), hit.Groups(4).Value)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Rafters (Calc → 垂木, frmtaruki, Clstaruki): the menu's check wants a roof on every storey from 2F
+    ''' (the entrance canopy and the main roof); the standard rafter すぎ 45 × 90 @ 0.455 over L = 0.91 m
+    ''' under the slate roof, long term: w = 900 × 0.455 = 409.5 N/m, M = w·L²/8 = 42.39 N·m,
+    ''' Z = 4.5 × 9² / 6 = 60.75 cm³, fb = 814 N/c㎡: σb/fb = 4239 / (60.75 × 814) = 0.09.
+    ''' </summary>
+    <Fact>
+    Public Sub RafterOfSampleRoof()
+        OpenSample()
+        Assert.Equal("", taodatacheck.TaoMemberCount(taowood4.TaoMember.YANE))
+        Using frm As New frmtaruki(taowood4.TaoMember.TARUKI)
+            frm.Show()
+            CType(frm.Controls.Find("cmdcalc", True)(0), Button).PerformClick()
+        End Using
+        Dim text As String = String.Join(vbLf, taowood4print.g_print.Pages.SelectMany(Function(p) p))
+        Dim m As Double = 900 * 0.455 * 0.91 ^ 2 / 8
+        Assert.Contains("M = 409.5 * 0.910^2 / 8 = " & m.ToString("0.00"), text)
+        Assert.Contains("σb/fb = " & (m * 100).ToString("0") & " / ( 60.8 * 814.0 ) = " & (m * 100 / (60.75 * 814)).ToString("0.00"), text)
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports DORLENEX
 
 ' The program keeps its project in module globals (g_appdata, g_apppath, g_MemberProp...), so
 ' tests that open projects must not run at the same time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: CollectionBehavior(CollectionBehavior.CollectionPerAssembly, DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Project files and settings: project save/open, INI read/write, relative paths.

@@ -15,6 +15,7 @@ Public Class KisoTests
     ''' does, and opens the form of Calc → foundation.
     ''' </summary>
     Private Shared Function OpenKiso(kisotypeindex As Integer) As frmkiso
+        taowood4.g_appdata = Nothing          ' no house yet (another test may have left one)
         taoerrcheck.ErrclsInit()             ' the main window's start (before any house is open): error list,
         CalcTests.OpenSample()               ' the main window, then the sample house
         taowood4.g_workdir = taowood4.g_apppath   ' and the work folder
@@ -35,7 +36,7 @@ Public Class KisoTests
     End Function
 
     ''' <summary>
-    ''' Strip footing of the foundation beam on wall line Y = 0.91 that starts at the corner (0.91, 0.91),
+    ''' Strip footing of the foundation beam on wall line Y = 2.73 (Y1) that starts at the corner (2.73, 2.73),
     ''' length L, by hand: base B = 500, upstand 150 x 400 → 24 × 0.15 × 0.40 = 1.44 kN/m;
     ''' σ = (N × 1.1 + 1.44 × L) / (L × 0.5), N the columns on the beam (ends halved).
     ''' Base bar: L = (500 − 150) / 20 = 17.5 cm, M = σ/100 × 17.5² / 2, d = (180 − 70) / 10 = 11 cm,
@@ -48,11 +49,11 @@ Public Class KisoTests
             Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
             Assert.Equal(kiso.NunoDataCount, lv.TaoItemsCount)
             Dim i As Integer = 0
-            Do Until kiso.NunoData(i).pos1 = New PointF(0.91F, 0.91F) AndAlso kiso.NunoData(i).pos2.Y = 0.91F
+            Do Until kiso.NunoData(i).pos1 = New PointF(2.73F, 2.73F) AndAlso kiso.NunoData(i).pos2.Y = 2.73F
                 i += 1
             Loop
             Dim nuno As NunoKiso = kiso.NunoData(i)
-            Dim len As Single = nuno.pos2.X - 0.91F
+            Dim len As Single = nuno.pos2.X - 2.73F
             Assert.Equal(len, nuno.length, 3)
             Assert.Equal("500", lv.GetSubItemData(i, lv.SubTextIndex("布巾(mm)")))
             Dim n As Single = taowood4.g_appdata.g_clscalc.ColmListTotalN(1, VloadType.GP1LOAD, nuno.columlist, "")
