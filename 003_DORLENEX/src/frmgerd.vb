@@ -17,11 +17,11 @@ Public Class frmgerd
     Private m_regmodify As Boolean = False
     Private m_modify As Boolean = False
 
-    Private m_header() As String = {"登録", "階", "区間", "Gno", "支持", "X1", "Y1", "X2", "Y2", "スパン", "Z低減", "荷重",
+    Private m_header() As String = {"No", "登録", "階", "区間", "Gno", "支持", "X1", "Y1", "X2", "Y2", "スパン", "Z低減", "荷重",
                                     "樹種", "B", "D", "計算D", "たわみ", "判定", "x1", "y1", "x2", "y2"}
-    Private m_align() As String = {"c", "r", "r", "r", "r", "l", "l", "l", "l", "r", "r", "r",
+    Private m_align() As String = {"l", "c", "r", "r", "r", "r", "l", "l", "l", "l", "r", "r", "r",
                                    "r", "r", "r", "r", "r", "l", "r", "r", "r", "r"}
-    Private m_width() As Integer = {4, 3, 4, 4, 4, 4, 4, 4, 4, 7, 5, 7,
+    Private m_width() As Integer = {4, 4, 3, 4, 4, 4, 4, 4, 4, 4, 7, 5, 7,
                                     4, 5, 5, 6, 18, 16, 0, 0, 0, 0}
 
     ''' <summary>

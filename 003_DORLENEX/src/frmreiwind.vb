@@ -12,9 +12,9 @@ Public Class frmreiwind
     '   g_mitukeauto = 0 : 立面データから Clswind で計算
     '   それ以外        : 登録済みの面積・算定式を編集
     '**************************************************************************
-    Private m_header() As String = {"階", "X方向(㎡)", "Y方向(㎡)"}
-    Private m_align() As String = {"l", "r", "r"}
-    Private m_width() As Integer = {6, 12, 12}
+    Private m_header() As String = {"No", "階", "X方向(㎡)", "Y方向(㎡)"}
+    Private m_align() As String = {"l", "l", "r", "r"}
+    Private m_width() As Integer = {4, 6, 12, 12}
 
     Private Function AutoCalc() As Boolean
         Return g_appdata.g_mitukeauto = 0
