@@ -688,6 +688,16 @@ Namespace TAO_PRINT
             If text Is Nothing Then text = ""
             Dim fnt As Font = CurrentFont()
             Dim h As Single = TextSizeOf(text, fnt).Height
+            ' 文章（左上揃え）は下端を越える行を次のページへ送る。ChrW(1) はブロックの区切りで、残りに入らない（1 ページには入る）ブロックは次のページから出す。
+            If angle = 0 AndAlso align = StringAlignment.Near AndAlso linealign = StringAlignment.Near AndAlso
+               (text.Contains(ChrW(1)) OrElse y + h > tao_PrintableHeight) Then
+                For Each blk As String In text.Split(ChrW(1))
+                    Dim bh As Single = TextSizeOf(blk, fnt).Height
+                    If y > 0 AndAlso y + bh > tao_PrintableHeight AndAlso bh <= tao_PrintableHeight Then TAO_EndPage(0) : y = 0
+                    y = TAO_TextOut(blk, x, y)
+                Next
+                Return y
+            End If
             AddText(text, x, y, align, linealign, angle, fnt)
             Dim bottom As Single
             Select Case linealign

@@ -62,7 +62,7 @@ Public Class Frmneda
         txtname.Text = item.name
         txtspan.Text = item.span.ToString("0.000")
         txtpit.Text = item.pit.ToString
-        optflor.Checked = (item.member = 0)
+        optflor.Checked = (item.member = 28)
         txtweight.Text = item.weight.ToString
         txtb.Text = item.b.ToString
         txtd.Text = item.d.ToString

@@ -700,7 +700,7 @@ Module Structure_Renamed
         Dim GF As Single
         Dim BasicQ As Integer
         Dim wquery As String = ""
-        Ans = "地表面粗度区分 " & Chr(Asc("Ⅰ") - 1 + Zone)
+        Ans = "地表面粗度区分 " & ChrW(AscW("Ⅰ") - 1 + Zone)
         Ans &= "  Vo = " & Vo & " m/sec" & vbCrLf
 
         Er2 = WindEr(Zone, Height, wquery)

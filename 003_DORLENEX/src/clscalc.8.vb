@@ -964,9 +964,10 @@ Partial Public Class Clscalc
         Dim skx, sky As Single
         For k As Integer = 0 To n - 1
             kx(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).len
-            sy(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).pos
+            ' 重心(Clsjisin)と同じ原点(X1-Y1 = 3 * g_module)からの位置
+            sy(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).pos - 3 * g_module
             ky(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).len
-            sx(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).pos
+            sx(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).pos - 3 * g_module
             skx += kx(k + 1) : sky += ky(k + 1)
         Next
         Dim lx, ly, nx, ny As Single

@@ -59,7 +59,7 @@ Public Class Clsneda : Implements IDisposable
             .name = "標準床根太",
             .span = span,
             .pit = woodtype.Pit,
-            .member = 0,
+            .member = 28,
             .weight = Weight(1, 0, 0),
             .load = 1,
             .b = strs(0),

@@ -11,9 +11,9 @@ Public Class frmcolm
     Private m_minkai As Integer
     Private m_modify As Boolean = False
 
-    Private m_sheader() As String = {"項目"}
-    Private m_salign() As String = {"l"}
-    Private m_swidth() As Integer = {20}
+    Private m_sheader() As String = {"No", "項目"}
+    Private m_salign() As String = {"l", "l"}
+    Private m_swidth() As Integer = {4, 20}
 
     Private m_cheader() As String = {"No", "登録", "B", "D", "柱樹種", "受材高", "受材樹種", "ほぞB", "ほぞD", "受材巾", "めり込", "負担巾", "最大検定比"}
 
@@ -52,12 +52,12 @@ Public Class frmcolm
     ''' One column per floor from the lowest calculated floor up, as StanderdCalcListData writes.
     ''' </summary>
     Private Sub StanderdListSet()
-        Dim n As Integer = g_totalkaisuu - m_minkai + 1
+        Dim n As Integer = g_totalkaisuu - m_minkai + 2
         ReDim Preserve m_sheader(n)
         ReDim Preserve m_salign(n)
         ReDim Preserve m_swidth(n)
-        For i As Integer = 1 To n
-            m_sheader(i) = (m_minkai + i - 1).ToString & "階"
+        For i As Integer = 2 To n
+            m_sheader(i) = (m_minkai + i - 2).ToString & "階"
             m_salign(i) = "r"
             m_swidth(i) = 18
         Next
