@@ -66,6 +66,18 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Eccentricity (Clscalc): the sample house is symmetric, so with the wall lines and the centre
+    ''' of gravity measured from the same origin the centres coincide and Re = 0 in both directions.
+    ''' </summary>
+    <Fact>
+    Public Sub EccentricityOfSymmetricHouseIsZero()
+        OpenSample()
+        Dim text As String = PrintText(taowood4print.Printtype.EwallValue, "耐力壁長さ計算")
+        Assert.Contains("Rex = |gy-Ly|/rex = 0.000 /", text)
+        Assert.Contains("Rey = |gx-Lx|/rey = 0.000 /", text)
+    End Sub
+
+    ''' <summary>
     ''' Seismic weight (Clsjisin): 2F = roof 8.19 × 6.37 × 900 = 46953 plus the upper halves of the
     ''' 2F perimeter walls (2.7 m) 2 × (7.28 + 5.46) × 1.35 × 1200; 1F = floor 7.28 × 5.46 × 1200 plus
     ''' the lower halves of the 2F walls and the upper halves of the 1F walls (2.8 m, × 1.4).
