@@ -678,7 +678,7 @@ Namespace TAO_PRINT
 
         ''' <summary>
         ''' 点 (x, y) に揃え align（横）、linealign（縦）で文字を出し、文字の下端の Y 位置を返す。
-        ''' currentyset が True なら現在の Y 位置をそこへ移す。
+        ''' currentyset が True なら現在の Y 位置をそこへ移し、False なら下へだけ移す（表の行を書いた後で現在の Y を読む呼び出し元がある）。
         ''' </summary>
         Public Function TAO_String(ByVal text As String, ByVal x As Single, ByVal y As Single,
                                    ByVal align As StringAlignment,
@@ -708,7 +708,7 @@ Namespace TAO_PRINT
                 Case Else
                     bottom = y + h
             End Select
-            If currentyset Then m_currenty = bottom
+            If currentyset Then m_currenty = bottom Else m_currenty = Math.Max(m_currenty, bottom)
             Return bottom
         End Function
 
