@@ -452,8 +452,13 @@ Partial Public Class Taomainin
         Next
         linemenus(index).Checked = True
     End Sub
+    ' Mono raises EnabledChanged on every toolbar item when a modal dialog disables and enables
+    ' the window again: only a change of undo itself counts.
+    Private m_undoenabled As Boolean
     Private Sub undo_EnabledChanged(sender As Object, e As EventArgs) Handles undo.EnabledChanged
         Dim undodisabled As Boolean
+        If Not ToolStrip2.Enabled OrElse undo.Enabled = m_undoenabled Then Exit Sub
+        m_undoenabled = undo.Enabled
         undodisabled = Not undo.Enabled
 
         If Not undodisabled Then

@@ -409,7 +409,7 @@ Public Class Clscolmcalc
         Dim num As Integer
         Dim w, z, ww, y20, p, p2, p3 As Single
         Dim k As Integer
-        str = s.Split(CChar(vbCrLf))
+        str = Split(s, vbCrLf)
         da = Split(str(0), ",")
         num = da.Length
         w = 15
