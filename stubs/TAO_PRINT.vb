@@ -616,7 +616,7 @@ Namespace TAO_PRINT
 
         ''' <summary>幅 width (mm) に入る半角文字の数（全角は 2 と数える長さ）。</summary>
         Public Function taoStringWidthLength(ByVal width As Single) As Integer
-            Dim w As Single = taoTextSize(New String("W"c, 100)).Width
+            Dim w As Single = taoTextSize(New String("0"c, 100)).Width
             If w <= 0 Then Return 0
             Return CInt(Math.Floor(width * 100 / w))
         End Function

@@ -425,7 +425,7 @@ Public Module taostring
                     Do        ' 区切り文字列が含まれる場合
                         lstr = lstr0.Substring(0, n)
                         If LenB(lstr) <= nLen Then
-                            rstr = lstr & vbCrLf
+                            rstr &= lstr & vbCrLf
                             ' The break keeps sep at the start of the next line.
                             lstr0 = lstr0.Substring(n)
                             If LenB(lstr0) <= nLen Then
@@ -433,6 +433,7 @@ Public Module taostring
                                 result = rstr
                                 Exit Do
                             End If
+                            n = lstr0.LastIndexOf(sep)
                         Else
                             ' Searches further left, stepping back by the byte length of sep.
                             n = lstr0.LastIndexOf(sep, n - nsep)

@@ -84,4 +84,19 @@ Public Class KisoTests
             Assert.Equal(w * 5.46F * 5.46F / 27, stress.my2, 3)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' The foundation prints wrap a column-load formula at " + " (taostring.StringCut) to the
+    ''' line length: a formula of three or more lines keeps every term, in order.
+    ''' </summary>
+    <Fact>
+    Public Sub LoadFormulaWrappedOverThreeLinesKeepsEveryTerm()
+        Dim terms As New List(Of String)
+        For k As Integer = 1 To 14
+            terms.Add("12.012(" & k.ToString & ")")
+        Next
+        Dim s As String = Global.zenteNix.taostring.StringCut("長期柱軸力：" & String.Join(" + ", terms) & " = 168.168 kN", 60, " + ")
+        Assert.True(Split(s, vbCrLf).Length >= 3)
+        Assert.Equal("長期柱軸力：" & String.Join(" + ", terms) & " = 168.168 kN", s.Replace(vbCrLf, ""))
+    End Sub
 End Class
