@@ -107,7 +107,7 @@ Public Class CalcTests
         OpenSample()
         Dim text As String = PrintText(taowood4print.Printtype.Colm_NValue, "N値法柱金物")
         Assert.Matches("No\. 1\s+2\.00\s+0\.4\s+1\.60\s+ほ", text)
-        Assert.Matches("No\. 7\s+1\.25\s+0\.6\s+0\.65\s+ろ", text)
+        Assert.Matches("No\. 5\s+1\.25\s+0\.6\s+0\.65\s+ろ", text)
     End Sub
 
     ''' <summary>
@@ -164,7 +164,7 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
-    ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.9 on
+    ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.1 on
     ''' wall line X = 2.73 (X1) from Y = 2.73 to 4.55, parallel to the floor joists: a simple span L = 1.82 m
     ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
     ''' すぎ無等級 105 × 240: Z = 10.5 × 24² / 6 = 1008 cm³ (no notch), fb = 22.2 × 1.1/3 = 8.14 N/mm²
@@ -187,7 +187,7 @@ Public Class CalcTests
             Dim m As Double = 3360 * 1.82 ^ 2 / 8 * 100
             Dim z As Double = 10.5 * 24 ^ 2 / 6
             Dim fb As Double = 2220 * 1.1 / 3
-            Dim text As String = taowood4.g_appdata.g_clsgerdcalc.GerdOneCalcB(1, 8, 0)
+            Dim text As String = taowood4.g_appdata.g_clsgerdcalc.GerdOneCalcB(1, 0, 0)
             Dim hit As Match = Regex.Match(text, "σb = (\d+) / \( (\d+) \* 1\.00 \* (\d+) \) = ([\d.]+)")
             Assert.True(hit.Success, text)
             Assert.InRange(CDbl(hit.Groups(1).Value), m - 1, m + 1)
