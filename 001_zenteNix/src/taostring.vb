@@ -423,6 +423,8 @@ Public Module taostring
                 Else
                     nsep = LenB(sep)
                     Do        ' 区切り文字列が含まれる場合
+                        ' A rest with no sep after its start is cut at nLen bytes, as a line without sep is.
+                        If n <= 0 Then result = rstr & StringLenBCut(lstr0, nLen) : Exit Do
                         lstr = lstr0.Substring(0, n)
                         If LenB(lstr) <= nLen Then
                             rstr &= lstr & vbCrLf
