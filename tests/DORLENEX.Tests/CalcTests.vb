@@ -22,10 +22,13 @@ Public Class CalcTests
         Throw New FileNotFoundException("sample_2.twh")
     End Function
 
-    ''' <summary>the main window first (EndDoc calls it; made with a project open it redraws), then the sample house</summary>
+    ''' <summary>
+    ''' the main window's start first, with no house open (EndDoc calls the window; made with a
+    ''' project open it redraws): the window and a fresh error list; then the sample house
+    ''' </summary>
     Friend Shared Sub OpenSample()
         taowood4.g_appdata = Nothing
-        Dim main As Taomainin = DORLENEX.My.MyProject.Forms.Taomainin
+        taoerrcheck.ErrclsInit()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
         taowood4.g_apppath = dir
@@ -42,11 +45,12 @@ Public Class CalcTests
         Dim item As taowood4print.Printitemlist = taowood4print.MakePrintFusezuItem(ty, title)
         item.errcmd = title
         taowood4print.ItemsPrint(title, {item}, New Form)
-        Dim sb As New System.Text.StringBuilder
-        For Each p As String() In taowood4print.g_print.Pages
-            sb.AppendLine(String.Join(vbLf, p))
-        Next
-        Return sb.ToString
+        Return PagesText()
+    End Function
+
+    ''' <summary>the text of all the pages the last print laid out</summary>
+    Friend Shared Function PagesText() As String
+        Return String.Join(vbLf, taowood4print.g_print.Pages.SelectMany(Function(p) p))
     End Function
 
     ''' <summary>
@@ -147,7 +151,7 @@ Public Class CalcTests
         MakeRoofPlanes()
         Dim item As taowood4print.Printitemlist = taowood4print.WindValueItem("")
         taowood4print.ItemsPrint(item.title, {item}, New Form)
-        Dim text As String = String.Join(vbLf, taowood4print.g_print.Pages.SelectMany(Function(p) p))
+        Dim text As String = PagesText()
         Assert.Contains("6.370 * 1.274 / 2", text)
         Assert.Matches("2F\s+22\.858\s+\d+\s+東面ΣA = 11\.429", text)
     End Sub
@@ -172,8 +176,6 @@ Public Class CalcTests
     ''' </summary>
     <Fact>
     Public Sub BendingRatioOf2FBeamUnderWall()
-        taowood4.g_appdata = Nothing          ' no house yet (another test may have left one)
-        taoerrcheck.ErrclsInit()
         OpenSample()
         taowood4.g_workdir = taowood4.g_apppath
         MakeRoofPlanes()
@@ -211,7 +213,7 @@ Public Class CalcTests
             frm.Show()
             CType(frm.Controls.Find("cmdcalc", True)(0), Button).PerformClick()
         End Using
-        Dim text As String = String.Join(vbLf, taowood4print.g_print.Pages.SelectMany(Function(p) p))
+        Dim text As String = PagesText()
         Dim m As Double = 900 * 0.455 * 0.91 ^ 2 / 8
         Assert.Contains("M = 409.5 * 0.910^2 / 8 = " & m.ToString("0.00"), text)
         Assert.Contains("σb/fb = " & (m * 100).ToString("0") & " / ( 60.8 * 814.0 ) = " & (m * 100 / (60.75 * 814)).ToString("0.00"), text)

@@ -15,9 +15,7 @@ Public Class KisoTests
     ''' does, and opens the form of Calc → foundation.
     ''' </summary>
     Private Shared Function OpenKiso(kisotypeindex As Integer) As frmkiso
-        taowood4.g_appdata = Nothing          ' no house yet (another test may have left one)
-        taoerrcheck.ErrclsInit()             ' the main window's start (before any house is open): error list,
-        CalcTests.OpenSample()               ' the main window, then the sample house
+        CalcTests.OpenSample()               ' the main window's start, then the sample house
         taowood4.g_workdir = taowood4.g_apppath   ' and the work folder
         CalcTests.MakeRoofPlanes()           ' Aid → 屋根面作成 (the sample's file layout holds none)
         If taowood4.g_appdata.g_clskiso Is Nothing Then taowood4.g_appdata.g_clskiso = New clskiso
