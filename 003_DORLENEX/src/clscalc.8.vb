@@ -962,12 +962,13 @@ Partial Public Class Clscalc
         Dim n As Integer = m_ewalllen.GetLength(3)
         Dim kx(n), sy(n), ky(n), sx(n) As Single
         Dim skx, sky As Single
+        ' 壁の位置は重心(Clsjisin)と同じ原点(X1-Y1 = 3 * g_module)から
+        Dim fpos As Single = 3 * g_module
         For k As Integer = 0 To n - 1
             kx(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).len
-            ' 重心(Clsjisin)と同じ原点(X1-Y1 = 3 * g_module)からの位置
-            sy(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).pos - 3 * g_module
+            sy(k + 1) = m_ewalllen(xpower, kaiindex, XYHoukou.XHoukou, k).pos - fpos
             ky(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).len
-            sx(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).pos - 3 * g_module
+            sx(k + 1) = m_ewalllen(ypower, kaiindex, XYHoukou.YHoukou, k).pos - fpos
             skx += kx(k + 1) : sky += ky(k + 1)
         Next
         Dim lx, ly, nx, ny As Single
