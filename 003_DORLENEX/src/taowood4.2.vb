@@ -638,7 +638,7 @@ Partial Public Module taowood4
     End Function
     Friend Function TopYanemenExist() As Boolean
         Dim lessonu As Integer = g_kaisuu + 1 - g_MemberProp(TaoMember.YANEMEN).FirstKai
-        If g_yanemen(lessonu, 0).Area > 0 Then
+        If g_yanemen.GetLength(1) > 0 AndAlso g_yanemen(lessonu, 0).Area > 0 Then
             Return True
         End If
         Return False

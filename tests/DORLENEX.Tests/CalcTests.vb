@@ -208,6 +208,7 @@ Public Class CalcTests
     <Fact>
     Public Sub RafterOfSampleRoof()
         OpenSample()
+        Assert.False(taowood4.TopYanemenExist())      ' no roof planes yet: the menu's own message
         Assert.Equal("", taodatacheck.TaoMemberCount(taowood4.TaoMember.YANE))
         Using frm As New frmtaruki(taowood4.TaoMember.TARUKI)
             frm.Show()
