@@ -700,13 +700,14 @@ Partial Public Module taowood4
             ' Vertex counts must be equal before any point is compared.
             If ccn = hk.Length Then
                 If PointPointLength(aki, gp) = 0 Then
+                    qqq = 0
                     For kami As Integer = 0 To ccn - 2
                         mm = psp(kami)
                         For yama As Integer = 0 To ccn - 2
                             If PointPointLength(mm, hk(yama)) = 0 Then qqq += 1
                         Next
                     Next
-                    If qqq = ccn - 2 Then
+                    If qqq = ccn - 1 Then
                         Return qqq + 1
                     End If
                 End If

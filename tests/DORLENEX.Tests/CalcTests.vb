@@ -129,7 +129,7 @@ Public Class CalcTests
             For i As Integer = 0 To ys.YanemenCount - 1
                 Dim yan As Clsyanemen.Yanemen = ys.YanemenData(i)
                 Dim data As New taowood4.TaoPolyLoad
-                data.pos = yan.pos.Concat({yan.pos(0)}).ToArray
+                data.pos = If(yan.pos(0) = yan.pos.Last, yan.pos, yan.pos.Concat({yan.pos(0)}).ToArray)   ' closed once, as the form does
                 data.B = yan.koubai
                 data.C = yan.nokilevel
                 data.E = yan.yanetype

@@ -51,4 +51,15 @@ Public Class RoofTests
             Assert.Equal(DORLENEX.Clsyanemen.YaneType.寄棟, ys.YanemenData(i).yanetype)
         Next
     End Sub
+
+    ''' <summary>屋根面作成 twice on the sample house: the second finds each face (PolyMemberlap) and adds none</summary>
+    <Fact>
+    Public Sub MakingRoofPlanesTwiceAddsNoFace()
+        CalcTests.OpenSample()
+        CalcTests.MakeRoofPlanes()
+        Assert.True(DORLENEX.taowood4.TopYanemenExist())
+        CalcTests.MakeRoofPlanes()
+        Dim row As Integer = 3 - DORLENEX.taowood4.g_MemberProp(DORLENEX.taowood4.TaoMember.YANEMEN).FirstKai
+        Assert.Equal(4, Enumerable.Range(0, DORLENEX.taowood4.g_yanemen.GetLength(1)).Count(Function(i) DORLENEX.taowood4.g_yanemen(row, i).Area > 0))
+    End Sub
 End Class
