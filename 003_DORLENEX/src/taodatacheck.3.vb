@@ -485,7 +485,7 @@ Partial Module taodatacheck
         Dim i, k As Integer
         For i = 1 To g_totalkaisuu
             For k = 0 To loaddata.GetLength(1) - 1
-                If loaddata(i, k).Pos1.X = 0 Then
+                If loaddata(i - 1, k).Pos1.X = 0 Then
                     Exit For
                 End If
                 msg1 = EwallGerdLevelCheck(i, k, member)

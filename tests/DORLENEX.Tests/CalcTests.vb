@@ -168,6 +168,20 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' 梁上耐力壁 (Calc → 曲げ影響を受ける耐力壁) data check: each floor's bearing walls are looked up
+    ''' with the beams above and below them; one wall fewer on 1F than on 2F is no fault, and a 2F
+    ''' wall with no 3F beam above is reported.
+    ''' </summary>
+    <Fact>
+    Public Sub BearingWallBeamsLookedUpPerFloor()
+        OpenSample()
+        taowood4.g_ewall(0, 7) = New taowood4.TaoLoadMember          ' 1F: 7 walls, 2F: 8
+        Assert.Equal("", taodatacheck.BendCalcCheck())
+        taowood4.g_gerd(3 - taowood4.g_MemberProp(taowood4.TaoMember.HARI).FirstKai, 0) = New taowood4.TaoLoadMember   ' no 3F beams
+        Assert.Contains("耐力壁の2F No.1 上梁が見つかりません", taodatacheck.LineMemberCheck(taowood4.TaoMember.EWALL))
+    End Sub
+
+    ''' <summary>
     ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.1 on
     ''' wall line X = 2.73 (X1) from Y = 2.73 to 4.55, parallel to the floor joists: a simple span L = 1.82 m
     ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
