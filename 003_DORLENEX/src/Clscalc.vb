@@ -866,6 +866,7 @@ Partial Public Class Clscalc
                 q.a = 0
                 q.b = suplen
                 q.c = 0
+                XyQSuportSetI(q, sprt(0))
 
                 allwei += QabW(q, 2)
 
@@ -901,6 +902,7 @@ Partial Public Class Clscalc
                 q.a = 0
                 q.b = suplen
                 q.c = 0
+                XyQSuportSetI(q, sprt(suplen_len))
 
                 allwei += QabW(q, 2)
 

@@ -182,6 +182,27 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Column axial forces (Calc → 鉛直柱軸力, Clscalc.CalcPnn), dead load: the 2F columns carry the
+    ''' whole roof 8.19 × 6.37 × 900 = 46953 (eaves 0.455 past the end columns too) and the 2F walls
+    ''' 2 × (7.28 + 5.46) × 2.7 × 1200 = 82555; the house is symmetric, so on both floors the corner
+    ''' columns on Y7 and Y1 carry the same (roof and floor reach both beam lines).
+    ''' </summary>
+    <Fact>
+    Public Sub VerticalLoadsReachColumns()
+        OpenSample()
+        taowood4.g_workdir = taowood4.g_apppath
+        taoerrcheck.g_clserr = New clstaoError
+        Dim calc As New Clscalc
+        taowood4.g_appdata.g_clscalc = calc
+        calc.CalcPnn()
+        Dim n2 As Integer = Enumerable.Range(0, taowood4.g_colm.GetLength(1)).Sum(Function(i) calc.ColmG(1, i))
+        Assert.InRange(n2, 46953 + 82555 - 5, 46953 + 82555 + 5)
+        For k As Integer = 0 To 1
+            Assert.InRange(calc.ColmG(k, 3) - calc.ColmG(k, 0), -2, 2)   ' No.4 (X1-Y7), No.1 (X1-Y1)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.1 on
     ''' wall line X = 2.73 (X1) from Y = 2.73 to 4.55, parallel to the floor joists: a simple span L = 1.82 m
     ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
