@@ -960,7 +960,7 @@ Partial Public Module taogrfx
                 Dim para13 As Boolean = PolyTypeParallel(p(0), p(1), p(2), p(3))
                 Dim para24 As Boolean = PolyTypeParallel(p(1), p(2), p(3), p(0))
                 If para13 AndAlso para24 Then
-                    If SingleCompare(0.00001, Math.Abs(Math.Cos(TwoLinesCos(p(0), p(1), p(0), p(3))))) = 1 Then
+                    If Math.Abs(Math.Cos(TwoLinesCos(p(0), p(1), p(0), p(3)))) < 0.00001 Then
                         Return TaoPolyType.Square
                     End If
                     If PolyTypeXY(p(0), p(1)) OrElse PolyTypeXY(p(1), p(2)) Then

@@ -14,6 +14,8 @@ Public Class GeometryTests
         Assert.Equal(TaoPolyType.ORTHO, PolyType(l))
         Assert.Equal(14.0F, PolyArea(l, siki), 3)
         Assert.Contains(" + ", siki)
+        ' 長方形は RECT（オフセット変形は矩形部材として戻す）
+        Assert.Equal(TaoPolyType.RECT, PolyType({P(10, 10), P(14, 10), P(14, 12), P(10, 12), P(10, 10)}))
 
         ' 台形 (6 + 3) * 3 / 2 = 13.5、第1線と第3線が平行
         Dim t() As PointF = {P(10, 10), P(16, 10), P(14, 13), P(11, 13), P(10, 10)}
