@@ -560,7 +560,7 @@ Partial Public Class Taomainin
     End Sub
 
     Private Sub Errmsg_Click(sender As Object, e As EventArgs) Handles errmsg.Click
-        Dim msg = g_clserr.WarningMsg
+        Dim msg = g_clserr.MessageMsg
         If msg = "" Then
             msg = "メッセージはありません"
             MsgShow(msg, "メッセージ", Me)

@@ -56,13 +56,19 @@ Module taoerrcheck
         retcnt = g_clserr.WarningCount
         Taomainin.warning.Text = retcnt.ToString & " 警告"
     End Sub
+    ''' <summary>
+    ''' Message 件数再設定
+    ''' </summary>
+    Private Sub g_clserr_MessageCountChange(e As Integer) Handles g_clserr.MessageCountChange
+        Taomainin.ErrormsgSet()
+    End Sub
 
     ''' <summary>
     ''' エラークラス 初期化
     ''' </summary>
     ''' <remarks>g_clserr 生成</remarks>
     Friend Sub ErrclsInit()
-        ' Assigning a new instance to the WithEvents field moves both Handles clauses onto it and
+        ' Assigning a new instance to the WithEvents field moves the Handles clauses onto it and
         ' drops all earlier entries.
         g_clserr = New clstaoError
         Taomainin.ErrormsgSet()
