@@ -782,7 +782,7 @@ Partial Public Class Taomainin
         ' Settings are read again after the dialog closes and before the caption is rebuilt.
         GetRegApp()
 
-        MeCaptionSet("")
+        MeCaptionSet(m_datafile)
         PictureBoxEvent(True)
     End Sub
 
