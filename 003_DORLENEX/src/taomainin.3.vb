@@ -562,7 +562,7 @@ Partial Public Class Taomainin
         genedlg.m_edittype = 1   '計算条件初期データ変更
         genedlg.m_gene = g_appdata
         ' frmgene edits g_appdata directly. On Cancel the new data has already replaced the old,
-        ' but the remaining setup is skipped.
+        ' so the house that was open is read back from its file and the remaining setup is skipped.
         genedlg.ShowDialog(Me)
 
         dlgresult = genedlg.Result
@@ -570,6 +570,7 @@ Partial Public Class Taomainin
 
         If dlgresult = Windows.Forms.DialogResult.Cancel Then
             WarningMsgShow("キャンセル終了されました", "一般事項設定", "", Me)
+            If m_datafile <> "" Then NewProjectJob(m_datafile)
             Return False
         End If
 
