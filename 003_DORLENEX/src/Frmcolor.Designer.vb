@@ -248,6 +248,8 @@ Partial Class Frmcolor
         Me.NumericUpDownA.Size = New System.Drawing.Size(57, 20)
         Me.NumericUpDownA.TabIndex = 29
         Me.NumericUpDownA.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
+        ' Its ValueChanged sets TrackBar0.Value, so TrackBar0's maximum is set first.
+        Me.TrackBar0.Maximum = 255
         Me.NumericUpDownA.Value = New Decimal(New Integer() {255, 0, 0, 0})
         '
         'TextBox0
@@ -262,7 +264,6 @@ Partial Class Frmcolor
         'TrackBar0
         '
         Me.TrackBar0.Location = New System.Drawing.Point(124, 104)
-        Me.TrackBar0.Maximum = 255
         Me.TrackBar0.Name = "TrackBar0"
         Me.TrackBar0.Size = New System.Drawing.Size(121, 45)
         Me.TrackBar0.TabIndex = 27
