@@ -1323,13 +1323,17 @@ Module taowooddata
             If result = TaoMsgSaveResult.ALLEXIT Then 'キャンセル
                 Return result
             End If
+            Dim orgfile As String = datafile
             If result = TaoMsgSaveResult.NOSAVE Then
                 ' NOSAVE clears the name, so ProjectDataSaveAs asks for one through the save
                 ' dialog. datafile receives the final name.
                 datafile = ""
             End If
+            ' A save that did not happen (file dialog cancelled or write failed) answers as Cancel
+            ' and keeps the name the house had.
             If ProjectDataSaveAs(datafile, owner) = False Then
-                Return result
+                datafile = orgfile
+                Return TaoMsgSaveResult.CancelButton
             End If
         End If
         Return result
