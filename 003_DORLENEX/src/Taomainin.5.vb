@@ -174,7 +174,7 @@ Partial Public Class Taomainin
         Next
 
         If m_posform IsNot Nothing Then
-            Frmpos.KaiChange()
+            m_posform.KaiChange()
         End If
 
         If m_yosemune IsNot Nothing Then
@@ -902,8 +902,8 @@ Partial Public Class Taomainin
         Dim newundo = "housemove:" & xmove.ToString & "/" & ymove.ToString & "/0/0"
         UndoRedoAdd(newundo)
 
-        If Frmpos.CanFocus Then
-            Frmpos.DataSet()
+        If m_posform IsNot Nothing AndAlso m_posform.CanFocus Then
+            m_posform.DataSet()
         End If
     End Sub
 
