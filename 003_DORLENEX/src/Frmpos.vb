@@ -958,7 +958,6 @@ Public Class Frmpos
         data = m.SaveData
         Dim redohist As String = m_selecmem & "/" & g_curkai & "/" & data
         taoundoredo.UndoRedoAdd(("def:" & undohist & vbCrLf & redohist))
-        TaoListView1.DataEdit(data, m_view1selectindex)
         Call OneMemberDraw(m_selcmemindex)
     End Sub
 

@@ -168,16 +168,17 @@ Partial Public Module taowood4
 
     Friend Function MaketaoLoadMember(ByVal savedata As String) As TaoLoadMember
         Dim t() As String = Split(savedata, ",")
-        Dim lm As TaoLoadMember = MaketaoLoadMember(t)
+        Dim lm As TaoLoadMember = MaketaoLoadMember(t, True)
         Return lm
     End Function
 
     ''' <summary>
-    ''' The record holds x1, y1, x2, y2 and A to E at indexes 0 to 8. With g_tao4data, F is at 9 and
-    ''' Zone at 10. Otherwise F is 0 and Zone is at 9. A short record or a field that is not a
+    ''' The record holds x1, y1, x2, y2 and A to E at indexes 0 to 8. With g_tao4data, or savelayout
+    ''' for a SaveData record (undo/redo) whatever the file's layout, F is at 9 and Zone at 10.
+    ''' Otherwise F is 0 and Zone is at 9. A short record or a field that is not a
     ''' number throws.
     ''' </summary>
-    Friend Function MaketaoLoadMember(ByVal d() As String) As TaoLoadMember
+    Friend Function MaketaoLoadMember(ByVal d() As String, Optional ByVal savelayout As Boolean = False) As TaoLoadMember
         Dim lm As New TaoLoadMember
         With lm
             .Pos1.X = CSng(d(0)) : .Pos1.Y = CSng(d(1))
@@ -185,7 +186,7 @@ Partial Public Module taowood4
             .A = CSng(d(4)) : .B = CSng(d(5))
             .C = CSng(d(6)) : .D = CSng(d(7))
             .E = CSng(d(8))
-            If g_tao4data Then
+            If g_tao4data OrElse savelayout Then
                 .F = CSng(d(9))
                 .Zone = CInt(d(10))
             Else
@@ -279,13 +280,13 @@ Partial Public Module taowood4
     End Function
     Friend Function MakeRectMember(ByVal savedata As String) As TaoRectMember
         Dim t() As String = Split(savedata, ",")
-        Dim rm As TaoRectMember = MakeRectMember(t)
+        Dim rm As TaoRectMember = MakeRectMember(t, True)
         Return rm
     End Function
     ''' <summary>
     ''' Same layout as a line-member record, but Zone goes through taoCInt in both formats.
     ''' </summary>
-    Friend Function MakeRectMember(ByVal d() As String) As TaoRectMember
+    Friend Function MakeRectMember(ByVal d() As String, Optional ByVal savelayout As Boolean = False) As TaoRectMember
         Dim rm As New TaoRectMember
         With rm
             .Pos1.X = CSng(d(0)) : .Pos1.Y = CSng(d(1))
@@ -293,7 +294,7 @@ Partial Public Module taowood4
             .A = CSng(d(4)) : .B = CSng(d(5))
             .C = CSng(d(6)) : .D = CSng(d(7))
             .E = CSng(d(8))
-            If g_tao4data Then
+            If g_tao4data OrElse savelayout Then
                 .F = CSng(d(9))
                 .Zone = taoCInt(d(10))
             Else
@@ -369,17 +370,17 @@ Partial Public Module taowood4
     End Function
     Friend Function MaketaoColmMember(ByVal savedata As String) As TaoColm
         Dim t() As String = Split(savedata, ",")
-        Dim cm As TaoColm = MaketaoColmMember(t)
+        Dim cm As TaoColm = MaketaoColmMember(t, True)
         Return cm
     End Function
     ''' <summary>
     ''' Older records share the line-member layout. Indexes 2, 3 and 8 are skipped, A to D come from
-    ''' 4 to 7, and Zone comes from 9.
+    ''' 4 to 7, and Zone comes from 9. A SaveData record (savelayout) is always in the current layout.
     ''' </summary>
-    Friend Function MaketaoColmMember(ByVal d() As String) As TaoColm
+    Friend Function MaketaoColmMember(ByVal d() As String, Optional ByVal savelayout As Boolean = False) As TaoColm
         Dim cm As New TaoColm
         With cm
-            If g_tao4data Then
+            If g_tao4data OrElse savelayout Then
                 .Pos.X = CSng(d(0)) : .Pos.Y = CSng(d(1))
                 .A = CSng(d(2)) : .B = CSng(d(3))
                 .C = CSng(d(4)) : .D = CSng(d(5))
