@@ -647,6 +647,7 @@ Partial Public Class Taomainin
         m_raberpos1.X = 0
         ' With no deform target held, the deform steps go back to picking a member.
         If m_jobmode = 5 OrElse m_jobmode = T4JOB.DEFORM Then m_jobmode = T4JOB.SELECTMEMBER
+        If m_jobmode = JOB_CUT Then m_jobmode = NON_JOB
     End Sub
     Private Sub SearchJobNext()
         m_crossview = False

@@ -671,6 +671,9 @@ Partial Public Class Taomainin
 
             Case 18
                 Call InputPosSet(e)
+
+            Case JOB_CUT
+                Call MemberCut(e)
         End Select
 
         '--------------------------------------------------

@@ -562,9 +562,10 @@ Partial Public Class Taomainin
                     m_jobmode = 5
                     Statusmousejob.Text = "変形する側の端点を指示ください"
                 Else
-                    If m_selectmember.Count > 0 OrElse m_selectno.Count > 0 Then
+                    If g_MemberProp(mem).DrawTool = TaoMemberType.LINE Then
                         iconcut.Checked = False
                         MenuSelectInMode(0)
+                        m_jobmode = JOB_CUT
                         Statusmousejob.Text = "カットする位置を指示ください"
                     End If
                 End If
@@ -597,14 +598,43 @@ Partial Public Class Taomainin
                     m_jobmode = 5
                     Statusmousejob.Text = "変形する側の端点を指示ください"
                 Else
-                    If m_selectmember.Count > 0 OrElse m_selectno.Count > 0 Then
+                    If g_MemberProp(member).DrawTool = TaoMemberType.LINE Then
                         iconcut.Checked = False
                         MenuSelectInMode(0)
+                        m_jobmode = JOB_CUT
                         Statusmousejob.Text = "カットする位置を指示ください"
                     End If
                 End If
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' The cut set up by iconcut: the line member held in m_deformmember and m_deformindex is
+    ''' replaced by its two pieces either side of the clicked point, which is snapped as input
+    ''' points are. A point off the member or on its ends cuts nothing.
+    ''' </summary>
+    Private Sub MemberCut(e As clsmouse.UPEventArgs)
+        Dim kai As Integer = g_curkai - g_MemberProp(m_deformmember).FirstKai
+        Dim org, piece1, piece2 As TaoLoadMember
+        Dim cn As Integer = PointInputJob(e)
+        If cn > 0 AndAlso LoadMemberData(m_deformmember, kai, m_deformindex, org) = m_deformindex Then
+            Dim rp As TaoLINEPOINT = LineAndPoint(org.Pos1, org.Pos2, m_inposf(cn - 1))
+            If rp > 2 AndAlso rp < 6 Then
+                piece1 = org : piece1.Pos2 = m_inposf(cn - 1)
+                piece2 = org : piece2.Pos1 = m_inposf(cn - 1)
+                MemberDel(m_deformmember, kai, m_deformindex)
+                TaoLoadMemberAdd(m_deformmember, g_curkai, piece1)
+                TaoLoadMemberAdd(m_deformmember, g_curkai, piece2)
+                MemberSort(m_deformmember, g_curkai)
+                ' "deladd:" record: the member taken away, CRLF, the two pieces put in its place.
+                Dim mem As String = CInt(m_deformmember).ToString & "/"
+                UndoRedoAdd("deladd:" & mem & org.SaveData & vbCrLf & mem & piece1.SaveData & " " & mem & piece2.SaveData)
+            Else
+                WarnigLabel("カットする位置が部材上にありません", Cursor.Position, Me)
+            End If
+        End If
+        CancelJob()
     End Sub
 
     Private Function InputPosSnapModeSet(e As clsmouse.UPEventArgs) As Integer

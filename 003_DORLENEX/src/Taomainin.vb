@@ -49,7 +49,7 @@ Partial Public Class Taomainin
     Friend WithEvents mnuhelpmail As System.Windows.Forms.ToolStripMenuItem
 
     ''' <summary>
-    ''' Each job constant needs its own value. In this list, 3, 4 and 10 to 15 are not taken by any
+    ''' Each job constant needs its own value. In this list, 3, 4 and 11 to 15 are not taken by any
     ''' constant. Being Private Const, these values cannot be seen from other classes.
     ''' </summary>
     Private Const JOB_INPUT As Integer = 0 '通常入力
@@ -68,6 +68,7 @@ Partial Public Class Taomainin
     Private Const JOB_SEARCHDEL As Integer = 17 '選択された部材の削除
     Private Const JOB_LINE As Integer = 18 '線分入力
     Private Const JOB_PARAREL As Integer = 19
+    Private Const JOB_CUT As Integer = 10 'カット位置の入力（iconcut で選んだ線部材）
     ''' <summary>
     ''' ArrayList stores Object, so every read needs a cast. An element of the wrong type fails only
     ''' at run time, at that cast.
