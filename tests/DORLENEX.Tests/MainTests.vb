@@ -5,7 +5,8 @@ Imports DORLENEX
 ''' <summary>
 ''' Main window Taomainin: File → New (J-WOOD) with frmgene's OK, then a column and a bearing wall
 ''' drawn by mouse clicks on PicDraw (clsmouse → DataInPutJob → the member add routines), and the
-''' undo/redo buttons (taoUndoRedoJob) taking the column away and back.
+''' undo/redo buttons (taoUndoRedoJob) taking the column away and back; the wall cut (iconcut);
+''' the coordinate table's edit and its undo on the sample house.
 ''' Run under xvfb-run with MONO_IOMAP=all (the window is shown).
 ''' </summary>
 Public Class MainTests
@@ -24,18 +25,25 @@ Public Class MainTests
         Return s
     End Function
 
-    <Fact>
-    Public Sub NewHouseColumnWallUndoRedo()
-        ' as at the program's start (no project yet; other tests may have left one) and as
-        ' OnCreateMainForm does: the default instance, which the code also reaches as Taomainin.X
+    ''' <summary>
+    ''' as at the program's start (no project yet; other tests may have left one) and as
+    ''' OnCreateMainForm does: the default instance, which the code also reaches as Taomainin.X
+    ''' </summary>
+    Private Shared Function MainWindow() As Taomainin
         taowood4.g_appdata = Nothing
         Dim frm As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
-            ' MyAppPath took the test host's folder: point it at the one holding database\ and sample\
-            taowood4.g_apppath = IO.Path.GetDirectoryName(New Uri(GetType(MainTests).Assembly.CodeBase).LocalPath)
-            taowood4.g_appinifile = taowood4.g_apppath & "\DORLENEX.ini"
-            taowood4.g_appini = New clsIniProf(taowood4.g_appinifile)
-            frm.Show()
-            Application.DoEvents()
+        ' MyAppPath took the test host's folder: point it at the one holding database\ and sample\
+        taowood4.g_apppath = IO.Path.GetDirectoryName(New Uri(GetType(MainTests).Assembly.CodeBase).LocalPath)
+        taowood4.g_appinifile = taowood4.g_apppath & "\DORLENEX.ini"
+        taowood4.g_appini = New clsIniProf(taowood4.g_appinifile)
+        frm.Show()
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub NewHouseColumnWallUndoRedo()
+        Dim frm As Taomainin = MainWindow()
             ' frmgene opens modally inside New: press its OK once it is up
             Dim shown As String = ""
             Dim t As New Timer With {.Interval = 300}
@@ -69,9 +77,55 @@ Public Class MainTests
             Click(frm, 7.28!, 7.28!)
             Assert.Equal(1, taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1))
             Assert.Equal(colms + 3, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 1))
+
+            ' cut (iconcut): the wall picked at its mid mark, then cut at 6.37 into two walls; undo
+            ' puts the one wall back
+            frm.iconcut.PerformClick()
+            Click(frm, 6.37!, 7.28!)
+            Click(frm, 6.37!, 7.28!)
+            Assert.Equal(2, taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1))
+            Dim k As Integer = 1 - taowood4.g_MemberProp(taowood4.TaoMember.EWALL).FirstKai
+            Dim w = taowood4.LoadMemberData(taowood4.TaoMember.EWALL)
+            Assert.Equal("5.4600,7.2800,6.3700,7.2800 6.3700,7.2800,7.2800,7.2800", w(k, 0).PosData & " " & w(k, 1).PosData)
+            frm.undo.PerformClick()
+            Assert.Equal(1, taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1))
             t.Stop()
             Assert.True(shown = "", shown)
             taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
+    ''' Coordinate table (作図 → 座標データ, Frmpos) on the sample house (no [Project] section, the
+    ''' older file layout): 2F column 1 moved from X1 to X2 with [変更], then 元に戻す. The undo
+    ''' record is written by SaveData in the current layout and must be read back in it.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleColumnCoordinateEditUndo()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        Assert.False(taowood4.g_tao4data)
+        frm.iconf2.PerformClick()
+        frm.memhasira.PerformClick()
+        Dim k As Integer = 2 - taowood4.g_MemberProp(taowood4.TaoMember.HASIRA).FirstKai
+        Dim colms = taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)
+        Dim before As String = String.Join(" ", Enumerable.Range(0, 14).Select(Function(i) colms(k, i).SaveData))
+        frm.mnuDrawOffSet.PerformClick()
+        Dim pos As Frmpos = taoundoredo.m_posform
+        ' a click on row 0 (column 1) fills the coordinate boxes
+        Dim lv As ListView = GetType(TaoListView).GetProperty("ListView1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(pos.TaoListView1)
+        lv.Items(0).Selected = True
+        Dim b As Rectangle = lv.Items(0).Bounds
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 1, b.X + 2, b.Y + 2, 0)})
+        pos.txtabsx1.Text = "3.64"
+        GetType(TaoListView).GetMethod("RaiseEditClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pos.TaoListView1, Nothing)
+        ' the table lists the columns as they now are (the moved one once, in its sorted place)
+        colms = taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)
+        Assert.Equal(Enumerable.Range(0, 14).Select(Function(i) colms(k, i).PosData), pos.TaoListView1.GetItemDataes)
+        frm.undo.PerformClick()
+        colms = taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)
+        Assert.Equal(before, String.Join(" ", Enumerable.Range(0, 14).Select(Function(i) colms(k, i).SaveData)))
+        pos.Close()
+        taowood4.g_appdata.g_modify = False
     End Sub
 
 End Class
