@@ -771,10 +771,6 @@ Public Class Frmpos
             poxitinoary(idx).Y = onepos(1)
             zary(idx) = onepos(2)
         Next
-        Dim area As Single
-        Dim gx As Single
-        Dim gy As Single
-        area = PolyArea(poxitinoary, gx, gy)
         pl.Area = PolyArea(poxitinoary, pl.Gx, pl.Gy)
         pl.pos = poxitinoary
         pl.Z = zary
@@ -784,8 +780,6 @@ Public Class Frmpos
         Dim data As String = pl.SaveData
         Dim redohist As String = m_selecmem & "/" & g_curkai & "/" & data
         taoundoredo.UndoRedoAdd(("def:" & undohist & vbCrLf & redohist))
-        data = pl.PosData & ",," & area.ToString("0.0000") & ",多" & (m_selcmemindex + 1).ToString
-        TaoListView1.DataEdit(data, m_view1selectindex)
         Call OneMemberDraw(m_selcmemindex)
     End Sub
 
@@ -982,20 +976,11 @@ Public Class Frmpos
         m.Pos1.Y = posdata(1)
         m.Pos2.X = posdata(2)
         m.Pos2.Y = posdata(3)
-        Dim area As Single
-        ' Signed product. For example, (0,0)-(910,1820) gives 1656200. If the second point lies
-        ' left of or below the first, the result is negative.
-        area = (posdata(2) - posdata(0)) * (posdata(3) - posdata(1))
         RectMemberDataSet(m_selecmem, kaiindex, m_selcmemindex, m)
         MemberSort(m_selecmem, g_curkai)
         data = m.SaveData
         Dim redohist As String = m_selecmem & "/" & g_curkai & "/" & data
         taoundoredo.UndoRedoAdd(("def:" & undohist & vbCrLf & redohist))
-        data = m.PosData & "," & area.ToString("0.0000")
-        data += ",矩" & (m_selcmemindex + 1).ToString
-
-
-        TaoListView1.DataEdit(data, m_view1selectindex)
         Call OneMemberDraw(m_selcmemindex)
     End Sub
 
@@ -1020,16 +1005,11 @@ Public Class Frmpos
         m.Pos1.Y = posdata(1)
         m.Pos2.X = posdata(2)
         m.Pos2.Y = posdata(3)
-        Dim area As Single
-        area = (posdata(2) - posdata(0)) * (posdata(3) - posdata(1))
         LoadMemberDataSet(m_selecmem, kaiindex, m_selcmemindex, m)
         Call MemberSort(m_selecmem, g_curkai)
         data = m.SaveData
         Dim redohist As String = m_selecmem & "/" & g_curkai & "/" & data
         taoundoredo.UndoRedoAdd(("def:" & undohist & vbCrLf & redohist))
-        data = m.PosData & "," & area.ToString("0.0000")
-        data += ",矩" & (m_selcmemindex + 1).ToString
-        TaoListView1.DataEdit(data, m_view1selectindex)
         Call OneMemberDraw(m_selcmemindex)
     End Sub
 
@@ -1054,16 +1034,11 @@ Public Class Frmpos
         msav.Pos1.Y = posdata(1)
         msav.Pos2.X = posdata(2)
         msav.Pos2.Y = posdata(3)
-        Dim length As Single
-        length = zenteNix.taovalue.PointPointLength(posdata(0), posdata(1), posdata(2), posdata(3))
         LoadMemberDataSet(m_selecmem, kaiindex, m_selcmemindex, msav)
         Call MemberSort(m_selecmem, g_curkai)
         data = msav.SaveData
         Dim redohist As String = m_selecmem & "/" & g_curkai & "/" & data
         taoundoredo.UndoRedoAdd(("def:" & undohist & vbCrLf & redohist))
-        ' Line rows carry no tag. This keeps the PosData,length layout that LineData produces.
-        data = msav.PosData & "," & length.ToString("0.0000")
-        TaoListView1.DataEdit(data, m_view1selectindex)
         Call OneMemberDraw(m_selcmemindex)
     End Sub
 
