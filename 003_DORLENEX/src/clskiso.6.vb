@@ -243,11 +243,11 @@ NEXTSTEP:
             Dim width As Single = .width / 1000
             Dim stress As Single
             valide = fe - kisoweight
-            fe = valide / width
+            fe = valide
             .area = To45Adust(.length * width, 3)
-            ' glweight here already contains the upstand weight added by NunoDataSet, and it is
-            ' not scaled by g_kisofalph, so this must run after NunoDataSet.
-            stress = glweight / .area
+            ' glweight here already contains the upstand weight added by NunoDataSet, so this must
+            ' run after NunoDataSet; as there, only the column load is scaled by g_kisofalph.
+            stress = ((glweight - g_nunokisowei * .length) * g_kisofalph + g_nunokisowei * .length) / .area
             .stress = stress
             .ratio = stress / fe
         End With
@@ -880,7 +880,7 @@ NEXTSTEP:
         ans1 = ans1 & " / " & width.ToString("0.000") & " = "
         area = nuno.length * width
         nuno.area = area
-        nuno.stress = nuno.glweight / area                                   '曲げモーメント計算用に使用する
+        nuno.stress = valide / area                                          '曲げモーメント計算用に使用する
         ans1 = ans1 & nuno.stress.ToString("0.00") & " kN/㎡"
         '有効地耐力算定
         valide = NunoValideFe()

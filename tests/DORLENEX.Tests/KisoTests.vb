@@ -39,6 +39,8 @@ Public Class KisoTests
     ''' σ = (N × 1.1 + 1.44 × L) / (L × 0.5), N the columns on the beam (ends halved).
     ''' Base bar: L = (500 − 150) / 20 = 17.5 cm, M = σ/100 × 17.5² / 2, d = (180 − 70) / 10 = 11 cm,
     ''' ft = 195 / 10 (SD295A long term): for any σ below about 290 kN/㎡ at stays under 2.36 c㎡ → D10@300.
+    ''' An edit, undo or redo recalculates the row (NunoReCalc) and the print writes its σe line by the
+    ''' same rule.
     ''' </summary>
     <Fact>
     Public Sub StripFootingOfSampleWallLineWorkedByHand()
@@ -59,6 +61,10 @@ Public Class KisoTests
             Dim sigma As Single = (n * 1.1F + 1.44F * len) / (len * 0.5F)
             Assert.Equal(sigma, nuno.stress, 2)
             Assert.Equal("D10@300", lv.GetSubItemData(i, lv.SubTextIndex("底版配筋")))
+            kiso.NunoReCalc(i)
+            Assert.Equal(sigma, kiso.NunoData(i).stress, 2)
+            Assert.Equal(sigma / kiso.NunoValideFe(), kiso.NunoData(i).ratio, 4)
+            Assert.Contains(" / 0.500 = " & sigma.ToString("0.00") & " kN/㎡", kiso.NunoDataAns(i))
         End Using
     End Sub
 
