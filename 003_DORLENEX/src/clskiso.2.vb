@@ -740,7 +740,7 @@ Partial Public Class clskiso
                 stress = m_clsslab.Slab4PinStress(root, frot, wei)
         End Select
 
-        str = BetaAtCalc(str, stress)
+        str = BetaAtCalc(str, stress, betadat.based)
         Return str
     End Function
 End Class

@@ -13,7 +13,7 @@ Imports cyvaRia.CTaoListview.ItemData
 Partial Public Class clskiso
     Implements IDisposable
 
-    Private Function BetaAtCalc(ByVal s As String, ByRef stress As clsslab.SlabStress) As String
+    Private Function BetaAtCalc(ByVal s As String, ByRef stress As clsslab.SlabStress, ByVal based As Single) As String
         Dim i As Integer
         Dim ds As Single   'ベタ基礎の有効せい D c㎝
         Dim dst1, dst2 As Single   'ベタ基礎の有効せい dxy c㎝
@@ -23,9 +23,9 @@ Partial Public Class clskiso
         Dim mo As Single
         Dim mm As String   '出力モーメント表示
 
-        ' g_betad and the cover distances are in mm; dividing by 10 gives cm for the printed
-        ' depths and for the at formula.
-        ds = g_betad / 10.0F
+        ' The panel's own thickness and the cover distances are in mm; dividing by 10 gives cm for
+        ' the printed depths and for the at formula.
+        ds = based / 10.0F
         dst1 = ds - m_dt1 / 10.0F   'dt1上側筋　ベタ有効せい
         dst2 = ds - m_dt2 / 10.0F   'dt2下側筋　ベタ有効せい
 
@@ -58,11 +58,11 @@ Partial Public Class clskiso
                     ' the upper-bar depth dst1, and the chosen depth scales at directly.
                     k = dst2    'Mx1
                 Case 1
-                    mo = stress.my1
-                    k = dst1    'My1
-                Case 2
                     mo = stress.mx2
                     k = dst2    'Mx2
+                Case 2
+                    mo = stress.my1
+                    k = dst1    'My1
                 Case 3
                     mo = stress.my2
                     k = dst1    'My2
