@@ -513,6 +513,7 @@ Partial Public Class clskiso
         End If
 
         ss = ""
+        Dim selfw As Single = totalw
         ' Extra loads are added only when their box is checked and the value is positive.
         If g_kiso1fcheck = 1 AndAlso g_kiso1fwei > 0.0F Then
             s = s & "1F床荷重　   R = " & g_kiso1fwei.ToString(sw) & " kN/m^2" & vbCrLf
@@ -533,7 +534,7 @@ Partial Public Class clskiso
             If ss <> "" Then
                 '１階自重以外に荷重がある場合
             End If
-            s = s & "単位面積当り基礎自重　" & totalw.ToString(sw)
+            s = s & "単位面積当り基礎自重　" & selfw.ToString(sw)
             If ss <> "" Then
                 s = s & " + " & ss & " = "
             End If

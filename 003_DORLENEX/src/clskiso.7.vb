@@ -747,7 +747,6 @@ Partial Public Class clskiso
 
         If g_kisotypeindex = 1 Then
             ekisu = NunoValideFeSiki()
-            str &= g_nunoweisiki
         Else
             ekisu = BetaValideFeSiki()
             str &= g_betaweisiki

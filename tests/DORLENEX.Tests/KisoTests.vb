@@ -40,7 +40,7 @@ Public Class KisoTests
     ''' Base bar: L = (500 − 150) / 20 = 17.5 cm, M = σ/100 × 17.5² / 2, d = (180 − 70) / 10 = 11 cm,
     ''' ft = 195 / 10 (SD295A long term): for any σ below about 290 kN/㎡ at stays under 2.36 c㎡ → D10@300.
     ''' An edit, undo or redo recalculates the row (NunoReCalc) and the print writes its σe line by the
-    ''' same rule.
+    ''' same rule. The self-weight line adds the 1F floor load to the foundation's own weight.
     ''' </summary>
     <Fact>
     Public Sub StripFootingOfSampleWallLineWorkedByHand()
@@ -65,6 +65,12 @@ Public Class KisoTests
             Assert.Equal(sigma, kiso.NunoData(i).stress, 2)
             Assert.Equal(sigma / kiso.NunoValideFe(), kiso.NunoData(i).ratio, 4)
             Assert.Contains(" / 0.500 = " & sigma.ToString("0.00") & " kN/㎡", kiso.NunoDataAns(i))
+            Dim ws As String = ""
+            Dim w As Single = kiso.NunoKisoWeight(ws)
+            kiso.g_kiso1fcheck = 1
+            kiso.g_kiso1fwei = 1.9F
+            kiso.NunoKisoWeight(ws)
+            Assert.Contains("単位面積当り基礎自重　" & w.ToString("0.00") & " + 1.90 = " & (w + 1.9F).ToString("0.00"), ws)
         End Using
     End Sub
 
