@@ -514,7 +514,7 @@ Public Class clstaoproject
         Return Join(ary, ",")
     End Function
     Private Function GeneTab7Key() As String
-        Dim ary As String() = {"KISODIM", "KISODIMBETA", "KISOCALC", "KISO", "KISOCS", "KISOF", "CONCRETE", "STEELBAR", "FGBAR", "BASEBAR", "SHEARBAR", "KISOCUSTOMBETA", "KISOCUSTOMVT", "KISOCUSTOMNUNO", "KISONUNOWIDTH", "KISOHENSIN", "KISOCUSTOMFG"}
+        Dim ary As String() = {"KISODIM", "KISODIMBETA", "KISOCALC", "KISO", "KISOCS", "KISOF", "CONCRETE", "STEELBAR", "FGBAR", "BASEBAR", "SHEARBAR", "BARINDEX", "KISOCUSTOMBETA", "KISOCUSTOMVT", "KISOCUSTOMNUNO", "KISONUNOWIDTH", "KISOHENSIN", "KISOCUSTOMFG"}
         Return Join(ary, ",")
     End Function
     Private Function GeneTab8Key() As String
@@ -847,7 +847,7 @@ Public Class clstaoproject
                 g_clskiso.ShearBarSet(dlist)
 
             Case "BARINDEX"
-                g_clskiso.KisoBarSet(dlist)
+                g_clskiso.KisoBarSet(Split(dlist(0), ","))
             Case "KISOCUSTOMNUNO"
                 g_clskiso.CustomNuno = dlist
             Case "KISONUNOWIDTH"

@@ -75,9 +75,40 @@ Partial Public Class frmkiso
             m_nunominwidth = .g_nunot
         End With
         NunoListSet()
+        Dim betamark As List(Of Integer) = CustomBetaVtSet()
         TaoListViewBeta.TaoDataSet(g_appdata.g_clskiso.GetBetaData())
+        For Each i As Integer In betamark
+            TaoListViewBeta.TaoCheckedMark(i, True)
+        Next
         txtbetaans.Text = ""
     End Sub
+
+    ''' <summary>
+    ''' 保存されたユーザー変更行(ベタ基礎の底版厚・地中梁の断面)を計算データに戻す。
+    ''' 行は布基礎と同じく位置(軸名)で照合する。戻り値は印を付けるベタ基礎の行
+    ''' </summary>
+    Private Function CustomBetaVtSet() As List(Of Integer)
+        Dim betamark As New List(Of Integer)
+        With g_appdata.g_clskiso
+            For Each s As String In .CustomBeta
+                Dim c() As String = Split(s, ",")
+                For i As Integer = 0 To .BetaDataCount - 1
+                    If String.Join(",", c, 0, 4) = String.Join(",", Split(.BetaPropData(i).ListViewData, ","), 0, 4) Then
+                        .BetaPropSet(i, taovalue.taoCSng(c(7)))
+                        betamark.Add(i)
+                    End If
+                Next
+            Next
+            For Each s As String In .CustomVt
+                Dim c() As String = Split(s, ",")
+                Dim n As Integer = CInt(c(0)) - 1
+                If String.Join(",", c, 0, 5) = String.Join(",", Split(.NunoData(n).ListViewData, ","), 0, 5) Then
+                    .GerdPropSet(n, taovalue.taoCSng(c(5)), taovalue.taoCSng(c(6)), taovalue.taoCSng(c(7)))
+                End If
+            Next
+        End With
+        Return betamark
+    End Function
 
     ''' <summary>
     ''' 布基礎一覧のチェック行(ユーザー変更行)を保存する

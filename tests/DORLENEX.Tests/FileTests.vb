@@ -62,6 +62,8 @@ Public Class FileTests
         Dim colms As Integer = CountColm(taowood4.TaoMember.HASIRA)
         Dim walls As Integer = CountLine(taowood4.TaoMember.EWALL)
         Assert.True(colms > 0 AndAlso walls > 0)
+        taowood4.g_appdata.g_clskiso.g_fgbarindex = 3       ' foundation 主筋 2-D13, ベース配筋 D10@200
+        taowood4.g_appdata.g_clskiso.g_basebarindex = 2
 
         Dim saved As String = Path.Combine(dir, "saved.twh")
         Assert.True(taowooddata.ProjectSave(saved, ".twh"))
@@ -73,6 +75,8 @@ Public Class FileTests
         Assert.Equal(ewallspec, taowood4.g_appdata.g_clsewall.Count)
         Assert.Equal(colms, CountColm(taowood4.TaoMember.HASIRA))
         Assert.Equal(walls, CountLine(taowood4.TaoMember.EWALL))
+        Assert.Equal(3, taowood4.g_appdata.g_clskiso.g_fgbarindex)
+        Assert.Equal(2, taowood4.g_appdata.g_clskiso.g_basebarindex)
     End Sub
 
     <Fact>

@@ -79,6 +79,9 @@ Public Class KisoTests
     ''' the outline → 4 edges pinned (type 5): Mx1 = 0, My2 = w × Lx² / 27 with the short span Lx = 5.46.
     ''' (The panel search walks the floor-1 beams in the program's sorted order, Y beams first, each
     ''' beam running to the next crossing beam.)
+    ''' A custom row (the panel's own thickness 200 and a footing beam's own section), as read from the
+    ''' house file, comes back when the form calculates (its Load does so); the bars use that thickness,
+    ''' each line's at under its own moment.
     ''' </summary>
     <Fact>
     Public Sub SlabPanelMomentOfSampleHouse()
@@ -92,6 +95,18 @@ Public Class KisoTests
             kiso.BetaStress(0, stress)
             Assert.Equal(0.0F, stress.mx1)
             Assert.Equal(w * 5.46F * 5.46F / 27, stress.my2, 3)
+            Dim f() As String = Split(kiso.BetaPropData(0).ListViewData, ",")
+            f(7) = "200"
+            kiso.CustomBeta = {Join(f, ",")}
+            kiso.CustomVt = {String.Join(",", Split(kiso.NunoData(0).ListViewData, ","), 0, 5) & ",200,700,500"}
+            frm.KisoCalc()
+            Assert.Equal("200", lv.GetSubItemData(0, lv.SubTextIndex("底版厚(mm)")))
+            Assert.Equal(1, lv.TaoCheckedDataes.Length)
+            Assert.Equal(200.0F, kiso.gerdtype(kiso.NunoData(0).kisofgtype).gerdb)
+            Dim lines() As String = Split(kiso.BetaStress(0, stress), vbCrLf)
+            Assert.Contains("底版 D = 20.0cm", lines(1))
+            Dim k As Integer = Array.FindIndex(lines, Function(t) t.Contains("Mx2"))
+            Assert.StartsWith("　at = " & (stress.mx2 * 100).ToString("0.0") & " /", lines(k + 1))
         End Using
     End Sub
 
