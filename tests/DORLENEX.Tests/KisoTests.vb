@@ -39,6 +39,8 @@ Public Class KisoTests
     ''' σ = (N × 1.1 + 1.44 × L) / (L × 0.5), N the columns on the beam (ends halved).
     ''' Base bar: L = (500 − 150) / 20 = 17.5 cm, M = σ/100 × 17.5² / 2, d = (180 − 70) / 10 = 11 cm,
     ''' ft = 195 / 10 (SD295A long term): for any σ below about 290 kN/㎡ at stays under 2.36 c㎡ → D10@300.
+    ''' An edit, undo or redo recalculates the row (NunoReCalc) and the print writes its σe line by the
+    ''' same rule. The self-weight line adds the 1F floor load to the foundation's own weight.
     ''' </summary>
     <Fact>
     Public Sub StripFootingOfSampleWallLineWorkedByHand()
@@ -59,6 +61,16 @@ Public Class KisoTests
             Dim sigma As Single = (n * 1.1F + 1.44F * len) / (len * 0.5F)
             Assert.Equal(sigma, nuno.stress, 2)
             Assert.Equal("D10@300", lv.GetSubItemData(i, lv.SubTextIndex("底版配筋")))
+            kiso.NunoReCalc(i)
+            Assert.Equal(sigma, kiso.NunoData(i).stress, 2)
+            Assert.Equal(sigma / kiso.NunoValideFe(), kiso.NunoData(i).ratio, 4)
+            Assert.Contains(" / 0.500 = " & sigma.ToString("0.00") & " kN/㎡", kiso.NunoDataAns(i))
+            Dim ws As String = ""
+            Dim w As Single = kiso.NunoKisoWeight(ws)
+            kiso.g_kiso1fcheck = 1
+            kiso.g_kiso1fwei = 1.9F
+            kiso.NunoKisoWeight(ws)
+            Assert.Contains("単位面積当り基礎自重　" & w.ToString("0.00") & " + 1.90 = " & (w + 1.9F).ToString("0.00"), ws)
         End Using
     End Sub
 
@@ -67,6 +79,9 @@ Public Class KisoTests
     ''' the outline → 4 edges pinned (type 5): Mx1 = 0, My2 = w × Lx² / 27 with the short span Lx = 5.46.
     ''' (The panel search walks the floor-1 beams in the program's sorted order, Y beams first, each
     ''' beam running to the next crossing beam.)
+    ''' A custom row (the panel's own thickness 200 and a footing beam's own section), as read from the
+    ''' house file, comes back when the form calculates (its Load does so); the bars use that thickness,
+    ''' each line's at under its own moment.
     ''' </summary>
     <Fact>
     Public Sub SlabPanelMomentOfSampleHouse()
@@ -80,6 +95,18 @@ Public Class KisoTests
             kiso.BetaStress(0, stress)
             Assert.Equal(0.0F, stress.mx1)
             Assert.Equal(w * 5.46F * 5.46F / 27, stress.my2, 3)
+            Dim f() As String = Split(kiso.BetaPropData(0).ListViewData, ",")
+            f(7) = "200"
+            kiso.CustomBeta = {Join(f, ",")}
+            kiso.CustomVt = {String.Join(",", Split(kiso.NunoData(0).ListViewData, ","), 0, 5) & ",200,700,500"}
+            frm.KisoCalc()
+            Assert.Equal("200", lv.GetSubItemData(0, lv.SubTextIndex("底版厚(mm)")))
+            Assert.Equal(1, lv.TaoCheckedDataes.Length)
+            Assert.Equal(200.0F, kiso.gerdtype(kiso.NunoData(0).kisofgtype).gerdb)
+            Dim lines() As String = Split(kiso.BetaStress(0, stress), vbCrLf)
+            Assert.Contains("底版 D = 20.0cm", lines(1))
+            Dim k As Integer = Array.FindIndex(lines, Function(t) t.Contains("Mx2"))
+            Assert.StartsWith("　at = " & (stress.mx2 * 100).ToString("0.0") & " /", lines(k + 1))
         End Using
     End Sub
 
