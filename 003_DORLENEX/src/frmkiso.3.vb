@@ -202,7 +202,7 @@ Partial Public Class frmkiso
             frm.CancelButton = cancel
             If frm.ShowDialog(owner) <> DialogResult.OK Then Return Nothing
             Dim rtn As New List(Of String)
-            For Each s As String In Split(txt.Text, vbCrLf)
+            For Each s As String In txt.Lines
                 If s.Trim <> "" Then rtn.Add(s.Trim)
             Next
             Return rtn.ToArray
