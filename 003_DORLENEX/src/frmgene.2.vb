@@ -111,7 +111,8 @@ Partial Public Class frmgene
         For i As Integer = 0 To m_gene.g_ezone.Count - 1
             cmbEzone.Items.Add(m_gene.g_ezone(i))
         Next
-        m_combbox = {cmbdesigner, cmbLicence, cmbstructure, cmbKaisuu, cmbEzone, cmbWzone, cmbVo, cmbNote, cmbWoodM, cmbWoodName, cmbKiso}
+        m_combbox = {cmbdesigner, cmbLicence, cmbstructure, cmbKaisuu, cmbEzone, cmbWzone, cmbVo, cmbNote, cmbWoodM, cmbWoodName, cmbKiso,
+                      cmbKisoF, cmbConcrete, cmbBar, cmbMainBar, cmbBaseBar, cmbshearbar}
         taoeventhandler.ComboBoxEventHandler(m_combbox)
         m_combbox = {cmbLicence, cmbstructure, cmbKaisuu, cmbEzone, cmbWzone, cmbVo, cmbKiso}
     End Sub

@@ -77,7 +77,8 @@ Partial Public Class frmgene
         txtWoodFb.Text = w.WoodFb(i).ToString("0.00")
         txtWoodFs.Text = w.WoodFs(i).ToString("0.00")
         txtWoodFm.Text = w.WoodFm(i).ToString("0.00")
-        txtWoodYoung.Text = (w.WoodYoung(i) / 1000).ToString("0.00")
+        ' WoodYoung は N/cm2（N/mm2 の100倍）
+        txtWoodYoung.Text = (w.WoodYoung(i) / 100 / 1000).ToString("0.00")
     End Sub
 
     Private Sub TaoListView1_TaoAddClick(sender As Object, e As EventArgs) Handles TaoListView1.TaoAddClick
@@ -178,37 +179,78 @@ Partial Public Class frmgene
         If btn Is cmdlledit Then
             m_gene.g_liveload.Add(lines)
         ElseIf btn Is cmdkisofedit Then
-            k.KisoFValueSet(lines) : TabKiso()
+            k.KisoFValueSet(lines) : KisoComboSet(cmbKisoF, k.KisoFAllData, k.g_kisofindex)
         ElseIf btn Is cmdconcreteedit Then
-            k.ConcreteSet(lines)
+            k.ConcreteSet(lines) : KisoComboSet(cmbConcrete, k.ConcreteAllData, k.g_concretindex)
         ElseIf btn Is cmdsteelbaredit Then
-            k.SteelBarSet(lines)
+            k.SteelBarSet(lines) : KisoComboSet(cmbBar, k.BarAllData, k.g_barindex)
         ElseIf btn Is cmdfgbaredit Then
-            k.FgBarSet(lines)
+            k.FgBarSet(lines) : KisoComboSet(cmbMainBar, k.FGbarAllData, k.g_fgbarindex)
         Else
-            k.BaseBarSet(lines)
+            k.BaseBarSet(lines) : KisoComboSet(cmbBaseBar, k.BaseBarAllData, k.g_basebarindex)
         End If
         m_gene.g_modify = True
     End Sub
 
+    ''' <summary>
+    ''' 基礎の設計（frmkiso）と同じプロジェクトの値を出す。材料の番号は 1 から
+    ''' </summary>
     Private Sub TabKiso()
         Dim k As clskiso = m_gene.g_clskiso
-        cmbKisoF.Items.Clear()
-        For i As Integer = 0 To k.KisoFCount - 1
-            cmbKisoF.Items.Add(k.KisoFName(i))
-        Next
-        If k.g_kisofindex - 1 < cmbKisoF.Items.Count Then cmbKisoF.SelectedIndex = k.g_kisofindex - 1
+        KisoComboSet(cmbKisoF, k.KisoFAllData, k.g_kisofindex)
+        KisoComboSet(cmbConcrete, k.ConcreteAllData, k.g_concretindex)
+        KisoComboSet(cmbBar, k.BarAllData, k.g_barindex)
+        KisoComboSet(cmbMainBar, k.FGbarAllData, k.g_fgbarindex)
+        KisoComboSet(cmbBaseBar, k.BaseBarAllData, k.g_basebarindex)
+        KisoComboSet(cmbshearbar, k.ShearBarAllData, k.g_shearbarindex)
+        txtKisoB.Text = k.g_nunob.ToString : txtKisoBd.Text = k.g_nunod.ToString : txtKisoTb.Text = k.g_nunot.ToString
+        txtKisoNh.Text = k.g_nunof.ToString : txtKisoTh.Text = k.g_nunoh.ToString : txtKisoGmh.Text = k.g_nunogmh.ToString
+        txtBetaMh.Text = k.g_betagl.ToString : txtBetaD.Text = k.g_betad.ToString : txtBetaTb.Text = k.g_betagb.ToString
+        txtBetaTh.Text = k.g_betagh.ToString : txtBetaFh.Text = k.g_betafh.ToString : txtBeta3W.Text = k.g_betab.ToString
+        txtBetaGmh.Text = k.g_betagmh.ToString
+        txtKisoFactor.Text = k.g_kisofalph.ToString
+        chkKisoWeight.Checked = k.g_kisoweicheck = 1
+        chkKisoBousitu.Checked = k.g_kisowccheck = 1
+        txtBousitu.Text = k.g_kisowcwei.ToString
+        chkVtFGCalcType.Checked = k.g_kisovtcheck = 1
+        ' 転倒モーメントによる短期接地圧の検討（g_kisoshortfe 0=省略 1,2=検討 -1=未設定）
+        chkKisoTM.Checked = k.g_kisoshortfe > 0
         chk1FLoad.Checked = k.g_kiso1fcheck = 1
         txt1FLoad.Text = k.g_kiso1fwei.ToString("0.00")
         ' 1=布基礎 2=ベタ基礎
         cmbKiso.SelectedIndex = If(k.g_kisotypeindex = 2, 1, 0)
     End Sub
 
+    Private Sub KisoComboSet(cmb As ComboBox, items As Array, index As Integer)
+        cmb.Items.Clear()
+        For Each item As Object In items
+            cmb.Items.Add(item)
+        Next
+        If index - 1 < cmb.Items.Count Then cmb.SelectedIndex = index - 1
+    End Sub
+
     Private Sub ProjectKiso()
         Dim k As clskiso = m_gene.g_clskiso
+        k.g_nunob = taoCSng(txtKisoB.Text) : k.g_nunod = taoCSng(txtKisoBd.Text) : k.g_nunot = taoCSng(txtKisoTb.Text)
+        k.g_nunof = taoCSng(txtKisoNh.Text) : k.g_nunoh = taoCSng(txtKisoTh.Text) : k.g_nunogmh = taoCSng(txtKisoGmh.Text)
+        k.g_betagl = taoCSng(txtBetaMh.Text) : k.g_betad = taoCSng(txtBetaD.Text) : k.g_betagb = taoCSng(txtBetaTb.Text)
+        k.g_betagh = taoCSng(txtBetaTh.Text) : k.g_betafh = taoCSng(txtBetaFh.Text) : k.g_betab = taoCSng(txtBeta3W.Text)
+        k.g_betagmh = taoCSng(txtBetaGmh.Text)
+        ' 地中梁の断面は上の寸法から
         k.KisoTypeGerdSet(cmbKiso.SelectedIndex + 1)
         k.g_kisotype = cmbKiso.Text
         If cmbKisoF.SelectedIndex >= 0 Then k.g_kisofindex = cmbKisoF.SelectedIndex + 1
+        If cmbConcrete.SelectedIndex >= 0 Then k.g_concretindex = cmbConcrete.SelectedIndex + 1
+        If cmbBar.SelectedIndex >= 0 Then k.g_barindex = cmbBar.SelectedIndex + 1
+        If cmbMainBar.SelectedIndex >= 0 Then k.g_fgbarindex = cmbMainBar.SelectedIndex + 1
+        If cmbBaseBar.SelectedIndex >= 0 Then k.g_basebarindex = cmbBaseBar.SelectedIndex + 1
+        If cmbshearbar.SelectedIndex >= 0 Then k.g_shearbarindex = cmbshearbar.SelectedIndex + 1
+        k.g_kisofalph = taoCSng(txtKisoFactor.Text)
+        k.g_kisoweicheck = If(chkKisoWeight.Checked, 1, 0)
+        k.g_kisowccheck = If(chkKisoBousitu.Checked, 1, 0)
+        k.g_kisowcwei = taoCSng(txtBousitu.Text)
+        k.g_kisovtcheck = If(chkVtFGCalcType.Checked, 1, 0)
+        If chkKisoTM.Checked <> (k.g_kisoshortfe > 0) Then k.g_kisoshortfe = If(chkKisoTM.Checked, 1, 0)
         k.g_kiso1fcheck = If(chk1FLoad.Checked, 1, 0)
         k.g_kiso1fwei = taoCSng(txt1FLoad.Text)
     End Sub
@@ -222,6 +264,16 @@ Partial Public Class frmgene
         grpBoxBeta.Visible = (index = 1)
         grpboxNuno.Visible = (index <> 1)
         If index = 1 Then chk1FLoad.Checked = True
+    End Sub
+
+    ''' <summary>
+    ''' 基礎・地盤説明追加コメント（基礎の設計のコメントと同じ）。1 行で保存する
+    ''' </summary>
+    Private Sub cmdKisoComment_Click(sender As Object, e As EventArgs) Handles cmdKisoComment.Click
+        Dim lines() As String = frmkiso.KisoMaterialEdit(cmdKisoComment.Text, {m_gene.g_clskiso.g_kisocomment}, Me)
+        If lines Is Nothing Then Return
+        m_gene.g_clskiso.g_kisocomment = Join(lines, " ")
+        m_gene.g_modify = True
     End Sub
 #End Region
 
