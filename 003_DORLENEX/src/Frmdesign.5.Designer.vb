@@ -1472,6 +1472,7 @@ Partial Class Frmdesign
         pnlbutton.Controls.Add(Me.butOK)
         Me.AcceptButton = Me.butOK
         Me.CancelButton = Me.butCancel
+        Me.butCancel.DialogResult = System.Windows.Forms.DialogResult.None
         Me.ClientSize = New System.Drawing.Size(820, 600)
         Me.Controls.Add(Me.TabControl1)
         Me.Controls.Add(pnlbutton)
