@@ -157,9 +157,14 @@ Public Class frmfileselect
                 TaoListView1.TaoWarnigMsg(fname & " が見つかりません")
                 Exit Sub
             End If
-            ' 初期フォルダー以外から選んだ時は参考フォルダーに登録する
-            Dim folder As String = IO.Path.GetDirectoryName(fname)
-            If folder <> m_initdir Then taoinifile.SankouFolderAdd(folder)
+            ' 初期フォルダー以外から選んだ時は参考フォルダーに登録する（登録済みなら登録しない）。
+            ' 区切りが / でも \ でも、相対で登録されていても同じフォルダーとして比べる
+            Dim folder As String = IO.Path.GetFullPath(IO.Path.GetDirectoryName(fname))
+            Dim known As New List(Of String)
+            For Each f As String In taoinifile.SankouFolderList().Concat({m_initdir})
+                If f <> "" Then known.Add(IO.Path.GetFullPath(f).TrimEnd(IO.Path.DirectorySeparatorChar))
+            Next
+            If Not known.Contains(folder.TrimEnd(IO.Path.DirectorySeparatorChar)) Then taoinifile.SankouFolderAdd(folder)
         End If
         m_filename = fname
         m_filememo = txtmemo.Text
