@@ -8,7 +8,10 @@ Imports DORLENEX
 ''' </summary>
 Public Class GeneTests
 
-    Private Shared Sub OpenSample()
+    Private Shared Sub OpenSample(Optional folder As String = "sample", Optional name As String = "sample_2.twh")
+        ' the main window first, with no house open, as CalcTests.OpenSample does (the form's Load asks it for the font)
+        taowood4.g_appdata = Nothing
+        taoerrcheck.ErrclsInit()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
         taowood4.g_apppath = dir
@@ -16,7 +19,7 @@ Public Class GeneTests
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
         Dim f As String = ""
         Do While d IsNot Nothing
-            f = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
+            f = Path.Combine(d, "003_DORLENEX", "src", folder, name)
             If File.Exists(f) Then Exit Do
             d = Path.GetDirectoryName(d)
         Loop
@@ -61,6 +64,27 @@ Public Class GeneTests
         Assert.Equal(floors, taowood4.g_kaisuu)
         Assert.Equal(md, taowood4.g_module)
         Assert.False(taowood4.g_appdata.g_modify)
+    End Sub
+
+    ''' <summary>
+    ''' A new house from the J-WOOD template: OK without touching anything changes nothing, neither the
+    ''' general lines (the zone lines are as the form writes them) nor the foundation values the
+    ''' 基礎 tab fills and keeps.
+    ''' </summary>
+    <Fact>
+    Public Sub OkWithoutChangesLeavesANewHouseAsRead()
+        OpenSample("database", "sample_2.twi")
+        Dim p As clstaoproject = taowood4.g_appdata
+        Dim before As String = p.GeneSaveData() & p.g_clskiso.KisoDimentionData() & p.g_clskiso.KisoCalcData()
+        Using frm As New frmgene
+            frm.m_gene = p
+            frm.GeneEditType = 1
+            frm.Show()
+            frm.mnuFileOK.PerformClick()
+            Assert.Equal(DialogResult.OK, frm.Result)
+        End Using
+        Assert.Equal(before, p.GeneSaveData() & p.g_clskiso.KisoDimentionData() & p.g_clskiso.KisoCalcData())
+        Assert.False(p.g_modify)
     End Sub
 
 End Class

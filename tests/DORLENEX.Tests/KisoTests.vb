@@ -97,4 +97,23 @@ Public Class KisoTests
         Assert.True(Split(s, vbCrLf).Length >= 3)
         Assert.Equal("長期柱軸力：" & String.Join(" + ", terms) & " = 168.168 kN", s.Replace(vbCrLf, ""))
     End Sub
+
+    ''' <summary>
+    ''' The material editor (積載荷重 and the foundation materials): a row added with Enter, a bare LF
+    ''' in the multiline box, is a row of its own.
+    ''' </summary>
+    <Fact>
+    Public Sub MaterialEditorKeepsARowAddedWithEnter()
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If f Is Nothing Then Return
+                               t.Stop()
+                               f.Controls.OfType(Of TextBox).First.Text = "SD295A,295" & vbLf & "SD345,345"
+                               f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                           End Sub
+        t.Start()
+        Assert.Equal({"SD295A,295", "SD345,345"}, frmkiso.KisoMaterialEdit("鉄筋の種類", {"SD295A,295"}, Nothing))
+    End Sub
+
 End Class
