@@ -82,14 +82,21 @@ Partial Public Class frmgene
             WarningMsgShow(msg, "一般事項設定", "", Me)
             Exit Sub
         End If
-        Dim before As String = m_gene.GeneSaveData() & m_gene.g_projectmemo
+        Dim before As String = m_gene.GeneSaveData() & m_gene.g_projectmemo & KisoSaveText()
         ProjectDataSet()
-        If before <> m_gene.GeneSaveData() & m_gene.g_projectmemo Then m_modify = True
+        If before <> m_gene.GeneSaveData() & m_gene.g_projectmemo & KisoSaveText() Then m_modify = True
         If m_modify = True Then m_gene.g_modify = True
         m_Return = DialogResult.OK
         m_close = True
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' 基礎タブの値（保存する形）。変更の有無を見るため
+    ''' </summary>
+    Private Function KisoSaveText() As String
+        Return m_gene.g_clskiso.KisoDimentionData() & m_gene.g_clskiso.KisoCalcData()
+    End Function
 
     Private Sub mnuFileCancel_Click(sender As Object, e As EventArgs) Handles mnuFileCancel.Click
         m_Return = DialogResult.Cancel
