@@ -24,14 +24,14 @@ Partial Public Module taowood4
     End Function
     ''' <summary>
     ''' Paired members lie nine enum values apart. Members for which Plus3Member is true map up by
-    ''' 9, values from MOYA up to but not including _MEMMAX map down by 9, and anything else maps to
+    ''' 9, values from EYUKA3 up to but not including _MEMMAX map down by 9, and anything else maps to
     ''' itself. member is ByRef but is never assigned here.
     ''' </summary>
     Friend Function PareMember(ByRef member As TaoMember) As TaoMember
 
         If Plus3Member(member) Then
             PareMember = member + 9
-        ElseIf member >= TaoMember.MOYA _
+        ElseIf member >= TaoMember.EYUKA3 _
             And member < _MEMMAX Then
             PareMember = member - 9
 

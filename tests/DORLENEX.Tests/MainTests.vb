@@ -74,4 +74,14 @@ Public Class MainTests
             taowood4.g_appdata.g_modify = False
     End Sub
 
+    <Fact>
+    Public Sub MemberButtonsDrawTheirOwnMemberPolygonTwinsTheirBase()
+        ' TaoMemberDrawTool draws PareMember of the clicked button: purlin and strut are their own
+        ' parents; only the polygon twins (nine above EYUKA to KAIDAN) go down by nine
+        Assert.Equal(taowood4.TaoMember.MOYA, taowood4.PareMember(taowood4.TaoMember.MOYA))
+        Assert.Equal(taowood4.TaoMember.TUKA, taowood4.PareMember(taowood4.TaoMember.TUKA))
+        Assert.Equal(taowood4.TaoMember.EYUKA, taowood4.PareMember(taowood4.TaoMember.EYUKA3))
+        Assert.Equal(taowood4.TaoMember.KAIDAN, taowood4.PareMember(taowood4.TaoMember.KAIDAN3))
+    End Sub
+
 End Class
