@@ -329,6 +329,7 @@ Partial Public Class Taomainin
         memyane.Visible = (hinshu And g_curkai > 1)
         memmoya.Visible = (hinshu And g_curkai > 1)
         memtuka.Visible = (hinshu And g_curkai > 1)
+        MixMemberEnabled()
 
         ' This runs last, so the always-visible members cannot be left hidden by the lines above.
         MemberVisibleTrue()
