@@ -136,6 +136,9 @@ Public Class frmXYcheck
     End Sub
 
     Private Sub PosSet(kaiindex As Integer)
+        PosDataArraySet(kaiindex + 1)
+        g_posxarray(kaiindex + 1).Sort()
+        g_posyarray(kaiindex + 1).Sort()
         PosXset(kaiindex)
         PosYset(kaiindex)
 
@@ -143,13 +146,13 @@ Public Class frmXYcheck
 
     Private Sub PosXset(kaiindex As Integer)
         If kaiindex < 0 Then Exit Sub
-        Dim mcnt As Integer = g_posxarray(kaiindex).Count - 1
+        Dim mcnt As Integer = g_posxarray(kaiindex + 1).Count - 1
         Dim poslist As New List(Of Single)
         Dim pos As Single
         Dim i As Integer
 
         For i = 0 To mcnt
-            pos = g_posxarray(kaiindex)(i)
+            pos = g_posxarray(kaiindex + 1)(i)
             ' Duplicates are found by exact Single equality, so 1.0 and 1.00001 become two rows
             ' even though both show as 1.0000.
             If poslist.Contains(pos) = False Then poslist.Add(pos)
@@ -171,13 +174,13 @@ Public Class frmXYcheck
     End Sub
     Private Sub PosYset(kaiindex As Integer)
         If kaiindex < 0 Then Exit Sub
-        Dim mcnt As Integer = g_posyarray(kaiindex).Count - 1
+        Dim mcnt As Integer = g_posyarray(kaiindex + 1).Count - 1
         Dim poslist As New List(Of Single)
         Dim pos As Single
         Dim i As Integer
 
         For i = 0 To mcnt
-            pos = g_posyarray(kaiindex)(i)
+            pos = g_posyarray(kaiindex + 1)(i)
             If poslist.Contains(pos) = False Then poslist.Add(pos)
         Next
         poslist.Sort()

@@ -2566,13 +2566,16 @@ Module taowooddata
         Dim fkai As Integer 'kaino
         Dim datacount, j As Integer
         Dim pos1, pos2 As PointF
+        If lmem Is Nothing Then
+            Return 'NOTHING
+        End If
         fkai = g_MemberProp(mem).FirstKai
         datacount = kaino - fkai
         ' Floors below the member's FirstKai have no row.
         If datacount < 0 Then
             Return
         End If
-        For j = 0 To UBound(lmem, 2) - 1
+        For j = 0 To UBound(lmem, 2)
             pos1 = lmem(datacount, j).Pos1
             If pos1.X = 0 Then
                 Exit Sub
@@ -2608,7 +2611,7 @@ Module taowooddata
         If datacount < 0 Then
             Return
         End If
-        For j = 0 To UBound(cmem, 2) - 1  'datacount
+        For j = 0 To UBound(cmem, 2)  'datacount
             pos = cmem(datacount, j).Pos
             If pos.X = 0 Then
                 Exit Sub
@@ -2633,7 +2636,7 @@ Module taowooddata
         If datacount < 0 Then
             Return
         End If
-        For j = 0 To UBound(rmem, 2) - 1
+        For j = 0 To UBound(rmem, 2)
             pos1 = rmem(datacount, j).Pos1
             If pos1.X = 0 Then
                 Exit Sub
@@ -2660,7 +2663,7 @@ Module taowooddata
         If datacount < 0 Then
             Return
         End If
-        For j = 0 To UBound(pmem, 2) - 1 'datacount　2015/12 Ubound(0)をLoop回数として採用確定
+        For j = 0 To UBound(pmem, 2) 'datacount　2015/12 Ubound(0)をLoop回数として採用確定
             If pmem(datacount, j).Area = 0 Then
                 Exit Sub
             End If
