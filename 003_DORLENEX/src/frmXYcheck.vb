@@ -220,11 +220,11 @@ Public Class frmXYcheck
         End If
         '座標配列の変更
         Dim kai As Integer = g_MemberProp(mem).FirstKai + kaiindex
-        Dim a As Integer = g_posxarray(kai - 1).Count
+        Dim a As Integer = g_posxarray(kai).Count
         ' Remove drops only the first entry equal to pos; PosXset below then rebuilds the rows
         ' from the changed array.
-        g_posxarray(kai - 1).Remove(pos)
-        a = g_posxarray(kai - 1).Count
+        g_posxarray(kai).Remove(pos)
+        a = g_posxarray(kai).Count
         PosXset(kaiindex)
 
 
@@ -275,9 +275,9 @@ Public Class frmXYcheck
         End If
         '座標配列の変更
         Dim kai As Integer = g_MemberProp(mem).FirstKai + kaiindex
-        Dim a As Integer = g_posyarray(kai - 1).Count
-        g_posyarray(kai - 1).Remove(pos)
-        a = g_posyarray(kai - 1).Count
+        Dim a As Integer = g_posyarray(kai).Count
+        g_posyarray(kai).Remove(pos)
+        a = g_posyarray(kai).Count
         PosYset(kaiindex)
 
         Return newpos.ToString
