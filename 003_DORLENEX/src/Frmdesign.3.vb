@@ -8,6 +8,24 @@ Partial Public Class Frmdesign
 
     Private WithEvents edit_undo As ClsEditUndo
 
+#Region "Undo・Redo"
+    Private Sub cmdundo_Click(sender As Object, e As EventArgs) Handles cmdundo.Click
+        edit_undo.UndoJob()
+    End Sub
+
+    Private Sub cmdredo_Click(sender As Object, e As EventArgs) Handles cmdredo.Click
+        edit_undo.RedoJob()
+    End Sub
+
+    Private Sub edit_undo_UndoEnabled(e As Boolean) Handles edit_undo.UndoEnabled
+        cmdundo.Enabled = e
+    End Sub
+
+    Private Sub edit_undo_RedoEnabled(e As Boolean) Handles edit_undo.RedoEnabled
+        cmdredo.Enabled = e
+    End Sub
+#End Region
+
     Private Sub Tabzaihin()
         ' Settings hold 1 for on, and any other value loads as unchecked. If this changes the box,
         ' its CheckedChanged handler runs and shows or hides the snow and gousei tabs.
@@ -35,6 +53,7 @@ Partial Public Class Frmdesign
     Private Sub Tabrei46()
         chkjisinln.Checked = m_gene.g_jisinln1541 = 1
         chkjisinlnyane60.Checked = m_gene.g_jisinln60 = 1
+        chkbalcquater.Checked = m_gene.g_balcquater = 1
         chkzaibrace.Checked = m_gene.g_zaibrace = 1
         ' The "0" format shows the length rounded to a whole number, so 12.6 shows as 13.
         txtreiwindln.Text = m_gene.g_wzonelength.ToString("0")

@@ -691,6 +691,7 @@ Partial Class Frmdesign
         Me.GroupBox22.Name = "GroupBox22"
         Me.lblzone.Name = "lblzone"
         Me.lblzone.AutoSize = True
+        Me.lblzone.MaximumSize = New System.Drawing.Size(780, 0)
         flw_gousei.Controls.Add(Me.lblzone)
         Me.chkdeformrei46.Name = "chkdeformrei46"
         Me.chkdeformrei46.AutoSize = True
@@ -1415,7 +1416,7 @@ Partial Class Frmdesign
         flw_gousei.Controls.Add(Me.chk_kokuji1791)
         Me.grpquater.Name = "grpquater"
         Me.grpquater.Text = "四分割法による割増 Ce"
-        Me.grpquater.Size = New System.Drawing.Size(300, 60)
+        Me.grpquater.Size = New System.Drawing.Size(400, 75)
         flw_gousei.Controls.Add(Me.grpquater)
         Dim flw_grpquater As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Fill, .AutoSize = True}
         Me.grpquater.Controls.Add(flw_grpquater)
@@ -1429,7 +1430,7 @@ Partial Class Frmdesign
         flw_grpquater.Controls.Add(Me.optquater1)
         Me.grphensin.Name = "grphensin"
         Me.grphensin.Text = "偏心率による割増 Ce"
-        Me.grphensin.Size = New System.Drawing.Size(560, 60)
+        Me.grphensin.Size = New System.Drawing.Size(780, 75)
         flw_gousei.Controls.Add(Me.grphensin)
         Dim flw_grphensin As New System.Windows.Forms.FlowLayoutPanel With {.Dock = System.Windows.Forms.DockStyle.Fill, .AutoSize = True}
         Me.grphensin.Controls.Add(flw_grphensin)

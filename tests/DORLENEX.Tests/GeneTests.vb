@@ -87,4 +87,18 @@ Public Class GeneTests
         Assert.False(p.g_modify)
     End Sub
 
+    ''' <summary>設計条件 (Frmdesign): OK without touching the 令46条 tab keeps 「バルコニーを四分割法に含める」 on</summary>
+    <Fact>
+    Public Sub DesignOkKeepsTheBalconyInTheQuarterMethod()
+        OpenSample()
+        Assert.Equal(1, taowood4.g_appdata.g_balcquater)
+        Using frm As New Frmdesign
+            frm.m_gene = taowood4.g_appdata
+            frm.Show()
+            frm.butOK.PerformClick()
+            Assert.Equal(DialogResult.OK, frm.Result)
+        End Using
+        Assert.Equal(1, taowood4.g_appdata.g_balcquater)
+    End Sub
+
 End Class
