@@ -245,6 +245,8 @@ Partial Public Module taowood4
                 g_yane(dim1, dim2) = member
             Case TaoMember.YUKA
                 g_yuka(dim1, dim2) = member
+            Case TaoMember.RCHARI
+                g_rchari(dim1, dim2) = member
             ' Point and area types are not kept in line-member tables, so they are dropped here.
             Case TaoMember.HASIRA, TaoMember.PLOAD, TaoMember.EV, TaoMember.MUNE, TaoMember.YANEMEN, TaoMember.TEMPPOINT, TaoMember.ZONING
                 Exit Sub

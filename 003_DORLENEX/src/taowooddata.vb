@@ -1997,6 +1997,8 @@ Module taowooddata
                 TaoColmMemberDataSet(member, data, g_temppoint)
             Case TaoMember.RCHASIRA
                 TaoColmMemberDataSet(member, data, g_rchasira)
+            Case TaoMember.PLOAD
+                TaoColmMemberDataSet(member, data, g_pload)
         End Select
     End Sub
     Friend Sub PMemberDataSet(ByVal member As TaoMember, ByVal data As String) '2021/04/15-POLY

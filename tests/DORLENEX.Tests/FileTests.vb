@@ -64,6 +64,7 @@ Public Class FileTests
         Assert.True(colms > 0 AndAlso walls > 0)
         taowood4.g_appdata.g_clskiso.g_fgbarindex = 3       ' foundation 主筋 2-D13, ベース配筋 D10@200
         taowood4.g_appdata.g_clskiso.g_basebarindex = 2
+        taowood4.TaoColmMemberAdd(taowood4.TaoMember.PLOAD, 1, taowood4.MaketaoColmMember(New Drawing.PointF(1.82F, 1.82F), {5.0F}))   ' a 1F 集中荷重
 
         Dim saved As String = Path.Combine(dir, "saved.twh")
         Assert.True(taowooddata.ProjectSave(saved, ".twh"))
@@ -75,6 +76,7 @@ Public Class FileTests
         Assert.Equal(ewallspec, taowood4.g_appdata.g_clsewall.Count)
         Assert.Equal(colms, CountColm(taowood4.TaoMember.HASIRA))
         Assert.Equal(walls, CountLine(taowood4.TaoMember.EWALL))
+        Assert.Equal(1, CountColm(taowood4.TaoMember.PLOAD))
         Assert.Equal(3, taowood4.g_appdata.g_clskiso.g_fgbarindex)
         Assert.Equal(2, taowood4.g_appdata.g_clskiso.g_basebarindex)
     End Sub
