@@ -88,7 +88,7 @@ Partial Public Class Taomainin
         Next
         sIndex = ""
         For ci = 0 To g_yanemen.GetLength(1) - 1
-
+            If yane(ci).Area = 0 Then Exit For
             MemberDel(TaoMember.YANEMEN, g_curkai - 2, ci)
             TaoPolyMemberAdd(TaoMember.YANEMEN, g_curkai, yane(ci))
             sIndex = sIndex & yane(ci).SaveData & "/"

@@ -93,7 +93,7 @@ Partial Public Class Taomainin
         Dim originalpos() As PointF
         If drawtype = TaoMemberType.POLY Then
             polyindex = m_deformindex
-            rectindex = 0
+            rectindex = -1
             Dim data As TaoPolyLoad
             data = PolyMemberData(pare_member, colm_kai, m_deformindex)
             propary = data.MemberProp
@@ -103,7 +103,7 @@ Partial Public Class Taomainin
 
         Else
             rectindex = m_deformindex
-            polyindex = 0
+            polyindex = -1
             Dim data As TaoRectMember
             data = RectMemberData(colm_member, colm_kai, m_deformindex)
             propary = data.MemberProp

@@ -663,7 +663,7 @@ Partial Public Module taowood4
                         Case 2
 
                             movepos = pos + span
-                            For k = 0 To PosArray.Length - 1
+                            For k = 0 To .pos.Length - 1
                                 compare = SingleCompare(.pos(k).X, movepos - Xmove)
                                 If compare >= 0 Then
                                     .pos(k).X += Xmove

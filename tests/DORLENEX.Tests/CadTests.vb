@@ -79,4 +79,27 @@ Public Class CadTests
         Dim xname As String = taowood4.JikuNameX(taowood4.JikuNoX(taowood4.g_projmaxarea.pos1.X))
         Assert.Contains(xname, texts)
     End Sub
+
+    ''' <summary>
+    ''' 入力支援 → 選択部材重複部分削除 on the sample's 1F 地震床 rectangle (X1–X9, Y1–Y7) under a
+    ''' polygon 地震床 over X7–X9 and beyond: the overlap is cut, the rectangle becomes the polygon
+    ''' X1–X7 (5.46 × 5.46) beside the other one (3.64 × 5.46)
+    ''' </summary>
+    <Fact>
+    Public Sub OverlapCutOfRectangleKeepsThePolygonItMeets()
+        Dim frm As Taomainin = MainTests.MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        Dim poly As PointF() = {New PointF(8.19, 2.73), New PointF(11.83, 2.73), New PointF(11.83, 8.19), New PointF(8.19, 8.19), New PointF(8.19, 2.73)}
+        taowood4.TaoPolyMemberAdd(taowood4.TaoMember.EYUKA3, 1, taowood4.MakeTaoPolymember(poly, {1}))
+        frm.iconf1.PerformClick()
+        frm.memeyuka.PerformClick()
+        frm.m_deformmember = taowood4.TaoMember.EYUKA
+        frm.m_deformindex = 0
+        frm.mnuaidxor.PerformClick()
+        Dim k As Integer = 1 - taowood4.g_MemberProp(taowood4.TaoMember.EYUKA3).FirstKai
+        Dim p = taowood4.PolyMemberData(taowood4.TaoMember.EYUKA3)
+        Dim areas = Enumerable.Range(0, p.GetLength(1)).Select(Function(i) Math.Round(p(k, i).Area, 3)).Where(Function(a) a > 0)
+        Assert.Equal({19.874, 29.812}, areas.OrderBy(Function(a) a))
+        taowood4.g_appdata.g_modify = False
+    End Sub
 End Class

@@ -29,7 +29,7 @@ Public Class MainTests
     ''' as at the program's start (no project yet; other tests may have left one) and as
     ''' OnCreateMainForm does: the default instance, which the code also reaches as Taomainin.X
     ''' </summary>
-    Private Shared Function MainWindow() As Taomainin
+    Friend Shared Function MainWindow() As Taomainin
         taowood4.g_appdata = Nothing
         Dim frm As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
         ' MyAppPath took the test host's folder: point it at the one holding database\ and sample\

@@ -62,4 +62,22 @@ Public Class RoofTests
         Dim row As Integer = 3 - DORLENEX.taowood4.g_MemberProp(DORLENEX.taowood4.TaoMember.YANEMEN).FirstKai
         Assert.Equal(4, Enumerable.Range(0, DORLENEX.taowood4.g_yanemen.GetLength(1)).Count(Function(i) DORLENEX.taowood4.g_yanemen(row, i).Area > 0))
     End Sub
+
+    ''' <summary>軸間 (frmjiku): X6–X7 (7.28–8.19) widened to 1.82 with the later axes; the 3F roof planes' east eave 10.465 goes to 11.375</summary>
+    <Fact>
+    Public Sub WideningAnXSpanMovesRoofPlanesBeyondIt()
+        CalcTests.OpenSample()
+        CalcTests.MakeRoofPlanes()
+        Using frm As New DORLENEX.frmjiku
+            frm.optX.Checked = True
+            frm.chkJiku.Checked = True
+            frm.txtJikuNo.Text = (DORLENEX.taowood4.JikuNoX(7.28!) + DORLENEX.taowood4.g_xybase - 3).ToString
+            frm.txtJikuSpan.Text = "1.820"
+            frm.Show()
+            frm.cmdOK.PerformClick()
+        End Using
+        Dim row As Integer = 3 - DORLENEX.taowood4.g_MemberProp(DORLENEX.taowood4.TaoMember.YANEMEN).FirstKai
+        Dim faces = Enumerable.Range(0, DORLENEX.taowood4.g_yanemen.GetLength(1)).Select(Function(i) DORLENEX.taowood4.g_yanemen(row, i)).Where(Function(f) f.Area > 0)
+        Assert.Equal(11.375, Math.Round(faces.Max(Function(f) f.pos.Max(Function(p) p.X)), 3))
+    End Sub
 End Class
