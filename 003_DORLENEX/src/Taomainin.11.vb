@@ -677,6 +677,7 @@ Partial Public Class Taomainin
                 m_project.RemoveAt(jinx)
             End If
             m_project.Insert(0, jpdata)
+            RecentMenuSet(m_project)
         End If
         SetProjectReg(m_project)
 

@@ -34,6 +34,7 @@ Partial Public Class clskiso
             If str = str2 Then
                 index -= 1
                 m_nunodata(index).width = taoCSng(arr(6))
+                m_nunodata(index).area = To45Adust(m_nunodata(index).length * m_nunodata(index).width / 1000, 3)
                 m_nunodata(index).based = taoCSng(arr(7))
                 m_nunodata(index).hensin = taoCSng(arr(8))
                 ' customNunoList holds each zero-based index at most once.

@@ -85,7 +85,8 @@ Partial Public Class frmkiso
 
     ''' <summary>
     ''' 保存されたユーザー変更行(ベタ基礎の底版厚・地中梁の断面)を計算データに戻す。
-    ''' 行は布基礎と同じく位置(軸名)で照合する。戻り値は印を付けるベタ基礎の行
+    ''' 行は布基礎と同じく位置(軸名)で照合する。地中梁の一覧に行があれば断面を表示して印を付ける。
+    ''' 戻り値は印を付けるベタ基礎の行
     ''' </summary>
     Private Function CustomBetaVtSet() As List(Of Integer)
         Dim betamark As New List(Of Integer)
@@ -99,11 +100,17 @@ Partial Public Class frmkiso
                     End If
                 Next
             Next
+            Dim lv As cyvaRia.TaoListView = If(.g_kisotypeindex = 1, TaoListNunoVt, TaoListBetaVt)
             For Each s As String In .CustomVt
                 Dim c() As String = Split(s, ",")
                 Dim n As Integer = CInt(c(0)) - 1
                 If String.Join(",", c, 0, 5) = String.Join(",", Split(.NunoData(n).ListViewData, ","), 0, 5) Then
                     .GerdPropSet(n, taovalue.taoCSng(c(5)), taovalue.taoCSng(c(6)), taovalue.taoCSng(c(7)))
+                    Dim index As Integer = Array.IndexOf(lv.GetSubItemDataes(1), c(0))
+                    If index >= 0 Then
+                        lv.SubIndexDataesEdit(index, {6, 7, 8}, {c(5), c(6), c(7)})
+                        lv.TaoCheckedMark(index, True)
+                    End If
                 End If
             Next
         End With
@@ -327,6 +334,7 @@ Partial Public Class frmkiso
         With g_appdata.g_clskiso
             lv.TaoDataSet(If(lv Is TaoListNunoVt, .NunoViewVtData, .BetaViewVtData))
         End With
+        CustomBetaVtSet()
     End Sub
 #End Region
 

@@ -111,6 +111,44 @@ Public Class KisoTests
     End Sub
 
     ''' <summary>
+    ''' A strip row saved with its own width (布巾 600, read back from the house file) bears on that
+    ''' width when the form calculates: the same load over 600 instead of 500, σe × 500 / 600.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedStripWidthBearsOnItsOwnArea()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim sigma As Single = kiso.NunoData(0).stress
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(6) = "600"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Assert.Equal(sigma * 500 / 600, kiso.NunoData(0).stress, 2)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A footing beam's saved section (read back from the house file) is shown and marked on its row
+    ''' when the beam list is filled (プレビュー), so an edit of another beam keeps it saved.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedFootingBeamSectionKeptOnEditOfAnotherBeam()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim lv As cyvaRia.TaoListView = frm.TaoListNunoVt
+            Dim fg1 As String = String.Join(",", Split(kiso.NunoData(0).ListViewData, ","), 0, 5) & ",200,760,760"
+            kiso.CustomVt = {fg1}
+            lv.ButtonAObj.PerformClick()
+            Assert.Equal("200", lv.GetSubItemData(0, 6))
+            lv.taoItems(1).Selected = True
+            frm.txtNunoVtB.Text = "250"
+            lv.EditButtonObj.PerformClick()
+            Assert.Equal(2, kiso.CustomVt.Length)
+            Assert.StartsWith(fg1, kiso.CustomVt(0))
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The foundation prints wrap a column-load formula at " + " (taostring.StringCut) to the
     ''' line length: a formula of three or more lines keeps every term, in order.
     ''' </summary>
