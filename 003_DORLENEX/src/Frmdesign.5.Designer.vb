@@ -1057,9 +1057,11 @@ Partial Class Frmdesign
         flw_vertical.Controls.Add(Me.lblundo)
         Me.cmdredo.Name = "cmdredo"
         Me.cmdredo.Size = New System.Drawing.Size(90, 25)
+        Me.cmdredo.Text = "やり直し"
         flw_vertical.Controls.Add(Me.cmdredo)
         Me.cmdundo.Name = "cmdundo"
         Me.cmdundo.Size = New System.Drawing.Size(90, 25)
+        Me.cmdundo.Text = "元に戻す"
         flw_vertical.Controls.Add(Me.cmdundo)
         Me.opthorizon_1.Name = "opthorizon_1"
         Me.opthorizon_1.AutoSize = True
