@@ -200,26 +200,29 @@ Public Class frmXYcheck
 #Region "座標変更"
     Private Function XposCheck(kaiindex As Integer, index As Integer, search As String, pos As Single) As String
         If kaiindex < 0 Then Return ""
-        ' Only the first space-separated entry is used, in the form member/No or
+        ' Each space-separated entry is moved, in the form member/No or
         ' member/No/position; p stays 0 in the two-part form.
         Dim strarry() As String = Split(search, " ")
         Dim strcnt As Integer = strarry.Length
         Dim dataarray() As String
         Dim mem As TaoMember, memindex As Integer, p As Integer
-        dataarray = Split(strarry(0), "/")
-        mem = CType(CInt(dataarray(0)), TaoMember)
-        memindex = CInt(dataarray(1))
-        If dataarray.Length = 3 Then
-            p = CInt(dataarray(2))
-        End If
+        Dim newpos As Single
+        For i As Integer = 0 To strcnt - 1
+            dataarray = Split(strarry(i), "/")
+            mem = CType(CInt(dataarray(0)), TaoMember)
+            memindex = CInt(dataarray(1))
+            If dataarray.Length = 3 Then
+                p = CInt(dataarray(2))
+            End If
 
-        Dim newpos As Single = XposNearChange(index, mem, kaiindex, memindex, pos, p)
+            newpos = XposNearChange(index, mem, kaiindex, memindex, pos, p)
+        Next
         ' Returning here leaves the coordinate array and the list untouched.
         If newpos = pos Then '座標変更無し
             Return newpos.ToString
         End If
         '座標配列の変更
-        Dim kai As Integer = g_MemberProp(mem).FirstKai + kaiindex
+        Dim kai As Integer = kaiindex + 1
         Dim a As Integer = g_posxarray(kai).Count
         ' Remove drops only the first entry equal to pos; PosXset below then rebuilds the rows
         ' from the changed array.
@@ -252,7 +255,7 @@ Public Class frmXYcheck
                 newPos = pos2
             End If
         End If
-        PosXYchange(mem, kaiindex, memindex, 1, newPos, p)
+        PosXYchange(mem, kaiindex + 1 - g_MemberProp(mem).FirstKai, memindex - 1, 1, newPos, p)
         Return newPos
     End Function
 
@@ -262,19 +265,22 @@ Public Class frmXYcheck
         Dim strcnt As Integer = strarry.Length
         Dim dataarray() As String
         Dim mem As TaoMember, memindex As Integer, p As Integer
-        dataarray = Split(strarry(0), "/")
-        mem = CType(CInt(dataarray(0)), TaoMember)
-        memindex = CInt(dataarray(1))
-        If dataarray.Length = 3 Then
-            p = CInt(dataarray(2))
-        End If
+        Dim newpos As Single
+        For i As Integer = 0 To strcnt - 1
+            dataarray = Split(strarry(i), "/")
+            mem = CType(CInt(dataarray(0)), TaoMember)
+            memindex = CInt(dataarray(1))
+            If dataarray.Length = 3 Then
+                p = CInt(dataarray(2))
+            End If
 
-        Dim newpos As Single = YposNearChange(index, mem, kaiindex, memindex, pos, p)
+            newpos = YposNearChange(index, mem, kaiindex, memindex, pos, p)
+        Next
         If newpos = pos Then '座標変更無し
             Return newpos.ToString
         End If
         '座標配列の変更
-        Dim kai As Integer = g_MemberProp(mem).FirstKai + kaiindex
+        Dim kai As Integer = kaiindex + 1
         Dim a As Integer = g_posyarray(kai).Count
         g_posyarray(kai).Remove(pos)
         a = g_posyarray(kai).Count
@@ -301,7 +307,7 @@ Public Class frmXYcheck
                 newPos = pos2
             End If
         End If
-        PosXYchange(mem, kaiindex, memindex, 2, newPos, p)
+        PosXYchange(mem, kaiindex + 1 - g_MemberProp(mem).FirstKai, memindex - 1, 2, newPos, p)
         Return newPos
     End Function
 #End Region

@@ -70,11 +70,13 @@ Partial Public Module taowood4
                 ' in this module acts only when the result equals index.
                 If LoadMemberData(mem, kaiindex, index, load) = index Then
                     memstr = f1str & load.SaveData()
-                    ' This must run before Pos1 is cleared, because it is given the old position.
-                    taowooddata.PosDataDelSet(kaiindex1, load.Pos1)
                     load.Pos1 = New PointF(0, 0)
 
                     If LoadMemberDataSet(mem, kaiindex, index, load) = index Then
+                        ' The floor's coordinate lists are rebuilt from the members left on it.
+                        taowooddata.PosDataArraySet(kaiindex1)
+                        g_posxarray(kaiindex1).Sort()
+                        g_posyarray(kaiindex1).Sort()
                     End If
                 End If
             Case TaoMemberType.LINERECT

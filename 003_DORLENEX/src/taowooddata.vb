@@ -2575,8 +2575,8 @@ Module taowooddata
         End If
         fkai = g_MemberProp(mem).FirstKai
         datacount = kaino - fkai
-        ' Floors below the member's FirstKai have no row.
-        If datacount < 0 Then
+        ' Floors below the member's FirstKai and above its last row have no row.
+        If datacount < 0 OrElse datacount > UBound(lmem, 1) Then
             Return
         End If
         For j = 0 To UBound(lmem, 2)
@@ -2612,7 +2612,7 @@ Module taowooddata
         Dim pos As PointF
         fkai = g_MemberProp(mem).FirstKai 'kaino
         datacount = kaino - fkai
-        If datacount < 0 Then
+        If datacount < 0 OrElse datacount > UBound(cmem, 1) Then
             Return
         End If
         For j = 0 To UBound(cmem, 2)  'datacount
@@ -2637,7 +2637,7 @@ Module taowooddata
         Dim pos1, pos2 As PointF
         fkai = g_MemberProp(mem).FirstKai 'kaino
         datacount = kaino - fkai
-        If datacount < 0 Then
+        If datacount < 0 OrElse datacount > UBound(rmem, 1) Then
             Return
         End If
         For j = 0 To UBound(rmem, 2)
@@ -2664,7 +2664,7 @@ Module taowooddata
         Dim pos As PointF()
         fkai = g_MemberProp(mem).FirstKai
         datacount = kaino - fkai
-        If datacount < 0 Then
+        If datacount < 0 OrElse datacount > UBound(pmem, 1) Then
             Return
         End If
         For j = 0 To UBound(pmem, 2) 'datacount　2015/12 Ubound(0)をLoop回数として採用確定
@@ -2793,7 +2793,7 @@ Module taowooddata
         ' kaiindex is 0-based, so the floor number is kaiindex + 1; with FirstKai 1, index 0 reads
         ' row 0. The XYSearch functions take the floor number itself.
         lowerKai = kaiindex + 1 - fkai  'dindex
-        If lowerKai < 0 Then
+        If lowerKai < 0 OrElse lowerKai > UBound(pmem, 1) Then
             Return 0 '該当階なし
         End If
         lastcount = 0
@@ -2849,7 +2849,7 @@ Module taowooddata
         End If
         fkai = g_MemberProp(mem).FirstKai
         lowerKai = kaiindex + 1 - fkai  'dindex
-        If lowerKai < 0 Then
+        If lowerKai < 0 OrElse lowerKai > UBound(rectmem, 1) Then
             Return 0 '該当階なし
         End If
         lastcount = 0
@@ -2911,7 +2911,7 @@ Module taowooddata
         End If
         fkai = g_MemberProp(mem).FirstKai
         lowerKai = kaiindex + 1 - fkai  'dindex
-        If lowerKai < 0 Then
+        If lowerKai < 0 OrElse lowerKai > UBound(loadmem, 1) Then
             Return 0 '該当階なし
         End If
         lastcount = 0
@@ -2975,7 +2975,7 @@ Module taowooddata
         End If
         fkai = g_MemberProp(mem).FirstKai
         lowerKai = kaiindex + 1 - fkai  'dindex
-        If lowerKai < 0 Then
+        If lowerKai < 0 OrElse lowerKai > UBound(loadmem, 1) Then
             Return 0 '該当階なし
         End If
         lastcount = 0
@@ -3074,11 +3074,10 @@ Module taowooddata
         End If
         pmem = PolyMemberData(mem)
         listcount = 0
-        If pmem Is Nothing Then
+        If pmem Is Nothing OrElse kaino - fkai > UBound(pmem, 1) Then
             Return Join(memindex, " ")
         End If
-        ' kaino is the floor number and the row is kaino minus FirstKai. A floor above the
-        ' existing rows raises.
+        ' kaino is the floor number and the row is kaino minus FirstKai.
         lowerKai = kaino - fkai  'dindex
         For kabebunno As Integer = 0 To pmem.GetLength(1) - 1
             If pmem(lowerKai, kabebunno).Area = 0 Then
@@ -3138,7 +3137,7 @@ Module taowooddata
         End If
         rectmem = RectMemberData(mem)
         listcount = 0
-        If rectmem Is Nothing Then
+        If rectmem Is Nothing OrElse kaino - fkai > UBound(rectmem, 1) Then
             Return Join(memindex, " ")
         End If
         lowerkai = kaino - fkai 'dindex
@@ -3205,7 +3204,7 @@ Module taowooddata
         End If
         loadmem = LoadMemberData(mem)
         listcount = 0
-        If loadmem Is Nothing Then
+        If loadmem Is Nothing OrElse kaino - fkai > UBound(loadmem, 1) Then
             Return Join(memindex, " ")
         End If
         lowerkai = kaino - fkai 'dindex
@@ -3274,7 +3273,7 @@ Module taowooddata
         End If
         colmmem = ColmMemberData(mem)
         listcount = 0
-        If colmmem Is Nothing Then
+        If colmmem Is Nothing OrElse kaino - fkai > UBound(colmmem, 1) Then
             Return Join(memindex, " ")
         End If
         lowerkai = kaino - fkai 'dindex
@@ -3384,6 +3383,7 @@ Module taowooddata
                 RectMem.Pos2.Y = pos
             End If
         End If
+        taowood4.RectMemberDataSet(member, kaiindex, index, RectMem)
     End Sub
     ''' <summary>
     ''' member(kaiindex,index)のLINEまたはLINERECT部材をP1～p2座標をxyで送り座標にする
@@ -3410,6 +3410,7 @@ Module taowooddata
                 loadmem.Pos2.Y = pos
             End If
         End If
+        LoadMemberDataSet(member, kaiindex, index, loadmem)
     End Sub
     ''' <summary>
     ''' member(kaiindex,index)をセットしているTaoLoadColmの座標xy成分を設定
@@ -3427,6 +3428,7 @@ Module taowooddata
         Else
             colmmem.Pos.Y = pos
         End If
+        ColmMemberDataSet(member, kaiindex, index, colmmem)
     End Sub
 
 End Module

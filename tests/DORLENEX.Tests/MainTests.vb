@@ -128,6 +128,27 @@ Public Class MainTests
         taowood4.g_appdata.g_modify = False
     End Sub
 
+    ''' <summary>
+    ''' 座標チェック (frmXYcheck) on the sample house: 1F X 6.37 (columns 7 and 8) and [修正] moves
+    ''' both columns to the nearest listed X, and the row leaves the list.
+    ''' </summary>
+    <Fact>
+    Public Sub CoordinateCheckFixMovesTheMembersOnIt()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        Dim chk As New frmXYcheck
+        chk.Show(frm)
+        Dim lv As ListView = GetType(TaoListView).GetProperty("ListView1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(chk.TaoListViewX)
+        lv.Items.Cast(Of ListViewItem).First(Function(r) r.SubItems(1).Text = "6.3700").Selected = True
+        GetType(TaoListView).GetMethod("ButtonB_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(chk.TaoListViewX, {Nothing, EventArgs.Empty})
+        Dim k As Integer = 1 - taowood4.g_MemberProp(taowood4.TaoMember.HASIRA).FirstKai
+        Dim colms = taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)
+        Assert.Equal({8.19!, 8.19!}, {colms(k, 6).Pos.X, colms(k, 7).Pos.X})
+        Assert.DoesNotContain(lv.Items.Cast(Of ListViewItem), Function(r) r.SubItems(1).Text = "6.3700")
+        chk.Close()
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
     <Fact>
     Public Sub MemberButtonsDrawTheirOwnMemberPolygonTwinsTheirBase()
         ' TaoMemberDrawTool draws PareMember of the clicked button: purlin and strut are their own

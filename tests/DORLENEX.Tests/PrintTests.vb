@@ -45,4 +45,17 @@ Public Class PrintTests
         Assert.Contains(pages(pages.Count - 1), Function(t) t.Contains("8.5 基礎ばり"))
         Assert.Contains(pages, Function(p) p.Any(Function(t) t.Contains("短期せん断力")))
     End Sub
+
+    ''' <summary>
+    ''' A 2F wall taken away (MemberDel, as 外壁の高さと屋根面のレベル does before it writes the walls
+    ''' again) leaves the frame the plan prints take (KaiMaxArea): columns and beams still stand on
+    ''' X1 and Y1.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletedWallKeepsThePlanFrame()
+        CalcTests.OpenSample()
+        Dim frame = taowood4.KaiMaxArea(2)
+        taowood4.MemberDel(taowood4.TaoMember.KABE, 2 - taowood4.g_MemberProp(taowood4.TaoMember.KABE).FirstKai, 0)
+        Assert.Equal(frame, taowood4.KaiMaxArea(2))
+    End Sub
 End Class
