@@ -3346,7 +3346,8 @@ Module taowooddata
         '2015/12追加
         Dim bound As Integer
         bound = polym.pos.Length - 1
-        ' For polygons, p is a 0-based point index; values outside the array are ignored.
+        ' For polygons, p is the point number as listed (counted from 1); values outside the array are ignored.
+        p -= 1
         If p < 0 Then
             Return
         End If
