@@ -311,8 +311,9 @@ Module taopolygon
     End Sub
 
     ''' <summary>
-    ''' Selection sort on the left end X of each piece. Pieces do not cross inside a band, so this
-    ''' matches their left-to-right order. On equal X the earlier piece stays first.
+    ''' Selection sort on the middle X of each piece. Each piece spans its whole band and pieces do
+    ''' not cross inside it, so this matches their left-to-right order, also where two pieces share
+    ''' an end. On equal X the earlier piece stays first.
     ''' </summary>
     Private Sub CutLineSort(ByVal ylevel As Integer)
         Dim startx As Single
@@ -324,20 +325,10 @@ Module taopolygon
         For cntnow = 0 To m_level(ylevel).Count - 2
             mpos = cntnow
             bline = m_level(ylevel)(cntnow)
-            lcomp = SingleCompare(bline.pos1.X, bline.pos2.X)
-            If lcomp <= 0 Then
-                startx = bline.pos1.X
-            Else
-                startx = bline.pos2.X
-            End If
+            startx = (bline.pos1.X + bline.pos2.X) / 2
             For cntsub = cntnow + 1 To m_level(ylevel).Count - 1
                 bline = m_level(ylevel)(cntsub)
-                lcomp = SingleCompare(bline.pos1.X, bline.pos2.X)
-                If lcomp <= 0 Then
-                    endx = bline.pos1.X
-                Else
-                    endx = bline.pos2.X
-                End If
+                endx = (bline.pos1.X + bline.pos2.X) / 2
                 lcomp = SingleCompare(startx, endx)
                 If lcomp = 1 Then
                     mpos = cntsub

@@ -80,4 +80,16 @@ Public Class RoofTests
         Dim faces = Enumerable.Range(0, DORLENEX.taowood4.g_yanemen.GetLength(1)).Select(Function(i) DORLENEX.taowood4.g_yanemen(row, i)).Where(Function(f) f.Area > 0)
         Assert.Equal(11.375, Math.Round(faces.Max(Function(f) f.pos.Max(Function(p) p.X)), 3))
     End Sub
+
+    ''' <summary>
+    ''' はかま腰屋根 on the sample's 2F hip canopy (centre X4 / Y1−0.455, radius 0.455): the hakama triangle
+    ''' lies beside the west hip triangle, so cutting it out leaves that face whole
+    ''' </summary>
+    <Fact>
+    Public Sub CuttingTheHakamaOutOfAFaceBesideItKeepsTheFace()
+        Dim face As PointF() = {New PointF(4.55, 2.73), New PointF(4.55, 2.275), New PointF(4.7775, 2.5025), New PointF(4.55, 2.73)}
+        Dim hakama As PointF() = {New PointF(5.005, 2.275), New PointF(5.915, 2.275), New PointF(5.46, 2.73), New PointF(5.005, 2.275)}
+        Dim pieces As ArrayList = DORLENEX.taopolygon.PolygonExclude_A(face, hakama)
+        Assert.Equal(0.052, Math.Round(zenteNix.taogrfx.PolyArea(zenteNix.taovalue.ArrayList2PointF(pieces, 0)), 3))
+    End Sub
 End Class
