@@ -433,7 +433,7 @@ Partial Public Module taowood4
 
     Friend Function TaoCMemberKaiMaxIndex(member As TaoMember, kaino As Integer) As Integer
         ' Rows count from the member's first floor. With FirstKai = 1, floor 2 reads row 1. A
-        ' floor below FirstKai yields 0, and a floor past the row upper bound throws.
+        ' floor below FirstKai or past the row upper bound yields 0.
         Dim maxkai As Integer = kaino - g_MemberProp(member).FirstKai
         If maxkai < 0 Then Return 0
         Dim drawtool As TaoMemberType
@@ -443,6 +443,7 @@ Partial Public Module taowood4
         Dim i As Integer
         If drawtool = TaoMemberType.POINT Then
             colm = ColmMemberData(member)
+            If maxkai > colm.GetUpperBound(0) Then Return 0
             maxindex = colm.GetLength(1)
             ' A zero-width array gets its first slot allocated before an empty row is reported.
             If maxindex = 0 Then
@@ -489,6 +490,7 @@ Partial Public Module taowood4
         If drawtool = TaoMemberType.LINE OrElse _
             drawtool = TaoMemberType.LINERECT Then
             temp = LoadMemberData(member)
+            If maxkai > temp.GetUpperBound(0) Then Return 0
             maxindex = temp.GetLength(1)
             If maxindex = 0 Then
                 TaoMemberPreserveDim(member, 0)
