@@ -2584,7 +2584,7 @@ Module taowooddata
         For j = 0 To UBound(lmem, 2)
             pos1 = lmem(datacount, j).Pos1
             If pos1.X = 0 Then
-                Exit Sub
+                Continue For
             End If
             pos2 = lmem(datacount, j).Pos2
 
@@ -2620,7 +2620,7 @@ Module taowooddata
         For j = 0 To UBound(cmem, 2)  'datacount
             pos = cmem(datacount, j).Pos
             If pos.X = 0 Then
-                Exit Sub
+                Continue For
             End If
             PosDataSet(kaino, pos)
         Next
@@ -2645,7 +2645,7 @@ Module taowooddata
         For j = 0 To UBound(rmem, 2)
             pos1 = rmem(datacount, j).Pos1
             If pos1.X = 0 Then
-                Exit Sub
+                Continue For
             End If
             pos2 = rmem(datacount, j).Pos2
             PosDataSet(kaino, pos1)
@@ -2671,7 +2671,7 @@ Module taowooddata
         End If
         For j = 0 To UBound(pmem, 2) 'datacount　2015/12 Ubound(0)をLoop回数として採用確定
             If pmem(datacount, j).Area = 0 Then
-                Exit Sub
+                Continue For
             End If
             pos = pmem(datacount, j).pos
             PosDataSet(kaino, pos)

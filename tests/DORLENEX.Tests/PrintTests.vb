@@ -49,13 +49,15 @@ Public Class PrintTests
     ''' <summary>
     ''' A 2F wall taken away (MemberDel, as 外壁の高さと屋根面のレベル does before it writes the walls
     ''' again) leaves the frame the plan prints take (KaiMaxArea): columns and beams still stand on
-    ''' X1 and Y1.
+    ''' X1 and Y1, and a wall stored after the emptied slot still stands at X 5.0.
     ''' </summary>
     <Fact>
     Public Sub DeletedWallKeepsThePlanFrame()
         CalcTests.OpenSample()
+        taowood4.TaoLoadMemberAdd(taowood4.TaoMember.KABE, 2, taowood4.MaketaoLoadMember(New Drawing.PointF(5.0F, 3.0F), New Drawing.PointF(5.0F, 4.0F), {1.0F}))
         Dim frame = taowood4.KaiMaxArea(2)
         taowood4.MemberDel(taowood4.TaoMember.KABE, 2 - taowood4.g_MemberProp(taowood4.TaoMember.KABE).FirstKai, 0)
         Assert.Equal(frame, taowood4.KaiMaxArea(2))
+        Assert.Contains(5.0F, taowood4.g_posxarray(2))
     End Sub
 End Class
