@@ -341,9 +341,9 @@ Partial Public Class Taomainin
         End If
         Me.Cursor = Cursors.Default
         PrintHn()
-        ' Only the horizontal flag is forced on; the vertical state keeps whatever mnucalcpnn
-        ' currently shows.
-        CalcPnPeEnabled(mnucalcpnn.Enabled, True)
+        ' Only the horizontal flag is forced on; the vertical state keeps whatever the column-list
+        ' menu currently shows.
+        CalcPnPeEnabled(mnuprintcolumnvlist.Enabled, True)
     End Sub
     Private Sub MerikomiRatioCalc()
         If g_appdata.g_merikomivalue = 1 OrElse g_appdata.g_jwcolmjointratio = 1 Then
