@@ -229,6 +229,7 @@ Public Class frmXYcheck
         g_posxarray(kai).Remove(pos)
         a = g_posxarray(kai).Count
         PosXset(kaiindex)
+        taodrawdata.ReDrawJob()
 
 
         Return newpos.ToString
@@ -285,6 +286,7 @@ Public Class frmXYcheck
         g_posyarray(kai).Remove(pos)
         a = g_posyarray(kai).Count
         PosYset(kaiindex)
+        taodrawdata.ReDrawJob()
 
         Return newpos.ToString
     End Function

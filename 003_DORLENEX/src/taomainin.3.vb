@@ -464,6 +464,7 @@ Partial Public Class Taomainin
         End If
 
         PropFormDocking()
+        UndoRedoNew()
         iconf1.PerformClick()
         memeyuka.PerformClick()
         '

@@ -149,6 +149,23 @@ Public Class MainTests
         taowood4.g_appdata.g_modify = False
     End Sub
 
+    ''' <summary>
+    ''' A house opened after another was edited (its edit left unsaved) is itself unedited: the
+    ''' first one's undo history does not mark it modified.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjectOpenedAfterAnEditedOneIsNotModified()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        Dim saved As String = IO.Path.Combine(IO.Path.GetTempPath(), "dorlenex_" & Guid.NewGuid.ToString("N") & ".twh")
+        Assert.True(taowooddata.ProjectSave(saved, ".twh"))
+        frm.memhasira.PerformClick()
+        Click(frm, 5.46!, 5.46!)
+        Assert.True(frm.undo.Enabled)
+        Assert.Equal(0, frm.NewProjectJob(saved))
+        Assert.False(taowood4.g_appdata.g_modify)
+    End Sub
+
     <Fact>
     Public Sub MemberButtonsDrawTheirOwnMemberPolygonTwinsTheirBase()
         ' TaoMemberDrawTool draws PareMember of the clicked button: purlin and strut are their own
