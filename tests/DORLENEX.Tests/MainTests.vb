@@ -164,6 +164,7 @@ Public Class MainTests
         Assert.True(frm.undo.Enabled)
         Assert.Equal(0, frm.NewProjectJob(saved))
         Assert.False(taowood4.g_appdata.g_modify)
+        IO.File.Delete(saved)
     End Sub
 
     <Fact>
