@@ -555,17 +555,16 @@ Partial Public Class Taomainin
         srcPosf = ScaleValue(Pos, 4)
         If Pos.X < 30 Then
             frm.optY.Checked = True
-            ' The clicked span is the one after the axis found. Its length is g_ymodule(n + 1 +
-            ' JikuModuleNoStep) - g_ymodule(n + JikuModuleNoStep), so n + 1 + JikuModuleNoStep
-            ' must lie within the array.
-            jikuNo = JikuNoY(srcPosf.Y) + 1         ' clickpos of jiku
-            jikuSpan = g_ymodule(jikuNo + 1 + JikuModuleNoStep) - g_ymodule(jikuNo + JikuModuleNoStep)
+            ' The clicked span is the one after the axis found, as the tooltip shows. Its length is
+            ' g_ymodule(n + 1) - g_ymodule(n), so n + 1 must lie within the array.
+            jikuNo = JikuNoY(srcPosf.Y)         ' clickpos of jiku
+            jikuSpan = g_ymodule(jikuNo + 1) - g_ymodule(jikuNo)
             frmpos.X = PicDraw.Location.X + 5
             frmpos.Y += PicDraw.Location.Y
         Else
             frm.optX.Checked = True
-            jikuNo = JikuNoX(srcPosf.X) + 1
-            jikuSpan = g_xmodule(jikuNo + 1 + JikuModuleNoStep) - g_xmodule(jikuNo + JikuModuleNoStep)
+            jikuNo = JikuNoX(srcPosf.X)
+            jikuSpan = g_xmodule(jikuNo + 1) - g_xmodule(jikuNo)
             frmpos.X += PicDraw.Location.X
             frmpos.Y = PicDraw.Height + PicDraw.Location.Y - frm.Height - 30
         End If

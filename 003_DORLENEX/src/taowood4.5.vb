@@ -457,7 +457,7 @@ Partial Public Module taowood4
         For ai As Integer = 0 To jk.Length - 2 Step 2
             bnm = taoValue.taoCInt(jk(ai))
             dp = taoValue.To45Adust(CSng(jk(ai + 1)) - g_module, 4)
-            For bi As Integer = bnm To 100
+            For bi As Integer = bnm + 1 To 100
                 g_xmodule(bi) += dp
             Next
         Next
@@ -496,7 +496,7 @@ Partial Public Module taowood4
         For ai As Integer = 0 To jk.Length - 2 Step 2
             bnm = taoValue.taoCInt(jk(ai))
             dp = CSng(jk(ai + 1)) - g_module
-            For bi As Integer = bnm To 100
+            For bi As Integer = bnm + 1 To 100
                 g_ymodule(bi) += dp
             Next
         Next

@@ -651,11 +651,11 @@ Partial Public Module taowood4
 
                                     compare = SingleCompare(.pos(k).Y, pos)
                                     If compare > 0 Then
-                                        onepos = pos - .pos(k).Y
-                                        moverate = onepos / span
+                                        onepos = .pos(k).Y - pos
+                                        moverate = onepos / (span - Ymove)
 
                                         onepos = span * moverate
-                                        .pos(k).Y += onepos
+                                        .pos(k).Y = movepos - span + onepos
                                     End If
                                 End If
                             Next

@@ -81,6 +81,28 @@ Public Class RoofTests
         Assert.Equal(11.375, Math.Round(faces.Max(Function(f) f.pos.Max(Function(p) p.X)), 3))
     End Sub
 
+    ''' <summary>軸間 on X1–X2 and Y1–Y2 of the sample (1.82 each), then the saved form (XMODULE/YMODULE) read back: the same axes</summary>
+    <Fact>
+    Public Sub WidenedSpansReadBackFromTheirSavedForm()
+        CalcTests.OpenSample()
+        For Each x As Boolean In {True, False}
+            Using frm As New DORLENEX.frmjiku
+                frm.optX.Checked = x
+                frm.optY.Checked = Not x
+                frm.chkJiku.Checked = True
+                frm.txtJikuNo.Text = "1"
+                frm.txtJikuSpan.Text = "1.820"
+                frm.Show()
+                frm.cmdOK.PerformClick()
+            End Using
+        Next
+        Dim axes = Function() DORLENEX.taowood4.g_xmodule.Concat(DORLENEX.taowood4.g_ymodule).Select(Function(v) Math.Round(v, 3)).ToArray
+        Dim widened = axes()
+        DORLENEX.taowood4.XmoduleSet(DORLENEX.taowood4.XmoduleData())
+        DORLENEX.taowood4.YmoduleSet(DORLENEX.taowood4.YmoduleData())
+        Assert.Equal(widened, axes())
+    End Sub
+
     ''' <summary>
     ''' はかま腰屋根 on the sample's 2F hip canopy (centre X4 / Y1−0.455, radius 0.455): the hakama triangle
     ''' lies beside the west hip triangle, so cutting it out leaves that face whole
