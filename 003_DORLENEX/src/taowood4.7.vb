@@ -384,14 +384,14 @@ Partial Public Module taowood4
         For i = 0 To mem.Length - 1
             Select Case g_MemberProp(mem(i)).DrawTool
                 Case TaoMemberType.POINT
-                    CMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, toXY)
+                    CMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, fromXY)
                 Case TaoMemberType.POLY
                     PMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, toXY)
                 Case TaoMemberType.LINE, _
                    TaoMemberType.LINERECT
-                    LMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, toXY)
+                    LMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, fromXY)
                 Case TaoMemberType.RECT
-                    RectMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, toXY)
+                    RectMemberMove(mem(i), Xmove, Ymove, fromtoXY, fromXY, fromXY)
             End Select
         Next
         ' Set only after a move has been applied, so a rejected or zero move does not mark the
