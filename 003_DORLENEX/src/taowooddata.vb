@@ -2473,37 +2473,6 @@ Module taowooddata
             PosDataSet(kaino, pos(i))
         Next
     End Sub
-    ''' <summary>
-    ''' 第ｋ階の座標データを削除　1点Point()用
-    ''' </summary>
-    ''' <param name="kaino"></param>
-    ''' <param name="pos"></param>
-    ''' <remarks></remarks>
-    Public Sub PosDataDelSet(ByVal kaino As Integer, ByVal pos As PointF)
-        If pos.X = 0 Or pos.Y = 0 Then
-            Return
-        End If
-        'まず座標のOBJECTがあるかチェック
-        If g_posxarray(kaino).Contains(pos.X) Then
-            g_posxarray(kaino).Remove(pos.X)
-        End If
-        If g_posyarray(kaino).Contains(pos.Y) Then
-            g_posyarray(kaino).Remove(pos.Y)
-        End If
-        g_posxarray(kaino).Sort()
-        g_posyarray(kaino).Sort()
-    End Sub
-    ''' <summary>
-    ''' PointF配列　pos(i)を一つづつ読み第kaino階の座標データを削除
-    ''' </summary>
-    ''' <param name="kaino"></param>
-    ''' <param name="pos"></param>
-    ''' <remarks></remarks>
-    Public Sub PosDataDelSet(ByVal kaino As Integer, ByVal pos As PointF())
-        For i As Integer = 0 To pos.Length - 1
-            PosDataDelSet(kaino, pos(i))
-        Next
-    End Sub
     '********************************************************************************
     'Version3　到達座標ポイントの設定
     'g_posxarray(kaino, )にListBoxを設定　posdata(座標値）位置設定
