@@ -1071,7 +1071,8 @@ Module taoundoredo
     End Sub
     Private Sub HouseMoveUndo(ByVal job As Clshistory.Job, ByVal data As String)
         ' The payload is "offsetx/offsety/modulestart/startindex", and undo negates both offsets.
-        ' houseMove always runs. The grid is shifted only when modulestart is non-zero.
+        ' houseMove always runs. The grid is shifted only when modulestart is non-zero, and first,
+        ' as frmjiku.JikuSet does, so houseMove takes the span the members are moved into.
         Dim values() As String = Split(data, "/")
         Dim offsetx As Single = CSng(values(0))
         Dim offsety As Single = CSng(values(1))
@@ -1081,8 +1082,10 @@ Module taoundoredo
             offsetx = -offsetx
             offsety = -offsety
         End If
-        houseMove(offsetx, offsety, modulestart, startindex)
-        If modulestart = 0 Then Exit Sub
+        If modulestart = 0 Then
+            houseMove(offsetx, offsety, modulestart, startindex)
+            Exit Sub
+        End If
         If offsetx <> 0 Then
             ' Every grid entry from startindex+1 to the end moves by the offset. For example,
             ' startindex 1 and offsetx 100 add 100 to g_xmodule(2) onward.
@@ -1097,6 +1100,7 @@ Module taoundoredo
                 g_ymodule(i) += offsety
             Next
         End If
+        houseMove(offsetx, offsety, modulestart, startindex)
     End Sub
     Private Sub AutoUndoRedo(ByVal job As Integer, ByVal data As String)
         ' Job 1 deletes the member named by each line; otherwise each non-empty line's data is

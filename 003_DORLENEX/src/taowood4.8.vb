@@ -714,8 +714,8 @@ Partial Public Module taowood4
         Next
     End Sub
     ''' <summary>
-    ''' Moves one roof plane up or down by updn. Every vertex height and E change by the same
-    ''' amount.
+    ''' Moves one roof plane up or down by updn. Every vertex height and the eave level C change by
+    ''' the same amount.
     ''' </summary>
     Friend Sub YanemenLevelChange(kaiindex As Integer, index As Integer, updn As Single)
         Dim z() As Single = g_yanemen(kaiindex, index).Z
@@ -725,7 +725,7 @@ Partial Public Module taowood4
             z(i) = go
         Next
         g_yanemen(kaiindex, index).Z = z
-        g_yanemen(kaiindex, index).E += updn
+        g_yanemen(kaiindex, index).C += updn
     End Sub
     ''' <summary>
     ''' A gets the direction code of the first edge, B is read as the slope and C as the eave level.

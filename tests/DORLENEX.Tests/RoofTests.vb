@@ -63,11 +63,17 @@ Public Class RoofTests
         Assert.Equal(4, Enumerable.Range(0, DORLENEX.taowood4.g_yanemen.GetLength(1)).Count(Function(i) DORLENEX.taowood4.g_yanemen(row, i).Area > 0))
     End Sub
 
-    ''' <summary>軸間 (frmjiku): X6–X7 (7.28–8.19) widened to 1.82 with the later axes; the 3F roof planes' east eave 10.465 goes to 11.375</summary>
+    ''' <summary>
+    ''' 軸間 (frmjiku): X6–X7 (7.28–8.19) widened to 1.82 with the later axes; the 3F roof planes' east
+    ''' eave 10.465 goes to 11.375. 元に戻す puts every roof-plane vertex back, and やり直し widens again.
+    ''' </summary>
     <Fact>
-    Public Sub WideningAnXSpanMovesRoofPlanesBeyondIt()
-        CalcTests.OpenSample()
+    Public Sub WideningAnXSpanMovesRoofPlanesBeyondItAndUndoRedoFollow()
+        Dim main As DORLENEX.Taomainin = MainTests.MainWindow()
+        Assert.Equal(0, main.NewProjectJob(CalcTests.SampleHouse()))
         CalcTests.MakeRoofPlanes()
+        Dim vertices = Function() String.Join(" ", DORLENEX.taowood4.PolyMemberData(DORLENEX.taowood4.TaoMember.YANEMEN).Cast(Of DORLENEX.taowood4.TaoPolyLoad).Where(Function(f) f.Area > 0).SelectMany(Function(f) f.pos).Select(Function(p) Math.Round(p.X, 3) & "," & Math.Round(p.Y, 3)))
+        Dim before As String = vertices()
         Using frm As New DORLENEX.frmjiku
             frm.optX.Checked = True
             frm.chkJiku.Checked = True
@@ -75,10 +81,38 @@ Public Class RoofTests
             frm.txtJikuSpan.Text = "1.820"
             frm.Show()
             frm.cmdOK.PerformClick()
+            DORLENEX.taoundoredo.UndoRedoAdd(frm.Result)
         End Using
         Dim row As Integer = 3 - DORLENEX.taowood4.g_MemberProp(DORLENEX.taowood4.TaoMember.YANEMEN).FirstKai
         Dim faces = Enumerable.Range(0, DORLENEX.taowood4.g_yanemen.GetLength(1)).Select(Function(i) DORLENEX.taowood4.g_yanemen(row, i)).Where(Function(f) f.Area > 0)
         Assert.Equal(11.375, Math.Round(faces.Max(Function(f) f.pos.Max(Function(p) p.X)), 3))
+        Dim widened As String = vertices()
+        main.undo.PerformClick()
+        Assert.Equal(before, vertices())
+        main.redo.PerformClick()
+        Assert.Equal(widened, vertices())
+        DORLENEX.taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
+    ''' 屋根面レベル 全階 +0.5 on the sample's roof planes: each face keeps its roof type (E), its eave
+    ''' level (C) rises by 0.5, and working the heights out again from C keeps them raised.
+    ''' </summary>
+    <Fact>
+    Public Sub RoofLevelChangeRaisesTheEaveAndKeepsTheRoofType()
+        CalcTests.OpenSample()
+        CalcTests.MakeRoofPlanes()
+        Dim faces = Function() DORLENEX.taowood4.PolyMemberData(DORLENEX.taowood4.TaoMember.YANEMEN).Cast(Of DORLENEX.taowood4.TaoPolyLoad).Where(Function(f) f.Area > 0).ToArray
+        Dim before = faces()
+        DORLENEX.taowood4.YanemenLevelChange(0, 0.5!)
+        Dim after = faces()
+        For i As Integer = 0 To before.Length - 1
+            Assert.Equal(before(i).E, after(i).E)
+            Assert.Equal(before(i).C + 0.5!, after(i).C)
+            Dim z() As Single = after(i).Z
+            DORLENEX.taowood4.YanemenLevelCalc(after(i))
+            Assert.Equal(z, after(i).Z)
+        Next
     End Sub
 
     ''' <summary>軸間 on X1–X2 and Y1–Y2 of the sample (1.82 each), then the saved form (XMODULE/YMODULE) read back: the same axes</summary>
