@@ -654,6 +654,8 @@ Public Class Clswind
     ''' 0.8/0.4 coefficients instead of the roof Cpe.
     ''' </summary>
     Private Sub KerabaDataAdd(ByVal xy As XYHoukou, ByVal kaino As Integer, ByVal news As taowind.WindNews, ByVal poly() As PointF)
+        ' KiritumaKeraba hands an empty strip when it has no area (no eave thickness).
+        If poly.Length = 0 Then Exit Sub
         Dim mit As Tao_mituke
         mit = New Tao_mituke
         mit.member = TaoMember.YANEMEN

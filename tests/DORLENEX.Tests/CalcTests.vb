@@ -116,14 +116,18 @@ Public Class CalcTests
 
     ''' <summary>
     ''' the roof planes as Aid → 屋根面作成 makes them on the seismic roof's outline: every eave at the
-    ''' design slope 4/10, eaves on the storey below (the sample's old file layout cannot hold them)
+    ''' design slope 4/10, eaves on the storey below (the sample's old file layout cannot hold them);
+    ''' gable: every other eave flat, as a user sets it in the form's list
     ''' </summary>
-    Friend Shared Sub MakeRoofPlanes()
+    Friend Shared Sub MakeRoofPlanes(Optional gable As Boolean = False)
         For kai As Integer = 2 To 3
             Dim outline As ArrayList = taowind.MakeYaneOutLine(kai - 2)
             If TypeName(outline(0)) <> "PointF" Then outline = outline(0)
             Dim ys As New Clsyanemen
-            ys.GroupDataSet(outline, taowood4.g_appdata.g_yanekoubai)
+            Dim eaves As Integer = ys.GroupDataSet(outline, taowood4.g_appdata.g_yanekoubai)
+            For i As Integer = 1 To If(gable, eaves - 1, 0) Step 2
+                ys.NokiKoubai(i) = 0
+            Next
             ys.StanderdLevel = 0
             ys.YanemenCalc()
             For i As Integer = 0 To ys.YanemenCount - 1
@@ -154,6 +158,22 @@ Public Class CalcTests
         Dim text As String = PagesText()
         Assert.Contains("6.370 * 1.274 / 2", text)
         Assert.Matches("2F\s+22\.858\s+\d+\s+東面ΣA = 11\.429", text)
+    End Sub
+
+    ''' <summary>
+    ''' the same on gable roofs as 屋根面作成 leaves them, with no eave thickness: the verge strips
+    ''' have no area and add no entry; Y direction, 2F south face: the gable face 8.19 wide and
+    ''' 1.274 high, 10.434, plus the upper half of the 2F wall, 7.28 × 1.35 = 9.828: ΣA = 20.262.
+    ''' </summary>
+    <Fact>
+    Public Sub WindPressureAreaOfGableRoofWithoutEaveThickness()
+        OpenSample()
+        MakeRoofPlanes(gable:=True)
+        Dim item As taowood4print.Printitemlist = taowood4print.WindValueItem("")
+        taowood4print.ItemsPrint(item.title, {item}, New Form)
+        Dim text As String = PagesText()
+        Assert.Contains("8.190 * 1.274", text)
+        Assert.Matches("2F\s+40\.524\s+\d+\s+南面ΣA = 20\.262", text)
     End Sub
 
     ''' <summary>error path: a floor without bearing walls is reported and lists no wall line</summary>
