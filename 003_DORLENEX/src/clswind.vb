@@ -1127,7 +1127,7 @@ Public Class Clswind
             canty = .C
             outpos = .pos
             nz = .Z
-            zc = kailevel + canty
+            zc = kailevel
             pos1 = outpos(0)
             pos2 = outpos(1)
 
@@ -1171,7 +1171,7 @@ Public Class Clswind
             outpos = .pos
             ct = outpos.Length - 1
             nz = .Z
-            z0 = kailevel + canty
+            z0 = kailevel
             pos1 = outpos(0)
             pos2 = outpos(1)
             If XYTrue(XYHoukou.XHoukou, pos1, pos2, newspos) Then
@@ -1180,7 +1180,7 @@ Public Class Clswind
                 End If
                 newpos = YaneMitukeData(outpos, nz, z0, XYHoukou.XHoukou)
                 MitukeDataAdd(XYHoukou.XHoukou, kaino, index, newspos, newpos)
-                newpos = NokisakiPoly(outpos(0), outpos(1), z0, thick, XYHoukou.XHoukou)
+                newpos = NokisakiPoly(outpos(0), outpos(1), z0 + canty, thick, XYHoukou.XHoukou)
                 MitukeDataAdd(XYHoukou.XHoukou, kaino, index, newspos, newpos)
                 If XYTrue(XYHoukou.YHoukou, outpos(1), outpos(2), newsdummy) Then
                     z1 = nz(1) + z0
@@ -1213,7 +1213,7 @@ Public Class Clswind
                 End If
                 newpos = YaneMitukeData(outpos, nz, z0, XYHoukou.YHoukou)
                 MitukeDataAdd(XYHoukou.YHoukou, kaino, index, newspos, newpos)
-                newpos = NokisakiPoly(outpos(0), outpos(1), z0, thick, XYHoukou.YHoukou)
+                newpos = NokisakiPoly(outpos(0), outpos(1), z0 + canty, thick, XYHoukou.YHoukou)
                 MitukeDataAdd(XYHoukou.YHoukou, kaino, index, newspos, newpos)
                 If XYTrue(XYHoukou.XHoukou, outpos(1), outpos(2), newsdummy) Then
                     z1 = nz(1) + z0
@@ -1540,8 +1540,8 @@ Public Class Clswind
                             bl = True
                     End Select
                     If bl Then
-                        z1 = kailevel + nz(n) + canty
-                        z2 = kailevel + nz(n + 1) + canty
+                        z1 = kailevel + nz(n)
+                        z2 = kailevel + nz(n + 1)
                         noki1 = NokiTypeNoki(outpos(n), outpos(n + 1), z1, z2, thick, yanezure)
                         ' Contains compares structures field by field. A segment shared by two
                         ' faces is added once only if both list it in the same direction with
@@ -1913,7 +1913,7 @@ Public Class Clswind
         Dim newpos() As PointF
         Dim ura() As PointF
 
-        kaiz = g_yanemen(kaino - 1, index).C + kailevel
+        kaiz = kailevel
         If i <> 0 Then
 
             xy = XYHoukou.YHoukou

@@ -616,10 +616,10 @@ Partial Public Module taowood4
     End Sub
     Public Function YaneMaxHeight() As Single
         ' Row g_kaisuu + 1 holds the roof faces above the top storey. The result is the largest Z
-        ' + C over all face vertices, and never below 0. A face with Area = 0 ends the row.
+        ' over all face vertices (Z already holds the eave level C), and never below 0. A face with
+        ' Area = 0 ends the row.
         Dim lessonu As Integer = g_kaisuu + 1 - g_MemberProp(TaoMember.YANEMEN).FirstKai
         Dim z As Single
-        Dim c As Single
         Dim maxhei As Single = 0
         For i As Integer = 0 To g_yanemen.GetLength(1) - 1
             If g_yanemen(lessonu, i).Area = 0 Then
@@ -627,9 +627,8 @@ Partial Public Module taowood4
             End If
             For iz = 0 To g_yanemen(lessonu, i).Z.Length - 1
                 z = g_yanemen(lessonu, i).Z(iz)
-                c = g_yanemen(lessonu, i).C
-                If SingleCompare(maxhei, z + c) = -1 Then
-                    maxhei = z + c
+                If SingleCompare(maxhei, z) = -1 Then
+                    maxhei = z
                 End If
             Next
         Next

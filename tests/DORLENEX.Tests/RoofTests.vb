@@ -96,7 +96,8 @@ Public Class RoofTests
 
     ''' <summary>
     ''' 屋根面レベル 全階 +0.5 on the sample's roof planes: each face keeps its roof type (E), its eave
-    ''' level (C) rises by 0.5, and working the heights out again from C keeps them raised.
+    ''' level (C) rises by 0.5, and working the heights out again from C keeps them raised; the roof's
+    ''' top (3F ridge 1.274) rises by 0.5, not by twice that.
     ''' </summary>
     <Fact>
     Public Sub RoofLevelChangeRaisesTheEaveAndKeepsTheRoofType()
@@ -104,7 +105,9 @@ Public Class RoofTests
         CalcTests.MakeRoofPlanes()
         Dim faces = Function() DORLENEX.taowood4.PolyMemberData(DORLENEX.taowood4.TaoMember.YANEMEN).Cast(Of DORLENEX.taowood4.TaoPolyLoad).Where(Function(f) f.Area > 0).ToArray
         Dim before = faces()
+        Dim top As Single = DORLENEX.taowood4.YaneMaxHeight()
         DORLENEX.taowood4.YanemenLevelChange(0, 0.5!)
+        Assert.Equal(Math.Round(top + 0.5, 3), Math.Round(DORLENEX.taowood4.YaneMaxHeight(), 3))
         Dim after = faces()
         For i As Integer = 0 To before.Length - 1
             Assert.Equal(before(i).E, after(i).E)
