@@ -102,9 +102,9 @@ Public Module TaoRegular
     ''' アクセスキーの削除
     ''' </summary>
     Public Function AccessKeyRemove(s As String) As String
-        ' Greedy: removes everything from the first "(" to the last ")" on the line. Example:
+        ' Removes each parenthesised group that holds no nested parentheses. Example:
         ' "ファイル(&F)" becomes "ファイル".
-        Const m_delpat As String = "\(&*.*\)"
+        Const m_delpat As String = "\(&*[^()]*\)"
         Dim re As Regex = New Regex(m_delpat)
         Return re.Replace(s, "")
     End Function
@@ -119,9 +119,9 @@ Public Module TaoRegular
 
     Public Function SecsionData(filename As String,
                                  secname As String) As String
-        ' secname is inserted into the pattern unescaped. The section body runs after "[secname]"
+        ' secname is inserted into the pattern escaped. The section body runs after "[secname]"
         ' up to the next "[".
-        Dim pat As String = "(?<= *\[" & secname & "\])[^\[]+?([^\[].+(?<!EOF)\r\n)+"
+        Dim pat As String = "(?<= *\[" & Regex.Escape(secname) & "\])[^\[]+?([^\[].+(?<!EOF)\r\n)+"
         Return FileSearch(filename, pat)
     End Function
 End Module
