@@ -109,7 +109,7 @@ Public Class taoromantrance
         Dim roman As New StringBuilder()
         Dim workval As Integer = val
         '=== 変換対象が正の整数で3999以下の場合
-        If 0 < val Or val < 3999 Then
+        If 0 < val AndAlso val <= 3999 Then
             '=== Keyの大きい方（左側）から順番に見ていく
             Dim k As Object
             ' Greedy from the largest key down. Example: 1994 gives m, cm, xc, iv.
