@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Public Module ZenteNix
     ''' <summary>
     ''' worktopleft is never assigned and stays (0,0). workbottomright is filled by GetWorkArea and
-    ''' holds the working area's width and height.
+    ''' holds the working area's bottom-right corner in screen coordinates.
     ''' </summary>
     Private worktopleft As New Point()
     Private workbottomright As New Point()
@@ -76,7 +76,7 @@ Public Module ZenteNix
 
         Dim sz As New Size(CInt(Screen.GetWorkingArea(frm).Width), CInt(Screen.GetWorkingArea(frm).Height))
 
-        workbottomright = New Point(sz.Width, sz.Height)
+        workbottomright = New Point(Screen.GetWorkingArea(frm).Right, Screen.GetWorkingArea(frm).Bottom)
         '        自身を含むモニターの境界
         Dim sa As Rectangle = Screen.GetBounds(frm)
 
