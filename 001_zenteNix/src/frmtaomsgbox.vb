@@ -92,7 +92,10 @@ Public Class frmtaomsgbox
         ' label is then narrowed by both side margins to 725 - 48 = 677.
         If panelwidth > m_maxPaneWidth Then
             panelwidth = m_maxPaneWidth - lblmsg.Left * 2
+            lblmsg.AutoSize = False
             lblmsg.Width = panelwidth
+            lblmsg.Height = lblmsg.GetPreferredSize(New Size(panelwidth, 0)).Height
+            panelheight = lblmsg.Height + lblmsg.Location.Y * 2
             MessagePaneSize.Width = m_maxPaneWidth
         Else
             MessagePaneSize.Width = panelwidth
@@ -337,8 +340,8 @@ Public Class frmtaomsgbox
         CancelButton = Button5
         FormInit(msg, caption, btn)
         MeShowDialog(owner)
-        ' If no button was clicked, the result falls back to taoMsgSaveNo.
-        Dim tmr As taomsg.TaoMsgSaveResult = taomsg.TaoMsgSaveResult.taoMsgSaveNo
+        ' If no button was clicked, the result falls back to TaoMsgCancel.
+        Dim tmr As taomsg.TaoMsgSaveResult = taomsg.TaoMsgSaveResult.TaoMsgCancel
         Select Case m_clickbtnno
             Case 1
                 tmr = taomsg.TaoMsgSaveResult.TaoMsgSave
