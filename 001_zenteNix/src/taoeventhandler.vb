@@ -164,7 +164,7 @@ Public Module taoeventhandler
         SingleTextBoxAddHandler(txtbox)
     End Sub
     Private Sub SingleTextBoxAddHandler(ByRef txtbox As TextBox)
-        RemoveHandler txtbox.Enter, AddressOf TxtNonSelect
+        RemoveHandler txtbox.GotFocus, AddressOf TxtNonSelect
         RemoveHandler txtbox.KeyPress, AddressOf SingleKeyPress
         AddHandler txtbox.GotFocus, AddressOf TxtNonSelect
         AddHandler txtbox.KeyPress, AddressOf SingleKeyPress
@@ -229,9 +229,10 @@ Public Module taoeventhandler
         If ctltag.Count = 2 Then
             Dim min As Single = CType(ctltag(0), Single)
             Dim max As Single = CType(ctltag(1), Single)
-            ' Text must convert to Single here; the Tag rules are the same as in
+            ' Text that does not convert to Single is taken as 0; the Tag rules are the same as in
             ' IntegerValueCheck.
-            Dim val As Single = CType(txtbox.Text, Single)
+            Dim val As Single = 0
+            Single.TryParse(txtbox.Text, val)
             If min = max Then
                 If val <= 0 AndAlso min < 0 Then
                     emsg = "正の値としてください"
@@ -277,9 +278,12 @@ Public Module taoeventhandler
         lbl.AutoSize = True
         lbl.Text = msg
 
-        Dim sz As SizeF = txtbox.CreateGraphics().MeasureString(msg, lbl.Font)
+        Dim sz As SizeF
+        Using g As Graphics = txtbox.CreateGraphics()
+            sz = g.MeasureString(msg, lbl.Font)
+        End Using
         Dim w As Integer = CInt(sz.Width)
-        Dim f As Int32 = obj.Left + obj.Width
+        Dim f As Int32 = obj.ClientSize.Width
         Dim ptOffset As Point = txtbox.Location
         ' Shifts the label left when it would pass the right edge: X 300, width 120 and edge 380
         ' give X = 255.
@@ -684,13 +688,13 @@ Public Module taoeventhandler
     Private Function TopParentForm(ByVal cont As Control) As Form
         ' The search starts at the parent and returns the nearest Form ancestor, or Nothing.
         Dim pc As Control = cont.Parent
-        Do
+        Do While Not pc Is Nothing
             If TypeOf pc Is Form Then
                 Return CType(pc, Form)
             Else
                 pc = pc.Parent
             End If
-        Loop While Not pc Is Nothing
+        Loop
         Return Nothing
     End Function
 
