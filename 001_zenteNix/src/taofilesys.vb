@@ -117,7 +117,7 @@ Public Module taofilesys
 
         Dim di As New IO.DirectoryInfo(path)
 
-        If (di.Attributes And IO.FileAttributes.Directory) = IO.FileAttributes.Directory Then
+        If di.Exists AndAlso (di.Attributes And IO.FileAttributes.Directory) = IO.FileAttributes.Directory Then
             Return True
         Else
             Return False
