@@ -347,7 +347,7 @@ Partial Public Module taogrfx
 
         ' The ray runs along pos.Y to the right, and an odd crossing count means inside. For a
         ' square from 0 to 10 and pos (5,5), only the right edge is crossed, giving 1.
-        secpos = New PointF(maxp.X * 2.0F, pos.Y)
+        secpos = New PointF(maxp.X + Math.Abs(maxp.X) + (maxp.X - minp.X), pos.Y)
 
         maxcross = 0
         For i = 0 To poly.Length - 2
@@ -383,7 +383,7 @@ Partial Public Module taogrfx
         Dim m As Integer
         Dim i As Integer
         s = poly.Length
-        m = s \ 2
+        m = (s + 1) \ 2
         If PointPointLength(poly(0), poly(s - 1)) = 0.0F Then
             s -= 1
         End If
@@ -1053,6 +1053,7 @@ Partial Public Module taogrfx
         Dim ret() As Integer
         Dim i As Integer
         Dim count As Integer
+        Poly = CType(Poly.Clone(), PointF())
         If PolyDirection(Poly) < 0 Then
             ReversalRotate(Poly)
         End If
@@ -1061,8 +1062,8 @@ Partial Public Module taogrfx
         PolyMinPosRotate(Poly)
         count = 0
         ReDim ret(-1)
-        ' The last entry is skipped; for a closed poly it repeats Poly(0).
-        For i = 0 To Poly.Length - 2
+        ' For a closed poly the last entry repeats Poly(0) and is skipped.
+        For i = 0 To PolyPosMaxIndex(Poly)
             If Corner(Poly, Poly(i)) = 2 Then
                 ReDim Preserve ret(count)
                 ret(count) = i
