@@ -230,7 +230,7 @@ Partial Public Module taogrfx
                 ElseIf kouhoulap = TaoLINEPOINT.LP_ENDEX Then
                     pos1 = pos2
                     pos2 = poly(resultparr)
-                    kouhoulap = LineCrossPoint(poly((i + 1)), poly((i + 2)), pos1, pos2, cpos, 4)
+                    kouhoulap = LineCrossPoint(poly((i + 1)), poly(If(i + 2 < poly.Length, i + 2, 1)), pos1, pos2, cpos, 4)
                     If kouhoulap = TaoLINEPOINT.LP_FIRSTEX Then
                         tmparr.Add(cpos)
                         For j As Integer = resultparr To (i + 1)
@@ -380,7 +380,9 @@ Partial Public Module taogrfx
                 Return retarr
             End If
         ElseIf iarr.Length > 2 Then
-            For i As Integer = 2 To iarr.Length - 2
+            houkou1 = HoukouTime(poly(iarr(0)), poly(iarr(1)))
+            houkou1 = HoukouTimeHoukou(houkou1)
+            For i As Integer = 1 To iarr.Length - 2
                 houkou2 = HoukouTime(poly(iarr(i)), poly(iarr(i + 1)))
                 houkou2 = HoukouTimeHoukou(houkou2)
                 If houkou1 <> houkou2 Then
@@ -430,7 +432,7 @@ Partial Public Module taogrfx
         tmparr = New ArrayList
         ' Corners are taken in pairs. Each pair (a, b) gives the piece from poly(a + 1) to
         ' poly(b), closed with poly(a) and poly(a + 1).
-        For i As Integer = 0 To iarr.Length - 1 Step 2
+        For i As Integer = 0 To iarr.Length - 2 Step 2
             For j As Integer = iarr(i) + 1 To iarr(i + 1)
                 tmparr.Add(poly(j))
             Next
@@ -713,7 +715,7 @@ Partial Public Module taogrfx
         End If
         Dim lens As Single = 0
         For i As Integer = 0 To maxlen
-            lens += PointPointLength(poly(i), poly(i + 1))
+            lens += PointPointLength(poly(i), poly((i + 1) Mod poly.Length))
         Next
         Return lens
     End Function
@@ -743,13 +745,13 @@ Partial Public Module taogrfx
         Dim k1 As TaoLINEPOINT
         For i As Integer = 0 To foot
             p1 = poly(i)
-            p2 = poly((i + 1))
+            p2 = poly((i + 1) Mod poly.Length)
             For k = 0 To foot
                 ' The same edge and its direct neighbours are skipped, since neighbours always
                 ' share a vertex.
                 If (i - k) < -1 OrElse (i - k) > 1 Then
                     p3 = poly(k)
-                    p4 = poly((k + 1))
+                    p4 = poly((k + 1) Mod poly.Length)
                     k1 = LineCrossPoint(p1, p2, p3, p4, aaa, 4)
                     ' A crossing counts only when LineCrossPoint and then LineAndPoint both give a
                     ' result strictly between LP_FIRSTEND and LP_SECONDEND.
