@@ -219,7 +219,7 @@ Partial Public Module taogrfx
         ' Holds linecount - maxlen + 1 segments. With 5 points and maxlen 1, that is 4 segments,
         ' joining poly(0..4) pairwise.
         Dim resultline(linecount - maxlen) As TaoLine
-        For i = 0 To linecount - maxlen
+        For i = 0 To Math.Min(linecount - maxlen, linecount - 1)
             resultline(i).pos1 = poly(i)
             resultline(i).pos2 = poly(i + 1)
         Next
@@ -392,7 +392,7 @@ Partial Public Module taogrfx
         Dim laststart As Integer
         Dim splitarr As ArrayList
         Dim p1 As TaoLine() = Poly2taoLines(poly)
-        Dim startpos As Integer
+        Dim startpos As Integer = p1.Length
         Dim p2 As TaoLine() = Poly2taoLines(delpoly)
         Dim p2count As Integer = p2.Length
         Array.Resize(p1, p1.Length + p2.Length)
@@ -422,7 +422,7 @@ Partial Public Module taogrfx
             newpoly(i - (addindex + 1)) = poly(i)
         Next
         For i = 0 To addindex
-            newpoly(widthct - 1 + i) = poly(i)
+            newpoly(widthct - 1 - addindex + i) = poly(i)
         Next
         newpoly(widthct) = addpos
         newpoly(heightct) = newpoly(0)
@@ -437,8 +437,8 @@ Partial Public Module taogrfx
     '矩形にフィットする矩形(x軸にフィットした矩形)
     '================================================================
     Public Function BoundingRectAngle(ByVal pos() As PointF) As PointF()
-        Dim firstpos As New PointF(1000, 1000)
-        Dim endpos As New PointF(0, 0)
+        Dim firstpos As New PointF(Single.MaxValue, Single.MaxValue)
+        Dim endpos As New PointF(Single.MinValue, Single.MinValue)
         For i = 0 To pos.Length - 1
             If SingleCompare(firstpos.X, pos(i).X) = 1 Then
                 firstpos.X = pos(i).X
