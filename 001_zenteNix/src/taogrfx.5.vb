@@ -373,7 +373,7 @@ As Boolean
                                 MinHP = SingleCompare(lineminQ, member(j).pos1.Y)
                                 If MinHP = 1 Then lineminQ = member(j).pos1.Y : minp = j
                             ElseIf MinHP = 1 Then
-                                lineminP = member(j).pos1.X : minp = j
+                                lineminP = member(j).pos1.X : lineminQ = member(j).pos1.Y : minp = j
                             End If
                         Case 2
                             MinHP = SingleCompare(lineminQ, member(j).pos1.Y)
@@ -381,7 +381,7 @@ As Boolean
                                 MinHP = SingleCompare(lineminP, member(j).pos1.X)
                                 If MinHP = 1 Then lineminP = member(j).pos1.X : minp = j
                             ElseIf MinHP = 1 Then
-                                lineminQ = member(j).pos1.Y : minp = j
+                                lineminQ = member(j).pos1.Y : lineminP = member(j).pos1.X : minp = j
                             End If
                         Case 3, 4
                             MinHP = SingleCompare(lineminP, member(j).pos1.X)
