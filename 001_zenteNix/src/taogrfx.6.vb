@@ -424,7 +424,7 @@ Partial Public Module taogrfx
             If Lines(n1).pos1.X > 0 Then
                 For n2 = 0 To n - 1
                     '   pos1を0にしたlineは候補から外す
-                    If n1 <> n2 AndAlso Lines(n2).pos1.X > 0 Then
+                    If n1 <> n2 AndAlso Lines(n1).pos1.X > 0 AndAlso Lines(n2).pos1.X > 0 Then
 
                         lc = LineOverLap(Lines(n1), Lines(n2))
                         If lc <> 0 Then
