@@ -327,7 +327,7 @@ Partial Public Module taogrfx
                         Lapcheck = 1
                     Case TaoLINEPOINT.LP_ENDEX
                         lapline.pos1 = line2.pos1
-                        lapline.pos2 = line2.pos2
+                        lapline.pos2 = line1.pos2
                         Lapcheck = 1
                 End Select
 
@@ -368,7 +368,7 @@ Partial Public Module taogrfx
                         lapline.pos2 = line1.pos2
                         Lapcheck = 1
                     Case 2 To 5
-                        lapline.pos1 = line1.pos1
+                        lapline.pos1 = line2.pos2
                         lapline.pos2 = line1.pos2
                         Lapcheck = 1
                     Case TaoLINEPOINT.LP_END, TaoLINEPOINT.LP_ENDEX
@@ -846,6 +846,7 @@ Partial Public Module taogrfx
         For benumber = 0 To lastnumber - 1
             bepos1 = lines(benumber).pos1
             bepos2 = lines(benumber).pos2
+            If bepos1.X = 0 Then Continue For
 
             For konumber = benumber + 1 To lastnumber
                 curpos1 = lines(konumber).pos1
