@@ -266,6 +266,7 @@ Public Module taomsg
         End If
 
         g.Dispose()
+        sf.Dispose()
 
         Return pt
     End Function
@@ -282,6 +283,7 @@ Public Module taomsg
         lbl.Refresh()
         System.Threading.Thread.Sleep(2000)
         owner.Controls.Remove(lbl)
+        lbl.Dispose()
 
 
     End Sub
@@ -333,6 +335,7 @@ Public Module taomsg
         lbl.Refresh()
         System.Threading.Thread.Sleep(2000)
         owner.Controls.Remove(lbl)
+        lbl.Dispose()
     End Sub
 
 
