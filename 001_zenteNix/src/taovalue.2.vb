@@ -53,6 +53,7 @@ Partial Public Module taovalue
             If (cdg.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel) Then
                 '変更
                 GetFontDialog = cdg.Font
+                If GetFontDialog IsNot ban Then ban.Dispose()
             Else
                 GetFontDialog = ban
             End If
@@ -86,10 +87,9 @@ Partial Public Module taovalue
 
     '文字列をSingleに変える
     Public Function TryParseToSingle(s As String) As Boolean
-        ' Single.Parse throws on Nothing or on unparsable text, so this either returns True or
-        ' throws; it never returns False.
-        Dim d As Single = Single.Parse(s)
-        Return True
+        ' Single.TryParse returns False on Nothing or on unparsable text instead of throwing.
+        Dim d As Single
+        Return Single.TryParse(s, d)
     End Function
 
     Public Function taoCSng(ByVal sng As String) As Single
@@ -696,11 +696,11 @@ Partial Public Module taovalue
 
     'enumの最大値 enum開始値は常に０とする
     Public Function EnumMaxValue(ByVal enumtype As Type) As Integer
-        EnumMaxValue = [Enum].GetNames(enumtype).Max()
+        EnumMaxValue = [Enum].GetValues(enumtype).Cast(Of Integer)().Max()
     End Function
 
     Public Function EnumMinValue(ByVal enumtype As Type) As Integer
-        EnumMinValue = [Enum].GetNames(enumtype).Min()
+        EnumMinValue = [Enum].GetValues(enumtype).Cast(Of Integer)().Min()
     End Function
 
 #End Region
