@@ -296,9 +296,11 @@ Partial Public Module taovalue
         ' InvalidCastException.
         For i As Integer = 0 To array1.Count - 1
             arr1 = array1(i)
+            count = 0
             For ii As Integer = 0 To array2.Count - 1
                 If arr1.Contains(array2(ii)) = True Then count += 1
             Next
+            If array2.Count = count Then Return True
         Next
         Return (array2.Count = count)
     End Function
