@@ -28,7 +28,9 @@ Public Class CustomRenderer
         Dim i As Integer = 0
         Dim tsb As ToolStripButton
         ' m_btn grows by one per button and stays Nothing when there are none.
-        For Each tsb In m_owner.Controls
+        For Each item As ToolStripItem In m_owner.Items
+            tsb = TryCast(item, ToolStripButton)
+            If tsb Is Nothing Then Continue For
             ReDim Preserve m_btn(i)
             m_btn(i) = tsb
             i += 1
