@@ -108,6 +108,7 @@ Public Class ListViewItemComparer
         _comparetype = 1
     End Sub
     Public Sub New(ByVal sorttype As SubSortType)
+        _order = System.Windows.Forms.SortOrder.Ascending
         _subindex = sorttype.columindex
         _suborder = sorttype.order
         _comparetype = 2
