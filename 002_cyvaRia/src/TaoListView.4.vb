@@ -38,8 +38,8 @@ Partial Public Class TaoListView
         If data = "" Then
             Return
         End If
-        ' Fields are always split on a comma, whatever m_sep is.
-        Dim strs() = Split(data, ",")
+        ' Fields are split on m_sep, the same separator GetOneLineData joins with.
+        Dim strs() = Split(data, m_sep)
         Dim lv = MakeListviewItem(strs)
         If lv IsNot Nothing Then
             ListView1.Items.Add(lv)
@@ -97,11 +97,9 @@ Partial Public Class TaoListView
 
     Public Function DataReSet(ByVal data As String) As Int32
         Dim undotxt = ""
-        If m_undo IsNot Nothing Then
-            ' The state before the change is captured ahead of the reload. The entry is "tvreset",
-            ' separator, old data, separator, and the new data is appended after the reload.
-            undotxt = "tvreset" & m_undosep & GetItemData() & m_undosep
-        End If
+        ' The state before the change is captured ahead of the reload. The entry is "tvreset",
+        ' separator, old data, separator, and the new data is appended after the reload.
+        undotxt = "tvreset" & m_undosep & GetItemData() & m_undosep
 
 
         ' The scroll position is read before the rows are replaced and restored afterwards, so the
@@ -114,8 +112,8 @@ Partial Public Class TaoListView
 
         TaoEditDataSet(data)
 
+        undotxt = undotxt & GetItemData()
         If m_undo IsNot Nothing Then
-            undotxt = undotxt & GetItemData()
             m_undo.Add(undotxt)
         Else
             ' With no history object, the change goes out through UndoRedoData instead of being
@@ -176,11 +174,9 @@ Partial Public Class TaoListView
         Dim index As Int32 = -1
         If m_indexes IsNot Nothing Then
             count = m_indexes.Count
-            ' A selection collection with no items returns early and leaves the buttons as they
-            ' were. A missing collection falls through as count 0.
-            If count = 0 Then
-                Return
-            Else
+            ' A selection collection with no items, like a missing collection, falls through as
+            ' count 0.
+            If count > 0 Then
                 index = m_indexes(0)
             End If
         End If
@@ -364,7 +360,7 @@ Partial Public Class TaoListView
             i1 = i2 - 1
             strs(i1) = lvi.SubItems(i2).Text
         Next
-        ' Unlike ItemsAdd, which always splits on a comma, this joins with m_sep.
+        ' Joins with m_sep, the same separator ItemsAdd splits on.
         Return Join(strs, m_sep)
     End Function
 
@@ -582,9 +578,9 @@ Partial Public Class TaoListView
 
         For i2 As Int32 = 0 To ListView1.Items.Count - 1
             lvi = ListView1.Items(i2)
-            ' This overload uses the item's Checked property, which MakeListviewItem sets to
-            ' False, not the mark in the row text.
-            If lvi.Checked Then
+            ' Rows are picked by the mark at the start of the row text, not by the item's Checked
+            ' property.
+            If lvi.Text.IndexOf(m_markchecktrue) = 0 Then
                 ReDim Preserve ss(i1)
                 ss(i1) = lvi.SubItems(subindex).Text
                 i1 += 1
