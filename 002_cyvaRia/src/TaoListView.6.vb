@@ -83,7 +83,7 @@ Partial Public Class TaoListView
 
         ListView1.Refresh()
 
-        Return count + 1
+        Return count - 1
 
     End Function
 
@@ -223,7 +223,7 @@ Partial Public Class TaoListView
         If data.Length = 0 Then Return res
 
         'For undo command
-        count = ListView1.Items.Count + 1
+        count = 0
 
         str = ""
         If Not m_undo Is Nothing Then
@@ -241,7 +241,7 @@ Partial Public Class TaoListView
         Next i
 
         'if data added listview(data added) then undo regist
-        If count >= ListView1.Items.Count + 1 Then
+        If count > 0 Then
             If m_topkeep Then m_topindex = Me.TopItemIndex
             ReNumber()
 
