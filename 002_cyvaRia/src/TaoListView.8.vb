@@ -26,11 +26,12 @@ Partial Public Class TaoListView
         Dim index As Integer = e.ItemIndex
         Dim colindex As Integer = e.ColumnIndex
 
-        ' Only the brush for the current mode is created, chosen by m_multi. The Using block that
-        ' fills with it disposes it afterwards.
-        If m_multi = False Then
+        ' Only the brush for the current mode is created, chosen by m_multi, and only for a cell
+        ' that is filled. The Using block that fills with it disposes it afterwards.
+        Dim selcell As Boolean = Not Me.m_indexes Is Nothing AndAlso m_indexes.Contains(index) AndAlso (m_fullselect OrElse colindex = m_subselectindex)
+        If selcell AndAlso m_multi = False Then
             brs = New SolidBrush(_SINGLECLR)
-        Else
+        ElseIf selcell Then
             brshs = New SolidBrush(_MULUTICLR)
         End If
 
@@ -50,6 +51,7 @@ Partial Public Class TaoListView
                 End If
             Else
                 If colindex = m_subselectindex Then
+                    If Me.m_multi = False Then brshs = brs
                     Using brshs
                         e.Graphics.FillRectangle(brshs, e.Bounds)
                     End Using
