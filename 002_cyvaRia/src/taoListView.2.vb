@@ -85,6 +85,7 @@ Partial Public Class TaoListView
     ''' container, so NewInit can run more than once and must stay safe to repeat.
     ''' </summary>
     Protected Overrides Sub InitLayout()
+        MyBase.InitLayout()
         Call NewInit()
     End Sub
 
