@@ -441,6 +441,7 @@ Partial Public Class TaoListView
             Return (m_updnbuttonenable)
         End Get
         Set(ByVal value As Boolean)
+            m_updnbuttonenable = value
             upButton.Enabled = value
             dnButton.Enabled = value
         End Set
@@ -452,6 +453,7 @@ Partial Public Class TaoListView
             Return (m_selecbuttonvisible)
         End Get
         Set(ByVal value As Boolean)
+            m_selecbuttonvisible = value
             fulllineButton.Visible = value
             mulutiButton.Visible = value
             Separator3.Visible = value
@@ -622,7 +624,9 @@ Partial Public Class TaoListView
         Dim imglist As New ImageList
         Dim height As Integer = CInt(m_linepit * m_fontscale)
         imglist.ImageSize = New Size(1, height)
+        Dim oldlist As ImageList = ListView1.SmallImageList
         ListView1.SmallImageList = imglist
+        If oldlist IsNot Nothing Then oldlist.Dispose()
     End Sub
     <Category("taoListView"), Description("登録アイテム数")>
     Public ReadOnly Property TaoItemsCount() As Integer
@@ -1001,10 +1005,7 @@ Partial Public Class TaoListView
     Public Function TaoDataUndoSet(data() As String) As Integer
         If data.Length = 0 Then Return 0
         If m_topkeep Then m_topindex = TopItemIndex
-        Dim undodata As String = ""
-        If m_undo IsNot Nothing Then
-            undodata = "tvadds" & m_undosep & GetItemData() & m_undosep
-        End If
+        Dim undodata As String = "tvadds" & m_undosep & GetItemData() & m_undosep
 
         ' The top row has to be read before Items.Clear, because TopItem no longer exists after
         ' clearing.
@@ -1023,8 +1024,8 @@ Partial Public Class TaoListView
         ReNumber()
         ' The rows after the change are appended only after ReNumber, so the undo record holds the
         ' renumbered data.
+        undodata &= GetItemData()
         If m_undo IsNot Nothing Then
-            undodata &= GetItemData()
             m_undo.Add(undodata)
         Else
             RaiseEvent UndoRedoData(Me, undodata)
