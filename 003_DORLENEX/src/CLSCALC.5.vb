@@ -309,7 +309,7 @@ Partial Public Class Clscalc
             ' Reads from m_hqlfileno, so this works only while the record file of the current case
             ' is open.
             FileGet(m_hqlfileno, w, rno)
-            XyewString(w, lr, s)
+            XyewString(w, ew.saikilr, s)
             st = st & s & vbCrLf
             wlr = w.saikilr
 
@@ -531,7 +531,7 @@ Partial Public Class Clscalc
         Dim ewrec As Xyew
         ewrec = pew
 
-        supindex = SearchColm(kaino - 1, pos)
+        supindex = SearchColm(kaino - 1, memlr.pos2)
 
         ewrec.pn1 = pn
         ewrec.pn2 = 0
@@ -621,7 +621,7 @@ Partial Public Class Clscalc
         Dim supindex As Integer
         S = taovalue.PointPointLength(memlr.pos1, memlr.pos2)
         a = taovalue.PointPointLength(memlr.pos2, pos)
-        supindex = SearchColm(eq.kaino - 1, pos)
+        supindex = SearchColm(eq.kaino - 1, memlr.pos2)
 
         eq.span = -S
         eq.a = a
