@@ -321,7 +321,7 @@ Public Class ClsEditUndo
         If s = "" Then
             s = "Undoデータはありません"
         Else
-            s = "Undo:" & Trim(s)
+            s = "Undo:" & Trim(s.Substring(0, s.Length - vbCrLf.Length))
         End If
 
         Return s
@@ -340,7 +340,7 @@ Public Class ClsEditUndo
         If s = "" Then
             s = "Redoデータはありません"
         Else
-            s = "Redo:" & Trim(s)
+            s = "Redo:" & Trim(s.Substring(0, s.Length - vbCrLf.Length))
         End If
 
         Return s
