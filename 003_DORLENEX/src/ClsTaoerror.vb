@@ -293,7 +293,8 @@ Public Class clstaoError
             End If
 
         Next ii
-        CountChange(ERRTYPE.MESSAGE, m_message.Count)
+        m_msgcount = m_message.Count
+        CountChange(ERRTYPE.MESSAGE, m_msgcount)
 
     End Sub
     Friend Sub CalcMessageSet(ByVal msg As String)
