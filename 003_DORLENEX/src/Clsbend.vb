@@ -508,7 +508,7 @@ Public Class Clsbend
             simen = houkoulist(start)
             index = start
             For ii = start + 1 To count - 1
-                If simen > houkoulist(ii) Then
+                If houkoulist(index) > houkoulist(ii) Then
                     index = ii  'インデックスのスワップ　'2012.02.01
                 End If
             Next
@@ -710,6 +710,7 @@ Public Class Clsbend
                 gerdindex = gno - 1
                 kaiindex = kaino - 1
             Case TaoMember.RCHARI
+                gno -= 1
                 If gno >= 1000 Then
                     gerdindex = gno - 1000
                 Else
@@ -881,13 +882,13 @@ Public Class Clsbend
             With m_bendgird(index)
                 kaino = .kaino - 1
                 member = .member
-                gno = .index
+                gno = .index - 1
             End With
         Else
             With m_secongird(index - m_bendgirdcount)
                 kaino = .kaino - 1
                 member = .member
-                gno = .index
+                gno = .index - 1
             End With
         End If
         ' kaino here is a floor index; floor index 0 is never written.
@@ -1296,11 +1297,11 @@ Public Class Clsbend
         For i = 0 To m_bendwallcount - 1
             bw = m_bendewall(i)
             arr = BendWallSupportGerd(bw)
-            ' A non-empty list is read as two entries. When no beam is found, both indices keep
+            ' A non-empty list gives its first and last entries. When no beam is found, both indices keep
             ' their current value, which is 0 on a new entry.
             If arr.Count > 0 Then
                 m_bendewall(i).bendgirdindex1 = CInt(arr(0))
-                m_bendewall(i).bendgirdindex2 = CInt(arr(1))
+                m_bendewall(i).bendgirdindex2 = CInt(arr(arr.Count - 1))
             End If
         Next
     End Sub
@@ -1477,9 +1478,10 @@ Public Class Clsbend
         For i = 0 To m_calccount - 1
             bc = m_bendcalcdata(i)
             ret = ColmNAns(bc, tempstr)
-            ' The loop ends only when the smallest Cr of the group rises above minck. Each pass
-            ' must deepen at least one beam through BendGerdHeiUp. If UpperHei returns the same
+            ' The loop ends when the smallest Cr of the group rises above minck or stops changing.
+            ' Each pass deepens beams through BendGerdHeiUp. If UpperHei returns the same
             ' depth for every span, the deflections and Cr stay the same from pass to pass.
+            Dim prevrate As Single = -1
             Do
                 TawamiCalc(bc)
                 '剛性低減係数計算
@@ -1489,6 +1491,10 @@ Public Class Clsbend
                 If SingleCompare(minrate, minck) = 1 Then
                     Exit Do
                 End If
+                If SingleCompare(minrate, prevrate) = 0 Then
+                    Exit Do
+                End If
+                prevrate = minrate
                 BendGerdHeiUp(bc)
             Loop Until SingleCompare(minrate, minck) = 1
             ' bc is a copy of the structure, so the new deflections and minrigit reach the group
@@ -1648,14 +1654,16 @@ Public Class Clsbend
                     If gerdlist.Contains(j) = False Then
                         gerdlist.Add(j)
                     End If
-                    ' Every beam in the group needs gsup; BendGirdSupport leaves it Nothing for a
+                    ' A beam without gsup adds no supports; BendGirdSupport leaves it Nothing for a
                     ' beam with fewer than two supports.
-                    For k = 0 To bg.gsup.Length - 1
-                        '基点リスト
-                        If preslist.Contains(bg.gsup(k)) = False Then
-                            preslist.Add(bg.gsup(k))
-                        End If
-                    Next
+                    If Not bg.gsup Is Nothing Then
+                        For k = 0 To bg.gsup.Length - 1
+                            '基点リスト
+                            If preslist.Contains(bg.gsup(k)) = False Then
+                                preslist.Add(bg.gsup(k))
+                            End If
+                        Next
+                    End If
                 End If
             Next
             discount = preslist.Count
@@ -2272,9 +2280,8 @@ Public Class Clsbend
         delta = Math.Abs(delta2 - delta1) / width
         wallcr = 1 + 150 * (delta + gerdcra + gerdcrb)
         wallcr = 1 / wallcr
-        ' The "Cr = 1" text is chosen from the plain sum of the inputs, while the returned value
-        ' comes from the formula above.
-        If delta2 + delta1 + gerdcra + gerdcrb = 0 Then
+        ' The "Cr = 1" text is chosen when the terms of the formula above sum to zero.
+        If delta + gerdcra + gerdcrb = 0 Then
             siki = "Cr = 1"
             Return wallcr
         Else
@@ -2461,7 +2468,7 @@ Public Class Clsbend
                 ' Stored beam indices start at 1.
                 TempSelectDraw(g_gerd(kaino - 1, gindex - 1), TaoMember.HARI)
             Else
-                TempSelectDraw(g_rchari(kaino - 1, gindex - 1), TaoMember.HARI)
+                TempSelectDraw(g_rchari(kaino - 2, gindex - 1), TaoMember.RCHARI)
             End If
         Else
             If Not kaino = g_curkai Then
@@ -2485,7 +2492,7 @@ Public Class Clsbend
         Dim bc As BendCalcData
         Dim spcount As Integer
 
-        For i = 0 To m_bendgird.Length - 1
+        For i = 0 To m_bendgirdcount - 1
             With m_bendgird(i)
                 If .kaino = kaino Then
                     If .index = gno Then
@@ -2724,6 +2731,10 @@ Public Class Clsbend
     Public Sub BendWallInit()
         m_bendwallcount = -1
         m_bendgirdcount = 0
+        m_secondgirdcount = 0
+        Erase m_bendewall, m_bendgird, m_secongird
+        m_ewallrigity.Clear()
+        m_gerdrigity.Clear()
         mCalcFlag = 0
         mEP0 = g_appdata.g_calcpewall
         mEp1 = g_appdata.g_calckosikabe
