@@ -658,7 +658,7 @@ Partial Public Class Clscalc
     End Sub
 
     Friend Function EwallRatioAns() As String
-        Dim buf As String = EwallRatioAnsHanrei()
+        Dim buf As String = ""
         ' Storeys are listed from the top down to 1.
         For k As Integer = m_kaisuu To 1 Step -1
             buf &= k.ToString & vbCrLf & vbCrLf
@@ -686,7 +686,7 @@ Partial Public Class Clscalc
             buf = ""
         End If
         '開始インデックス
-        Dim kaiStart As Integer = kaino - m_kaimin
+        Dim kaiStart As Integer = kaino - 1
 
         buf &= "X方向" & vbCrLf
         Dim mloop2 As Integer = m_ewalllen.GetLength(3) - 1
@@ -789,7 +789,7 @@ Partial Public Class Clscalc
     ''' <returns></returns>
     ''' <remarks></remarks>
     Friend Function JisinKaiCePower(ByVal kaino As Integer, ByVal xy As XYHoukou, ByRef jisinp As Single) As String
-        Dim kaiindex As Integer = kaino - m_kaimin
+        Dim kaiindex As Integer = kaino - 1
         Dim av As Single = m_ewalllenvalue(0, kaiindex, xy)
         Dim psum As Single
         Dim p1 As Single = 0
@@ -878,7 +878,7 @@ Partial Public Class Clscalc
     ''' <remarks></remarks>
     Friend ReadOnly Property EwallToriStress(ByVal kaino As Integer, ByVal xy As XYHoukou, ByVal jisinwind As Integer) As Integer()
         Get
-            Dim kaiindex As Integer = kaino - m_kaimin
+            Dim kaiindex As Integer = kaino - 1
             Dim index As Integer = 0
             Dim av() As Integer = {}
             For j As Integer = 0 To m_ewalllen.GetLength(m_ewalllen.Rank - 1) - 1
