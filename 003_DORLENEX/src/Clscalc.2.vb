@@ -841,7 +841,8 @@ TaoMember.TUMAKABE, TaoMember.WLOAD})
         ' A sloped load lets SupportValide also take sprt(0) as the support behind pos1, and
         ' the last support past pos2.
         Dim ex As Boolean = Not (w1 = w2)
-        sprt = SupportValide(rsp, mem.Pos1, mem.Pos2, kaino, ex)
+        sprt = SupportValide(rsp, mem.Pos1, mem.Pos2, spnClip(0).kaiindex, ex)
+        If sprt.Length < 2 Then Return 0
 
         Dim sa2 As Integer = LCalc(suport, sprt, mem.Pos1, mem.Pos2, span)
         Dim s12 As Single = PointPointLength(mem.Pos1, mem.Pos2)
@@ -922,7 +923,7 @@ TaoMember.TUMAKABE, TaoMember.WLOAD})
         res = p1.LineAndPoint(p2, sprt(0).pos)
         ' The load starts inside the first span. a is the unloaded part next to sprt(0), b is
         ' the loaded rest, and h2 is the height reached at sprt(1).
-        If res = TaoLINEPOINT.OUTLINEP1 Then
+        If res = TaoLINEPOINT.OUTLINEP1 AndAlso bhelin = 0 Then
             span = PointPointLength(sprt(0).pos, sprt(1).pos)
             suport.span = span
             suport.a = PointPointLength(p1, sprt(0).pos)
