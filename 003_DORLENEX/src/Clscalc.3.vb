@@ -448,6 +448,7 @@ Partial Public Class Clscalc : Implements IDisposable
                     sup = MemberSupport(kaino + 1, loadmemdata, memtype)
                     PCalc2(kaino, memtype, memindex, pos, q.Qa, sup, saiki, 1)
                 ElseIf Uppermemberno = 3 Then
+                    supmemindex(2) = pos
                     PCalcCanty(kaino, supmemindex, q.Qa, saiki, 1)
                 ElseIf Uppermemberno = 0 Then
                     PCalcQ(q, pos, saiki, 1)
@@ -471,6 +472,7 @@ Partial Public Class Clscalc : Implements IDisposable
                     sup = MemberSupport(kaino + 1, loadmemdata, memtype)
                     PCalc2(kaino, memtype, memindex, pos, q.Qb, sup, saiki, 2)
                 ElseIf Uppermemberno = 3 Then
+                    supmemindex(2) = pos
                     PCalcCanty(kaino, supmemindex, q.Qb, saiki, 2)
                 ElseIf Uppermemberno = 0 Then
                     PCalcQ(q, pos, saiki, 2)
@@ -515,6 +517,7 @@ Partial Public Class Clscalc : Implements IDisposable
         q.c = 0
         q.h1 = 0
         q.h2 = 0
+        q.canty = 0
         xyqPut(q)
     End Sub
     '下の計算結果が庇ｻｸﾗｲに載った場合の詰計算
@@ -536,7 +539,7 @@ Partial Public Class Clscalc : Implements IDisposable
         kugis = PointPointLength(mem.Pos1, mem.Pos2)
         kugib = PointPointLength(mem.Pos2, pos)
 
-        UpperColmindex = SearchColm(kaino - 1, pos)
+        UpperColmindex = SearchColm(kaino - 1, mem.Pos2)
         q = New Xyq()
         ' The negative span marks a cantilever. isupmember is HASIRA and Qb is 0, so RecursionCalc
         ' passes this record on no further.
