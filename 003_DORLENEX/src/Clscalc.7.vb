@@ -476,7 +476,7 @@ Partial Public Class Clscalc
         If gerd.F = 1 OrElse gerd.F = 3 Then
             xq = GerdSpanXyqData(gkaiindex, gerd.Pos1, s(0).pos)
             qcount = xq.GetLength(1) - 1
-            If qcount > 0 Then
+            If qcount >= 0 Then
                 If qcount > maxcount Then
                     ReDim Preserve q(spancount - 1, 3, qcount)
                     maxcount = qcount
