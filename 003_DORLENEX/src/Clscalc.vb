@@ -171,15 +171,17 @@ Partial Public Class Clscalc
             ' entry.
             FileOpen(m_qfileno, xyqfilename, OpenMode.Random, (OpenAccess.Default), (OpenShare.Default), xyqsize)
 
-            m_utiwakefile = g_workdir & "\NL.10" & n.ToString
+            Try
+                m_utiwakefile = g_workdir & "\NL.10" & n.ToString
 
-            recordno = CalcPnnKai(n)
+                recordno = CalcPnnKai(n)
 
-            If n = 0 Then
-                mingosa = Math.Max(recordno, mingosa)
-            End If
-
-            FileClose(m_qfileno)
+                If n = 0 Then
+                    mingosa = Math.Max(recordno, mingosa)
+                End If
+            Finally
+                FileClose(m_qfileno)
+            End Try
 
         Next
 
@@ -435,6 +437,8 @@ Partial Public Class Clscalc
 
                 deadweight = PolyMenLoad(polymem(kaiindex, i), kaino, parememb, i, unit)
 
+            Else
+                deadweight = 0
             End If
             If j > 0 Then
 
@@ -518,6 +522,9 @@ Partial Public Class Clscalc
         End If
 
         Dim sup() As Support = SuportMemSuports(sm)
+        If sup.Length = 0 Then
+            Return 0
+        End If
 
         Select Case linehoukou
 
@@ -856,6 +863,7 @@ Partial Public Class Clscalc
                 XyQSuportSetJ(q, sprt(1))
 
                 allwei += QabW(q, 1)
+                rp1 = 1
             End If
         Else
             If crp1 = 1 Then
@@ -889,10 +897,10 @@ Partial Public Class Clscalc
 
                 XyQSuportSetI(q, sprt(suplen_len - 1))
                 allwei += QabW(q, 2)
+                ' The last span has already been booked as an end piece, so the interior loop
+                ' stops one support earlier.
+                suplen_len -= 1
             End If
-            ' The last span has already been booked as an end piece, so the interior loop
-            ' stops one support earlier.
-            suplen_len -= 1
         Else
             If crp2 = 7 Then
                 'endpoint
