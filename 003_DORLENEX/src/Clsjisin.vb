@@ -1177,12 +1177,12 @@ Public Class Clsjisin
                 rex = 1 / (tmp1 + tmp2) * tmp1
                 If hei1 > 0 Then
                     area = tmp1 * len * rex / 2
-                    gx = mem.Pos1.X + (mem.Pos2.X - mem.Pos1.X) * rex * len / 3 - fposx
-                    gy = mem.Pos1.Y + (mem.Pos2.Y - mem.Pos1.Y) * rex * len / 3 - fposx
+                    gx = mem.Pos1.X + (mem.Pos2.X - mem.Pos1.X) * rex / 3 - fposx
+                    gy = mem.Pos1.Y + (mem.Pos2.Y - mem.Pos1.Y) * rex / 3 - fposx
                 Else
-                    area = tmp2 * len * rex / 2
-                    gx = mem.Pos2.X - (mem.Pos2.X - mem.Pos1.X) * rex * len / 3 - fposx
-                    gy = mem.Pos2.Y - (mem.Pos2.Y - mem.Pos1.Y) * rex * len / 3 - fposx
+                    area = tmp2 * len * (1 - rex) / 2
+                    gx = mem.Pos2.X - (mem.Pos2.X - mem.Pos1.X) * (1 - rex) / 3 - fposx
+                    gy = mem.Pos2.Y - (mem.Pos2.Y - mem.Pos1.Y) * (1 - rex) / 3 - fposx
                 End If
                 wei = area * lunit
             End If
@@ -1258,7 +1258,7 @@ Public Class Clsjisin
                 gy = mem.Pos1.Y + (mem.Pos2.Y - mem.Pos1.Y) * rex - fposx
             Case TaoMember.TESURI
                 hei1 = mem.B
-                hei2 = hei2
+                hei2 = hei1
                 wei = len * lunit * hei1
 
                 gx = mem.Pos1.X + (mem.Pos2.X - mem.Pos1.X) / 2 - fposx
