@@ -148,6 +148,7 @@ Public Class Clstaographics
         ' With a StringFormat the alignments are relative to the point (x, y). Center on both axes
         ' centers the text on it.
         m_grfx.DrawString(s, fnt, Brushes.Black, x, y, sf)
+        sf.Dispose()
     End Sub
     Public Sub DrawString(ByVal s As String, ByVal x As Integer, ByVal y As Integer, ByVal angle As Single, ByVal fnt As Font)
         Dim grfxstate As Drawing.Drawing2D.GraphicsState
@@ -169,6 +170,7 @@ Public Class Clstaographics
         ' turned around that same point.
         m_grfx.RotateTransform(angle)
         m_grfx.DrawString(s, fnt, Brushes.Black, 0, 0, sf)
+        sf.Dispose()
         m_grfx.Restore(grfxstate)
     End Sub
 
@@ -454,10 +456,10 @@ Public Class Clstaographics
         ' Nothing is computed before a Graphics exists, because the DPI is read from it.
         ' NewGraphics calls this only after assigning m_grfx.
         If m_grfx IsNot Nothing Then
-            ' Length per pixel, used for the scale extents. At 96 dpi and scale 100 this is 254 /
-            ' 96 / 100 ≈ 0.0265.
-            m_pixelX2M = 254 / m_grfx.DpiX / m_drawscalex
-            m_pixelY2M = 254 / m_grfx.DpiY / m_drawscaley
+            ' Length per pixel, used for the scale extents. At 96 dpi and scale 100 this is 0.0254 *
+            ' 100 / 96 ≈ 0.0265.
+            m_pixelX2M = INCHMETER * m_drawscalex / m_grfx.DpiX
+            m_pixelY2M = INCHMETER * m_drawscaley / m_grfx.DpiY
 
             ' Pixels per meter of real length at a scale of 1:drawscale. For example, 96 dpi and
             ' scale 100 give 96 / (0.0254 * 100) ≈ 37.8 pixels per meter. Every Single overload
@@ -508,7 +510,7 @@ Public Class Clstaographics
             If m_grfx Is Nothing Then Exit Property
             m_drawscaley = value
             ' Unlike DrawScaleX, the y factors and extents are recomputed at once.
-            m_pixelY2M = 254 / m_grfx.DpiY / m_drawscaley
+            m_pixelY2M = INCHMETER * m_drawscaley / m_grfx.DpiY
             m_y2pixel = m_grfx.DpiY / (INCHMETER * m_drawscaley)
             m_scaletop = m_top * m_pixelY2M
             m_scalebottom = m_bottom * m_pixelY2M
@@ -548,12 +550,12 @@ Public Class Clstaographics
         yscale = lenabs / ymeter
         m_drawscaley *= yscale
         m_grfx.ScaleTransform(1, yscale)
-        m_scalebottom = m_bottom * yscale
+        m_scalebottom = m_bottom * m_pixelY2M
     End Sub
     Public Property ScaleLeft() As Single
         Set(ByVal value As Single)
             Dim delta As Single
-            delta = m_scaleleft - value
+            delta = value - m_scaleleft
             m_scaleleft = value
             m_scaleright += delta
             ' The pixel extents are rederived from the new scale values. The Graphics transform is
@@ -568,7 +570,7 @@ Public Class Clstaographics
     Public Property ScaleRight() As Single
         Set(ByVal value As Single)
             Dim delta As Single
-            delta = m_scaleright - value
+            delta = value - m_scaleright
             m_scaleright = value
             m_scaleleft += delta
             m_left = m_scaleleft * m_x2pixel
@@ -586,7 +588,7 @@ Public Class Clstaographics
     Public Property ScaleTop() As Single
         Set(ByVal value As Single)
             Dim delta As Single
-            delta = m_scaletop - value
+            delta = value - m_scaletop
             m_scaletop = value
             m_scalebottom += delta
             m_top = m_scaletop * m_y2pixel
@@ -599,7 +601,7 @@ Public Class Clstaographics
     Public Property ScaleBottom() As Single
         Set(ByVal value As Single)
             Dim delta As Single
-            delta = m_scalebottom - value
+            delta = value - m_scalebottom
             m_scalebottom = value
             m_scaletop += delta
             m_top = m_scaletop * m_y2pixel
@@ -648,6 +650,7 @@ Public Class Clstaographics
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If m_grfx IsNot Nothing Then m_grfx.Dispose()
             End If
         End If
         Me.disposedValue = True
