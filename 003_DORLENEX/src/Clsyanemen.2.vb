@@ -667,7 +667,6 @@ Partial Public Class Clsyanemen : Implements IDisposable
         Else
             m_outpointn(0) = m_outline.Count - 1
         End If
-        m_outpointn(0) = m_outline.Count - 1
         m_outpoly = ArrayList2PointF(m_outline, 0)
         PolyMinMax(m_outpoly, m_outmin.X, m_outmin.Y, m_outmax.X, m_outmax.Y)
         m_level1 = level
