@@ -267,9 +267,9 @@ Partial Public Class Clsyanemen
         Dim i%
         Dim mune As Yoseline
         mune = KiritumaMune()
-        ' An X of 0 is taken as failure, because KiritumaMune returns an unset Yoseline when it
-        ' cannot build the ridge.
-        If mune.p1.X = 0 Then
+        ' A ridge whose two ends coincide is taken as failure, because KiritumaMune returns an
+        ' unset Yoseline when it cannot build the ridge.
+        If mune.p1 = mune.p2 Then
             Dim errormess$
             errormess = "２つの軒先による棟線の作成に失敗しました"
             RaiseEvent MuneMakeError(Me, errormess$)
@@ -588,7 +588,7 @@ Partial Public Class Clsyanemen
         Dim noki1% = noki(0)
         Dim noki2% = noki(1)
         Dim kmune As Yoseline
-        kmune = KiritumaMune(noki1, noki2)
+        kmune = KiritumaMune(noki1, noki2, m_level1, m_level2)
         ' With m_nakanuke at 0, the ridge is returned as built.
         If m_nakanuke = 0 Then Return kmune
         OutLineExtent(kmune)
@@ -721,7 +721,7 @@ Partial Public Class Clsyanemen
         Dim i%
         Dim p, p2 As PointF
         Dim ho2%
-        For i = 0 To poly.Length - 1
+        For i = 0 To poly.Length - 2
             If i <> index Then
                 p = poly(i)
                 p2 = poly(i + 1)
