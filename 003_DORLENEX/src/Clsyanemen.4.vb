@@ -243,12 +243,12 @@ SKIP:
         Dim lst As New ArrayList
         ' Collects every opening whose slope entry at kutin is 0.
         For i1 As Integer = 0 To m_nakanuke - 1
-            kutin += m_outpointn(0) + 1
+            kutin += m_outpointn(i1) + 1
             If m_koubai(kutin) = 0 Then lst.Add(i1)
         Next
         kutin = 0
         For i1 As Integer = 0 To m_nakanuke - 1
-            kutin += m_outpointn(0) + 1
+            kutin += m_outpointn(i1) + 1
             If m_koubai(kutin) = 0 Then
                 noyaneline = NakanukeYanemenCut(i1)
                 ' A failed cut returns -1, and removing -1 changes nothing, so that opening stays
@@ -522,6 +522,7 @@ SKIP:
                         End If
                     Case 2
                         If noChrefnoki = spno Then      'ループ（次の線分と同じ
+                            corner += 1
                         Else
                             spno = noChrefnoki
                         End If
