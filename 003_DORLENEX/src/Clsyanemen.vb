@@ -220,7 +220,7 @@ Partial Public Class Clsyanemen
         For i = m_kariline.Count - 1 To p1 Step -1
             kline1 = m_kariline(i)
             l1.pos1 = m_kariline(i).p1 : l1.pos2 = m_kariline(i).p2
-            For j = i - 1 To p1 + 1 Step -1
+            For j = i - 1 To p1 Step -1
                 kline2 = m_kariline(j)
                 l2.pos1 = m_kariline(j).p1 : l2.pos2 = m_kariline(j).p2
                 ret = LineOverLap(kline1.p1, kline1.p2, kline2.p1, kline2.p2)
