@@ -126,14 +126,18 @@ Public Class Frmcolor
         Dim RgbColor(2) As Integer
         Dim t1 As String = Replace(htmlcolor, "#", "")
         ' Any length other than six after removing "#" leaves the result at 0,0,0. A non-hex
-        ' character makes Convert.ToInt32 throw.
+        ' character also leaves the result at 0,0,0.
         If t1.Length = 6 Then
             Dim t2 As String = t1.Substring(0, 2)
             Dim t3 As String = t1.Substring(2, 2)
             Dim t4 As String = t1.Substring(4, 2)
-            RgbColor(0) = Convert.ToInt32(t2, 16)
-            RgbColor(1) = Convert.ToInt32(t3, 16)
-            RgbColor(2) = Convert.ToInt32(t4, 16)
+            Try
+                RgbColor(0) = Convert.ToInt32(t2, 16)
+                RgbColor(1) = Convert.ToInt32(t3, 16)
+                RgbColor(2) = Convert.ToInt32(t4, 16)
+            Catch ex As FormatException
+                Array.Clear(RgbColor, 0, RgbColor.Length)
+            End Try
         End If
         Return RgbColor
     End Function
