@@ -586,6 +586,7 @@ Partial Public Class Frmdesign
             Else
                 m_gene.g_windkz = 0
             End If
+            Modify = True
         End If
 
 
@@ -1106,7 +1107,7 @@ Partial Public Class Frmdesign
             End If
         Else
             If (chkhorizon.Checked = (m_gene.g_horizoncheck = 1)) = False Then
-                m_gene.g_horizoncheck = 1
+                m_gene.g_horizoncheck = If(chkhorizon.Checked, 1, 0)
                 Modify = True
             End If
         End If
