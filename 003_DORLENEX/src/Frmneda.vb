@@ -84,10 +84,13 @@ Public Class Frmneda
     '----------------------------------------------------------------
     Private Sub cmbjyusyu_DrawItem(sender As Object, e As DrawItemEventArgs) Handles cmbjyusyu.DrawItem
         ' With OwnerDrawFixed this fires for each item as it is drawn, including dropdown rows, so
-        ' the stress boxes follow the last drawn item. e.Index is -1 when there is nothing to
-        ' draw, and the boxes are then cleared.
+        ' it only draws the item text. e.Index is -1 when there is nothing to draw.
         Dim index As Integer = e.Index
-        WoodStressSet(index)
+        e.DrawBackground()
+        If index >= 0 Then
+            TextRenderer.DrawText(e.Graphics, cmbjyusyu.GetItemText(cmbjyusyu.Items(index)), e.Font, e.Bounds, e.ForeColor, TextFormatFlags.Left Or TextFormatFlags.VerticalCenter)
+        End If
+        e.DrawFocusRectangle()
     End Sub
 
     Private Sub WoodStressSet(ByVal index As Integer)
@@ -200,8 +203,8 @@ Public Class Frmneda
     Private Sub Data2Control(ByVal d() As String)
 
         txtname.Text = d(0)
-        txtspan.Text = String.Format(d(1), "0.000")
-        txtpit.Text = String.Format(d(2), "0")
+        txtspan.Text = taoCSng(d(1)).ToString("0.000")
+        txtpit.Text = taoCSng(d(2)).ToString("0")
         Dim ichi As Integer = d(3)
         ' 28 is floor and any other code is balcony, matching the 28/29 that EditData writes.
         If ichi = 28 Then
@@ -209,14 +212,14 @@ Public Class Frmneda
         Else
             optbalc.Checked = True
         End If
-        txtweight.Text = String.Format(d(4), "0")
+        txtweight.Text = taoCSng(d(4)).ToString("0")
         ichi = d(5)
         ' This must follow the floor/balcony choice above, because that choice reloads cmbload
         ' through LoadChange. Setting the index also recomputes txtweight through WeightSet,
         ' replacing the value from d(4), unless the stored number is 0, which gives -1.
         cmbload.SelectedIndex = ichi - 1
-        txtb.Text = String.Format(d(6), "0")
-        txtd.Text = String.Format(d(7), "0")
+        txtb.Text = taoCSng(d(6)).ToString("0")
+        txtd.Text = taoCSng(d(7)).ToString("0")
         ichi = d(8)
         cmbjyusyu.SelectedIndex = ichi - 1
         Dim canty As Integer = d(9)
@@ -406,13 +409,19 @@ Public Class Frmneda
     Private Sub cmdcalc_Click(sender As Object, e As EventArgs) Handles cmdcalc.Click
         ' The preview copies the rows as currently listed into g_clsneda first, so unsaved rows
         ' are included.
+        Dim saved() As String = g_appdata.g_clsneda.NedaDataList()
         Dim data() As String = TaoListView1.GetItemDataes()
         g_appdata.g_clsneda.Add(data)
 
         ' Calc output goes between StartDoc and EndDoc.
-        taowood4print.StartDoc("根太")
-        g_appdata.g_clsneda.Calc()
-        taowood4print.EndDoc(Me)
+        Try
+            taowood4print.StartDoc("根太")
+            g_appdata.g_clsneda.Calc()
+            taowood4print.EndDoc(Me)
+        Finally
+            ' The stored rows are put back so only SaveCheck keeps list changes.
+            g_appdata.g_clsneda.Add(saved)
+        End Try
     End Sub
 
     Private Sub TaoListView1_taoItemsSelectedIndexCollection(sender As Object, indexs As ListView.SelectedIndexCollection) Handles TaoListView1.taoItemsSelectedIndexCollection
