@@ -372,8 +372,8 @@ Module MemberSearch
             Else
                 fhoukou = TaoHouko.AN
             End If
-            suplist = RectMoyaSearch(finp, ffinp, kaiindex, fhoukou)
-            If suplist.Length = 0 Then suplist = RectGerdSearch(finp, ffinp, kaiindex, fhoukou)
+            suplist = RectMoyaSearch(finp, ffinp, kaino + 1, fhoukou)
+            If suplist.Length = 0 Then suplist = RectGerdSearch(finp, ffinp, kaino + 1, fhoukou)
             txt2 = "YANE" & (i + 1).ToString & " : " & SuportMemberAns(suplist)
             txt1 = txt1 & txt2
         Next
