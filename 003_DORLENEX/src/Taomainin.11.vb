@@ -470,9 +470,9 @@ Partial Public Class Taomainin
                 newlist.Add(jfullpath)
             End If
             m_mnuproj(mnuadd) = New ToolStripMenuItem
-            ' The suffix counts the items added so far. Click and delete handlers read it back as
+            ' The suffix is the position in pd. Click and delete handlers read it back as
             ' an index into m_project.
-            m_mnuproj(mnuadd).Name = "menuproj-" & mnuadd.ToString
+            m_mnuproj(mnuadd).Name = "menuproj-" & jindex.ToString
             m_mnuproj(mnuadd).Text = pd(jindex).projname
             mnufileproj.DropDownItems.Add(m_mnuproj(mnuadd))
             AddHandler m_mnuproj(mnuadd).Click, AddressOf RecentMenuClick
