@@ -48,6 +48,7 @@ Partial Public Class Taomainin
 
         Dim hakamapoly As TaoPolyLoad
         hakamapoly = HakamaYane()
+        If hakamapoly.pos Is Nothing Then Exit Sub
         Dim sSV, sIndex As String
 
         Dim gposf As PointF
@@ -185,6 +186,8 @@ Partial Public Class Taomainin
             ReDim poly.Z(3)
 
             HakamaYaneLevel(poly, kaiindex)
+        Else
+            Return Nothing
         End If
         Dim macropolydata As TaoPolyLoad
 
@@ -813,6 +816,12 @@ Partial Public Class Taomainin
         End If
         Dim bk As frmgerd
         bk = New frmgerd(0)
+        AddHandler bk.FormClosed, Sub()
+                                      If bk.Modify = True AndAlso g_curkai > 1 AndAlso g_curmember = TaoMember.HARI Then
+                                          m_propfrm.KaiMemberChange(g_curkai, g_curmember)
+                                          ReDrawJob()
+                                      End If
+                                  End Sub
         AddHandler bk.FormClosed, AddressOf modoreless_FormClosed
         bk.Show()
 
