@@ -239,6 +239,7 @@ Partial Public Class Taomainin
             g_picheight = PicDraw.Height
             GraphicsStart(PicDraw)
             ' ingrfx is recreated after each resize so drawing matches the new picture box size.
+            If ingrfx IsNot Nothing Then ingrfx.Dispose()
             ingrfx = PicDraw.CreateGraphics
             drawcanvas = PicDraw
             SetScale(g_scaleleft, g_scalebottom, PicDraw, g_scale)
@@ -663,8 +664,8 @@ Partial Public Class Taomainin
         SetScale(s1.X, s2.X, s2.Y, s1.Y, PicDraw)
     End Sub
     Private Sub XYMoveDraw(ByVal move As Integer)
-        Dim hmove As Single = 0
-        Dim vmove As Single = 0
+        Dim hmove As Single = g_scaleleft
+        Dim vmove As Single = g_scalebottom
         Select Case move
             Case 1
                 hmove = g_scaleleft - 4 * g_module
@@ -675,12 +676,12 @@ Partial Public Class Taomainin
             Case 4
                 vmove = g_scalebottom - 4 * g_module
         End Select
-        ' Both offsets are floored at g_module. The axis not named by move starts at 0, so it is
-        ' also passed as g_module.
-        If hmove < g_module Then
+        ' The moved offset is floored at g_module. The axis not named by move keeps its current
+        ' origin.
+        If hmove < g_module AndAlso (move = 1 OrElse move = 3) Then
             hmove = g_module
         End If
-        If vmove < g_module Then
+        If vmove < g_module AndAlso (move = 2 OrElse move = 4) Then
             vmove = g_module
         End If
         SetScale(hmove, vmove, PicDraw, g_scale)
@@ -725,12 +726,12 @@ Partial Public Class Taomainin
         ' from m_btnmem.
         For i As Integer = 0 To m_btn.Length - 1
             If Object.ReferenceEquals(m_btn(i), sender) Then
-                m_inmember = m_btnmem(i)
-                ' m_inmember already holds the new member when this check fails, but none of the
-                ' buttons or menus below have been updated yet.
-                If MemberSiyouCheck(m_inmember) = False Then
+                ' m_inmember keeps the previous member when this check fails, matching the
+                ' buttons and menus, which have not been updated.
+                If MemberSiyouCheck(m_btnmem(i)) = False Then
                     Exit Sub
                 End If
+                m_inmember = m_btnmem(i)
                 iconpoly.Enabled = PolyMemberTrue(m_inmember)
                 mnupolyin.Enabled = iconpoly.Enabled
                 MemberButtonChecked(m_inmember)
