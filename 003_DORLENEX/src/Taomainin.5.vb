@@ -16,6 +16,7 @@ Partial Public Class Taomainin
         mnuaidxor.Enabled = False
         mnumakeyanemen.Enabled = False
         mnucheckwallyanemen.Enabled = False
+        mnuaidyanedivied.Enabled = False
 
         Select Case m_inmember
             Case TaoMember.KABE
@@ -161,7 +162,7 @@ Partial Public Class Taomainin
 #Region "階切り替え時の処理"
     Private Sub FlorButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        Dim butarray As ToolStripButton() = {iconf1, iconf2, iconf3, iconf4}
+        Dim butarray As ToolStripButton() = {iconf1, iconf2, iconf3, iconf4, iconf5}
 
         For i As Integer = 0 To butarray.Length - 1
             ' The floor number is the 1-based position of the clicked button in this array. A
@@ -210,10 +211,10 @@ Partial Public Class Taomainin
 
     Private Sub FlorButtonChecked(kaino As Integer)
 
-        Dim butarray As ToolStripButton() = {iconf1, iconf2, iconf3, iconf4}
+        Dim butarray As ToolStripButton() = {iconf1, iconf2, iconf3, iconf4, iconf5}
 
         For i As Integer = 0 To butarray.Length - 1
-            ' Exactly one floor button ends up checked. A kaino outside 1 to 4 unchecks them all
+            ' Exactly one floor button ends up checked. A kaino outside 1 to 5 unchecks them all
             ' and leaves g_curkai as it was.
             If i = kaino - 1 Then
                 g_curkai = kaino
