@@ -456,7 +456,8 @@ Partial Public Class Taomainin
         mnuaidyanelevel.MouseLeave, _
         mnuaidyanedivied.MouseLeave, _
         mnuaidxor.MouseLeave, _
-        mnuaidyane.MouseLeave
+        mnuaidyane.MouseLeave, _
+        mnuaidyanehakama.MouseLeave
 
         Me.Statusmousejob.Text = ""
 
@@ -727,7 +728,7 @@ Partial Public Class Taomainin
             ' More than three clicks with the last one back on the first closes the area.
             If PointPointLength(m_inposf(m_clickcount - 1), m_inposf(0)) = 0 Then  'START==END
                 Dim poly() As PointF
-                poly = Point2Poly(m_inposf(m_clickcount - 1), m_inposf(0))
+                poly = m_inposf
                 '------------------------------------------
                 undo_searchcls.SearchPoly = poly
                 '------------------------------------------
@@ -747,6 +748,7 @@ Partial Public Class Taomainin
             length = PointPointLength(m_inposf(0), m_inposf(result - 1))
             If length = 0 Then                                                  'ポリゴン始点終点一致
                 Call Send2SearchClsArea(m_inposf)
+                SearchJobNext()
                 Return
             End If
         ElseIf result = 1 Then                                                      '１クリック
@@ -812,6 +814,8 @@ Partial Public Class Taomainin
         Dim pos2_o As PointF
         pos1_o = data.Pos1
         pos2_o = data.Pos2
+        Dim pos2_src As PointF
+        pos2_src = pos2_o
 
         Dim ang1 As Single
 
@@ -857,7 +861,7 @@ Partial Public Class Taomainin
         ' properties.
         colmintex1 = SearchColmTypeMember(g_curkai, TaoMember.HASIRA, pos1_o, True)
         Dim colmintex2 As Integer
-        colmintex2 = SearchColmTypeMember(g_curkai, TaoMember.HASIRA, pos2_o, True)
+        colmintex2 = SearchColmTypeMember(g_curkai, TaoMember.HASIRA, pos2_src, True)
         ColmMemberData(TaoMember.HASIRA, colm_kai, colmintex1, colm1)
         ColmMemberData(TaoMember.HASIRA, colm_kai, colmintex2, colm2)
         '------柱の捜索-----------------
