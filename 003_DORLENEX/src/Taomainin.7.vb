@@ -875,6 +875,7 @@ Partial Public Class Taomainin
             Case SnapMode.Cross
                 pf = CrossPosSearch(rp)
                 rtn = pf.X > 0
+                If rtn Then rp2 = ClientValue(pf, 3)
             Case SnapMode.CrossH
                 ' These snaps act only while iconcross is checked; otherwise the click returns -1.
                 If iconcross.Checked Then
