@@ -38,7 +38,7 @@ Partial Public Class Taomainin
         outpos = Nothing
         ' pos2.X stays zero when the snap mode is neither Horizon nor Vetical. In that case the
         ' zero PointF comes back and p is left as it was.
-        If line.pos2.X > 0 Then
+        If m_snapmode = SnapMode.Horizon OrElse m_snapmode = SnapMode.Vetical Then
             If TaoMemberCrossPoint(clientP, line, outpos, 0) = 1 Then
                 ' p is ByRef, so the caller's pixel position moves to the snapped crossing as
                 ' well.
@@ -457,9 +457,8 @@ Partial Public Class Taomainin
         '全屋根面にチェックが入っている時は全ての屋根面([0][1][2][4単独][4不整形][4三角]を作成する
         Dim cou As Integer
         cou = MemberKaiMaxIndex(TaoMember.YANEMEN, g_curkai)
-        ' The ORed test holds for every value of g_curmember, so the current member is always
-        ' reset to YANE here.
-        If g_curmember <> TaoMember.YANE OrElse Not (g_curmember = TaoMember.YANE3) Then
+        ' Any current member other than YANE or YANE3 is reset to YANE here.
+        If g_curmember <> TaoMember.YANE AndAlso Not (g_curmember = TaoMember.YANE3) Then
             g_curmember = TaoMember.YANE
         End If
         If cou = 0 Then
