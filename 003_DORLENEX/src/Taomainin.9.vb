@@ -292,6 +292,7 @@ Partial Public Class Taomainin
             ' vbCrLf. The before order is wall, pair, columns; the after order is wall, columns,
             ' pair.
             UndoRedoAdd("defewall:" & undoredo & ":" & defstr)
+            If iconPoint.Checked Then m_jobmode = 1 Else m_jobmode = 0
         Else
             CancelJob()
         End If
