@@ -330,7 +330,7 @@ Public Class clscolmjoint
                 Case Else
             End Select
         End If
-        Return titlename
+        Return useonlyname
 
     End Function
     Private Function SiyouChrn(Optional useonly As Boolean = False) As Integer()
@@ -346,7 +346,7 @@ Public Class clscolmjoint
                 Case Else
             End Select
         End If
-        Return chrn
+        Return userchrn
     End Function
     Private Function SiyouAlign(Optional useonly As Boolean = False) As Integer()
         Dim align() As Integer = {0, 1, 1, 1, 1}
