@@ -242,15 +242,15 @@ Public Class clsLLload
     ''' <param name="Index"></param>
     ''' <remarks></remarks>
     Public Sub LLDelete(ByVal Index As Integer)
-        If Index >= m_lldata.Length OrElse Index < 0 Then
+        If Index >= m_count OrElse Index < 0 Then
             Exit Sub
         End If
         ' Later entries move down one place. Deleting index 1 from A, B, C leaves A, C with a
         ' count of 2. Deleting the only entry leaves an empty array.
-        For i As Integer = Index To m_lldata.Length - 2
+        For i As Integer = Index To m_count - 2
             m_lldata(i) = m_lldata(i + 1)
         Next
-        m_count = m_lldata.Length - 1
+        m_count = m_count - 1
         ReDim Preserve m_lldata(m_count - 1)
         m_modify = True
     End Sub
