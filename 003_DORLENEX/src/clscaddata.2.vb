@@ -33,6 +33,7 @@ Partial Public Class clscaddata
                     hp = "lg" & middlegroup.ToString("X") & vbCrLf
                     hp &= "lgn" & "軸組図-" & (middlegroup + 1).ToString & vbCrLf
                     jwdraw = hp
+                    middlegroupmax = middlegroup
                 End If
                 layerno = kaino Mod 16
                 hp = "ly" & layerno.ToString("X") & vbCrLf
