@@ -283,6 +283,7 @@ Partial Public Class clscaddata
                 ' Returning empty here avoids an out-of-range index.
                 If index < 0 Then Return md
                 md = TukaMember(index)
+                If md = "" Then Return md
                 ' Every post line is prefixed with "ci ", the same command the legend uses with
                 ' CircleData for posts.
                 Dim tukap() As String = Split(md, vbCrLf)
@@ -305,7 +306,7 @@ Partial Public Class clscaddata
                 End If
                 If kaino < 1 Then Return md
                 md = YaneMember(kaino)
-            Case 7, 8
+            Case 7
                 namedata = SHDdata(kaino)
                 If namedata <> "" Then
                     md = "cc0" & vbCrLf
@@ -478,7 +479,6 @@ Partial Public Class clscaddata
         For j As Integer = 0 To pos.Length - 1
             cmm &= String.Format(cmm2, pos(j).X, pos(j).Y)
         Next
-        cmm &= cmm2 & vbCrLf
         Return cmm
     End Function
 
@@ -842,10 +842,11 @@ Partial Public Class clscaddata
         hd = EwallHanrei(pposx, pposy)
         fd &= hd
         pposy = pposy - 1500
-        ' KanamonoHanrei and HinWallHanrei take y by value, so only the fixed 1500 step separates
-        ' their starting points.
+        ' KanamonoHanrei and HinWallHanrei take y by value, so y is stepped past the hardware rows
+        ' here before the fixed 1500 step.
         hd = KanamonoHanrei(pposx, pposy)
         fd &= hd
+        If hd <> "" Then pposy -= (CountChar(hd, vbCrLf) \ vbCrLf.Length - 2) * 5 * m_scale
         pposy = pposy - 1500
         hd = HinWallHanrei(pposx, pposy)
         fd &= hd
