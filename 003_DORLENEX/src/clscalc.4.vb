@@ -211,7 +211,7 @@ Partial Public Class Clscalc
                 Case ColmStressType.MGPKY
                     sv(i - st) = Me.MerikomiGPKY(kaiindex, colmindex)
                 Case ColmStressType.MGP7S
-                    sv(i - st) = Me.ColmGP07S(kaiindex, colmindex)
+                    sv(i - st) = Me.MerikomiMGP7S(kaiindex, colmindex)
                 Case ColmStressType.MGPS
                     sv(i - st) = Me.MerikomiGPS(kaiindex, colmindex)
                 Case ColmStressType.MGPKXS
@@ -313,7 +313,7 @@ Partial Public Class Clscalc
                 Case VloadType.GP17S
                     stress += .ColmGP1(kaino - 1, index) + CInt(m_colmvn(3, kaino - 1, index) * m_snow7)
                 Case VloadType.GP135S
-                    stress += .ColmGP2(kaino - 1, index) + CInt(m_colmvn(3, kaino - 1, index) * m_snow35)
+                    stress += .ColmGP1(kaino - 1, index) + CInt(m_colmvn(3, kaino - 1, index) * m_snow35)
             End Select
         End With
         Return stress
@@ -340,7 +340,7 @@ Partial Public Class Clscalc
                         stress += .ColmGP1(kaino - 1, i)
                         stress += CInt(m_colmvn(3, kaino - 1, i) * m_snow7)
                     Case VloadType.GP135S
-                        stress += .ColmGP2(kaino - 1, i)
+                        stress += .ColmGP1(kaino - 1, i)
                         stress += CInt(m_colmvn(3, kaino - 1, i) * m_snow35)
                 End Select
             Next
@@ -362,7 +362,7 @@ Partial Public Class Clscalc
                 stress = Me.ColmGP1(kaiindex, colmindex)
                 stress += CInt(m_colmvn(3, kaiindex, colmindex) * m_snow7)
             Case VloadType.GP135S
-                stress = Me.ColmGP2(kaiindex, colmindex)
+                stress = Me.ColmGP1(kaiindex, colmindex)
                 stress += CInt(m_colmvn(3, kaiindex, colmindex) * m_snow35)
         End Select
         stress /= 1000
