@@ -108,7 +108,7 @@ Partial Public Class Clscalc
                 Dim tpnx, tpny As Integer
                 Dim center As PointF = CenterPos(e.Pos1, e.Pos2)
                 'X方向
-                EW.xy = XYHoukou.XHoukou : EW.ph = ForceDirection.Non
+                EW.xy = XYHoukou.XHoukou : EW.ph = ForceDirection.Non : EW.ewvalue = xew
                 ''ここがくせものだ(分布荷重から、点荷重の壁を計算する時は考慮が必要)
                 tpnx = xew * 1960 * height * kakudo  '雑壁法ここ
                 EW.pn1 = tpnx * beta1 * alphx : EW.pn2 = -tpnx * beta2 * alphx  ''分布荷重の時
@@ -126,14 +126,14 @@ Partial Public Class Clscalc
                 End If
                 'Y方向
                 tpnx = xew * 1960 * height * kakudo2
-                EW.xy = XYHoukou.YHoukou : EW.ph = ForceDirection.Non
+                EW.xy = XYHoukou.YHoukou : EW.ph = ForceDirection.Non : EW.ewvalue = xew
                 If m = 2 Then
                     Dim li As Integer = EwalllineIndex(kaino - 1, c, XYHoukou.YHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(tpnx, -tpnx, beta1, beta2, li, EW, m)
                 Else : EwallTension(tpnx, -tpnx, beta1, beta2, alphy, EW, m)
                 End If
                 tpny = yew * 1960 * height * kakudo2
-                EW.ph = ForceDirection.Reverse
+                EW.ph = ForceDirection.Reverse : EW.ewvalue = yew
                 If m = 2 Then
                     Dim li As Integer = EwalllineIndex(kaino - 1, c, XYHoukou.YHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(-tpny, tpny, beta1, beta2, li, EW, m)
@@ -219,26 +219,26 @@ Partial Public Class Clscalc
             Case 1
                 EW.xy = XYHoukou.YHoukou : EW.ph = ForceDirection.Non : EW.ewvalue = pn1
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.YHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.YHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(NT1, -NT1, beta1, beta2, index2, EW, m)
                 Else : EwallTension(NT1, -NT1, beta1, beta2, alphy, EW, m)
                 End If
                 EW.ewvalue = pn2 : EW.ph = ForceDirection.Reverse
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.YHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.YHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(-NT2, NT2, beta1, beta2, index2, EW, m)
                 Else : EwallTension(-NT2, NT2, beta1, beta2, alphy, EW, m)
                 End If
             Case 2
                 EW.xy = XYHoukou.XHoukou : EW.ph = ForceDirection.Non : EW.ewvalue = pn1
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.XHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.XHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(NT1, -NT1, beta1, beta2, index2, EW, m)
                 Else : EwallTension(NT1, -NT1, beta1, beta2, alphx, EW, m)
                 End If
                 EW.ewvalue = pn2 : EW.ph = ForceDirection.Reverse
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.XHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.XHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(-NT2, NT2, beta1, beta2, index2, EW, m)
                 Else : EwallTension(-NT2, NT2, beta1, beta2, alphx, EW, m)
                 End If
@@ -253,14 +253,14 @@ Partial Public Class Clscalc
                 'X方向
                 EW.xy = XYHoukou.XHoukou : EW.ph = ForceDirection.Non : EW.ewvalue = pn1
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.XHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.XHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(ntx, -ntx, beta1, beta2, index2, EW, m)
                 Else : EwallTension(ntx, -ntx, beta1, beta2, alphx, EW, m)
                 End If
                 ntx = NT2 * kakudo
                 EW.ewvalue = pn2 : EW.ph = ForceDirection.Reverse
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.XHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.XHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(-ntx, ntx, beta1, beta2, index2, EW, m)
                 Else : EwallTension(-ntx, ntx, beta1, beta2, alphx, EW, m)
                 End If
@@ -268,14 +268,14 @@ Partial Public Class Clscalc
                 nty = NT1 * kakudo2
                 EW.xy = XYHoukou.YHoukou : EW.ph = ForceDirection.Non : EW.ewvalue = pn1
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.YHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.YHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(nty, -nty, beta1, beta2, index2, EW, m)
                 Else : EwallTension(nty, -nty, beta1, beta2, alphy, EW, m)
                 End If
                 nty = NT2 * kakudo2
                 EW.ph = ForceDirection.Reverse : EW.ewvalue = pn2
                 If m = 2 Then
-                    index2 = EwalllineIndex(kaino - 1, EW.ph, XYHoukou.YHoukou, e.Pos1, e.Pos2)
+                    index2 = EwalllineIndex(kaino - 1, c, XYHoukou.YHoukou, e.Pos1, e.Pos2)
                     EwallMerikomi(-nty, nty, beta1, beta2, index2, EW, m)
                 Else : EwallTension(-nty, nty, beta1, beta2, alphy, EW, m)
                 End If
