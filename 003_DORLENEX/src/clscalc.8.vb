@@ -190,9 +190,9 @@ Partial Public Class Clscalc
             If g_colm(kaiindex, colmindex).A > 0 Then
                 T = ToosiHasiraTrue(kaiindex + 1, colmindex + 1)
                 If T > 0 Then
-                    ' Once the name is replaced or tagged, it no longer equals "****", so a
+                    ' Once the name is tagged, it no longer equals "****", so a
                     ' through column never raises the overload warning.
-                    K = "(通し柱)"
+                    K &= "(通し柱)"
                     'Aを柱脚の配筋種別を置き換える
                     If g_colm(kaiindex, colmindex).A <> T Then
                         g_colm(kaiindex, colmindex).A = T
@@ -642,7 +642,7 @@ Partial Public Class Clscalc
         Dim F As Integer
         For Z = 0 To A2.Length - 1
             F = jyusyuname.IndexOf(A2(Z))
-            If F >= 0 Then
+            If F >= 0 AndAlso jyusyuname.IndexOf("べい" & A2(Z)) < 0 Then
                 jyusyuname = A2(Z)
                 Return 1
             End If
