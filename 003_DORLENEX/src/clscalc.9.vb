@@ -686,6 +686,10 @@ Partial Public Class Clscalc
             End If
         Next
 
+        If wf2 = 0 Then
+            Return 0
+        End If
+
         Dim soukanwrk As Integer
         ' The result is 150 divided by that maximum, rounded by CInt. For example, 0.5 gives 300,
         ' and 1.2 gives 125, which is below 150.
