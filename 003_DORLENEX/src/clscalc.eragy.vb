@@ -20,7 +20,7 @@ Partial Public Class Clscalc
         Dim saikiname As String = ""
         ' saikinum is the top index of the per-floor dimension, so every result array gets
         ' saikinum + 1 floor slots and is indexed directly by the floor index kai.
-        Dim saikinum = m_kaisuu - m_kaimin
+        Dim saikinum = m_kaisuu - 1
         If jisinwind = 0 Then
             m_jisinewratio = New Single(1, 1, saikinum) {}
         Else
