@@ -171,7 +171,7 @@ Public Class Clscolmcalc
         For kai As Integer = m_kaisuu To m_minkai Step -1
             catno = kai - m_minkai
             ratio(catno) = StanderdKaiCalc(kai)
-            m_standerdOK = (ratio(catno) < 1)
+            m_standerdOK = (ratio(catno) < 1) AndAlso (kai = m_kaisuu OrElse m_standerdOK)
         Next
     End Sub
 
@@ -245,7 +245,7 @@ Public Class Clscolmcalc
             s &= i.ToString & "F：柱　"
             nj = m_standerddata(i - 1).material.clmjyusyu - 1
             s &= g_appdata.g_clsjyusyu.JyusyuName(nj)
-            s &= "　" & m_standerddata(i - 1).material.b.ToString & " x " & m_standerddata(i - 1).material.b.ToString
+            s &= "　" & m_standerddata(i - 1).material.b.ToString & " x " & m_standerddata(i - 1).material.d.ToString
             s &= "　i = " & m_standerddata(i - 1).material.i2.ToString("0.00") & " cm"
             fm = m_standerddata(i - 1).material.MaterialZ
             s &= "　Z = " & fm.ToString("0.0") & " cm^3"
@@ -1054,7 +1054,7 @@ Public Class Clscolmcalc
         s = StanderdMerikomiLoad(st)
         rtn &= s
 
-        s = StanderdJudge(CType(ColmStressType.MGPKXS, StressType), CType(ColmStressType.MGPKXS, StressType), True)
+        s = StanderdJudge(CType(ColmStressType.MGPKXS, StressType), CType(ColmStressType.MGPKYS, StressType), True)
         rtn &= s
         Return rtn
     End Function
@@ -2022,7 +2022,7 @@ Public Class Clscolmcalc
         mtr = calcdata.material
         jy = mtr.gerdjyusyu
         jy2 = 0
-        If kaiindex = 0 OrElse kaiindex = m_minkai Then jy2 = 1
+        If kaiindex = 0 Then jy2 = 1
         jy -= 1
         sb = mtr.ukeb
         mera = mtr.am + (sb * merikomid * n / 100)
@@ -2099,7 +2099,7 @@ Public Class Clscolmcalc
         mtr = calcdata.material
         jy = mtr.gerdjyusyu
         jy2 = 0
-        If kaiindex = 0 OrElse kaiindex = m_minkai Then jy2 = 1
+        If kaiindex = 0 Then jy2 = 1
         jy -= 1
         sb = mtr.ukeb
         mera = mtr.am + (sb * steelL / 100)
@@ -3242,7 +3242,7 @@ Public Class Clscolmcalc
         Dim s1 As String
         kaiindex = kaino - m_minkai
         m_colmdata(kaiindex, clmindex).material = material
-        ColmOneCalc(kaino, m_colmdata(kaiindex, clmindex))
+        ColmOneCalc(kaiindex, m_colmdata(kaiindex, clmindex))
         s1 = m_colmdata(kaiindex, clmindex).CalcResult()
         Return s1
     End Function
@@ -3444,7 +3444,7 @@ Public Class Clscolmcalc
             s1 = zenteNix.taovalue.PointPointLength(g_colm(kaiindex, inside).Pos, g_colm(kaiindex, inside2).Pos)
             If zenteNix.taovalue.SingleCompare(s1, beki) = 1 Then
                 beki = s1
-                cno = inside + 1
+                cno = inside2 + 1
             End If
 
         Next
@@ -3583,7 +3583,7 @@ Public Class Clscolmcalc
     Friend Function ColmBDList(Optional titletrue As Boolean = True) As Single
         Dim rtn As Single
         If titletrue Then
-            g_print.TAO_String("柱断面表(最大検定比)一覧表", 0, rtn, 0)
+            g_print.TAO_String("柱断面表(最大検定比)一覧表", 0, g_print.tao_CurrentY, 0)
             g_print.taoCurrentYadd(2)
         End If
         Dim pit() As Single
@@ -4214,7 +4214,7 @@ Public Class Clscolmcalc
                     errmsg &= String.Format(kakuninjibun, ii3.ToString, (aa.Item(hg) + 1).ToString)
                 Next
             Else
-                If m_standerddata(ii3 - m_minkai).moratio > 1 Then errmsg &= String.Format(kakuninko, ii3.ToString)
+                If m_standerddata(ii3 - m_minkai).maxratio > 1 Then errmsg &= String.Format(kakuninko, ii3.ToString)
             End If
         Next
         g_clserr.FatalErrDelete("柱断面算定")
