@@ -217,7 +217,7 @@ Public Class clsdraw : Implements IDisposable
         ' The last vertex is labelled only when PointPointLength from the first vertex is
         ' positive. A closed 5-point polygon that repeats its first point shows labels 1 to 4.
         If zenteNix.taovalue.PointPointLength(poly(0), poly(ic)) > 0 Then
-            grfx.DrawString(ic.ToString, m_font, Brushes.Black, poly(ic).X + 6, poly(ic).Y + 6)
+            grfx.DrawString((ic + 1).ToString, m_font, Brushes.Black, poly(ic).X + 6, poly(ic).Y + 6)
         End If
     End Sub
 
@@ -380,10 +380,11 @@ Public Class clsdraw : Implements IDisposable
     Friend Sub TextDraw(ByVal txt As String, ByVal x As Single, ByVal y As Single, ByVal h As StringAlignment, ByVal v As StringAlignment)
         If y < 0 Then y += m_scaletop
         Dim cpos = ClientValue(x, y)
-        Dim fm As New StringFormat
-        fm.Alignment = h
-        fm.LineAlignment = v
-        grfx.DrawString(txt, m_font, Brushes.Black, cpos, fm)
+        Using fm As New StringFormat
+            fm.Alignment = h
+            fm.LineAlignment = v
+            grfx.DrawString(txt, m_font, Brushes.Black, cpos, fm)
+        End Using
     End Sub
     Friend Sub TextDraw(ByVal txt As String, ByVal x As Single, ByVal y As Single, ByVal fontsize As Single, ByVal h As StringAlignment, ByVal v As StringAlignment)
         If y < 0 Then y += m_scaletop
@@ -456,7 +457,7 @@ Public Class clsdraw : Implements IDisposable
     End Sub
     ''' <summary>
     ''' The world origin is put at the centre of the picture box, and m_scale is not updated. Here
-    ''' m_scaletop is the smaller value and m_scalebottom the larger.
+    ''' m_scaletop is the larger value and m_scalebottom the smaller.
     ''' </summary>
     Friend Sub SetScale(ByVal PicBox As PictureBox, ByVal drawScaleX As Single, ByVal drawScaleY As Single)
         If m_dpix * drawScaleX * drawScaleY = 0 Then Exit Sub
@@ -467,9 +468,9 @@ Public Class clsdraw : Implements IDisposable
         m_scaleheight = PicBox.Height * m_scaley
 
         m_scaleleft = -m_scalewidth / 2
-        m_scaletop = -m_scaleheight / 2
+        m_scaletop = m_scaleheight / 2
         m_scaleright = m_scaleleft + m_scalewidth
-        m_scalebottom = m_scaletop + m_scaleheight
+        m_scalebottom = m_scaletop - m_scaleheight
 
     End Sub
 
@@ -480,8 +481,10 @@ Public Class clsdraw : Implements IDisposable
     ''' </summary>
     Friend Sub Resize()
         PictuboxSize(m_picdraw)
+        If grfx IsNot Nothing Then grfx.Dispose()
         grfx = NewAutoGraphics(m_picdraw)
         Call SetScale()
+        If ingrfx IsNot Nothing Then ingrfx.Dispose()
         ingrfx = m_picdraw.CreateGraphics()
     End Sub
 
@@ -865,7 +868,7 @@ Public Class clsdraw : Implements IDisposable
             ingrfx.DrawString((i + 1).ToString, m_font, Brushes.Black, poly(i).X + 6, poly(i).Y + 6)
         Next
         If zenteNix.taovalue.PointPointLength(poly(0), poly(ic)) > 0 Then
-            ingrfx.DrawString(ic.ToString, m_font, Brushes.Black, poly(ic).X + 6, poly(ic).Y + 6)
+            ingrfx.DrawString((ic + 1).ToString, m_font, Brushes.Black, poly(ic).X + 6, poly(ic).Y + 6)
         End If
     End Sub
     '一時的なポリゴン表示（塗りつぶし）
@@ -1023,6 +1026,10 @@ Public Class clsdraw : Implements IDisposable
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                If grfx IsNot Nothing Then grfx.Dispose()
+                If ingrfx IsNot Nothing Then ingrfx.Dispose()
+                m_raberdashpen.Dispose()
+                m_font.Dispose()
             End If
         End If
         Me.disposedValue = True
