@@ -1172,6 +1172,7 @@ Public Class clsdxf
         Return s
     End Function
     Private Function JikuName(jiku As String, xy As Integer, layername As String) As String
+        If jiku = "" Then Return jiku
         Dim lines() As String
         lines = Split(jiku, vbCrLf, -1, CompareMethod.Text)
         Dim ms() As String
