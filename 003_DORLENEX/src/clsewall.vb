@@ -62,7 +62,7 @@ Public Class clsewall
 					ElseIf b2 = 2 Then
 						msg &= "木摺"
 					End If
-					If .Board > 10 Then msg &= "+"
+					If b2 > 0 AndAlso b1 > 0 Then msg &= "+"
 					If b1 = 1 Then
 						msg &= "ボード類"
 					ElseIf b1 = 2 Then
@@ -332,6 +332,7 @@ Public Class clsewall
 		' fields k120 is appended, with 7 it is replaced, and any other count returns the line
 		' unchanged.
 		Dim df() = Split(data, ",")
+		If df.Length < 6 Then Return data
 		Dim val = CSng(df(1))
 		Dim kubun As Integer = taovalue.taoCInt(df(2))
 		Dim board As Integer = taovalue.taoCInt(df(4))
