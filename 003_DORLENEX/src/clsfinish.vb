@@ -51,6 +51,10 @@ Public Class clsfinish
                 g_balcload.CountClear()
                 g_balcload.Add(str1)
                 ret = g_balcload.Count
+            Case "MEMLOAD"
+                g_memload.CountClear()
+                g_memload.Add(str1)
+                ret = g_memload.Count
             Case "CEILING"
                 g_ceilingload.CountClear()
                 g_ceilingload.Add(str1)
@@ -658,6 +662,8 @@ Public Class clsfinish
                     g_yaneload.Add(datastr(i))
                 Case "BALC"
                     g_balcload.Add(datastr(i))
+                Case "MEMLOAD"
+                    g_memload.Add(datastr(i))
                 Case "CEILING"
                     g_ceilingload.Add(datastr(i))
                 Case "WALL"
