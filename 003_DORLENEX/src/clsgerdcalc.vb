@@ -914,7 +914,8 @@ Partial Public Class clsgerdcalc : Implements IDisposable
             ' g_gerd F of 1 marks the first span as a cantilever end, and 2 marks the last span.
             If simplecanty = 1 Or simplecanty = 3 Then
                 If ic = 0 Then gspan.simplecanty = 1
-            ElseIf simplecanty = 2 Or simplecanty = 3 Then
+            End If
+            If simplecanty = 2 Or simplecanty = 3 Then
                 If ic = lp - 1 Then gspan.simplecanty = 2
             End If
             ' Loss flags and the female code are set only when m_gerdloss is 1.
@@ -1939,7 +1940,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
                 Dim mem As TaoMember = wfld.member
                 Dim membername As String = g_MemberProp(mem).loadname  '"部材"
                 ic = CInt(ic * ratio)
-                w(yw).loadname = membername
+                w(yw).loadname = membername & wfld.no.ToString
                 w(yw).weight1 = CInt(wfld.width1 * ic)
                 w(yw).weight2 = CInt(wfld.width2 * ic)
                 w(yw).a = wfld.a
@@ -3285,6 +3286,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
         Dim secarea As Single
         Dim zmod As Single
         Dim iimod As Single
+        m_lamifactor = g_appdata.g_clsjyusyu.LaminatedWoodAdjustFactor(gm.jyusyu - 1, wd)
         If m_gerdb = wb AndAlso m_gerdd = wd Then Return False
         WoodBD(wb, wd, secarea, zmod, iimod)
         Dim f As Single = AriAe(wd)
@@ -3307,6 +3309,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
         If m_gerdb = b Then Exit Sub
         m_azi = WoodBDAZI(b)
         m_gerdb = b
+        m_gerdd = 0
     End Sub
 
 
@@ -3554,7 +3557,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
         Dim x1, x2, y1, y2, t6 As Single
         For c1 As Integer = 0 To w.Length - 1
             t1 = w(c1).a * 10
-            t2 = t1 + w(c1).b * 10
+            t2 = w(c1).b * 10
             t3 = w(c1).weight1 / 1000
             t4 = w(c1).weight2 / 1000
             x1 = supmark(0).pos.X + t1
@@ -4199,7 +4202,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
         m_err = New clstaoError
         Dim msg As String = ""
         For kaino As Integer = m_kaisuu To m_minkai Step -1
-            msg = msg & ErrorCheck(kaino)
+            msg = ErrorCheck(kaino)
         Next
 
         Return msg
