@@ -492,7 +492,6 @@ Public Class clshinwall
         End If
         Dim ypos As Single = SiyouDataPrint(useonly)
         g_print.taoCurrentYadd(5)
-        FontSizePop()
 
         Return g_print.tao_CurrentY
     End Function
@@ -547,9 +546,9 @@ Public Class clshinwall
         ' print as "?".
         If g_appdata Is Nothing Then
             s &= RightAdjust("?", w(4))
-            s &= RightAdjust(m_hinwall(index).Wh.ToString("0.00"), w(5))
-            s &= RightAdjust(m_hinwall(index).Bh.ToString("0.00"), w(6))
-            s &= RightAdjust(m_hinwall(index).Oh.ToString("0.00"), w(7))
+            s &= RightAdjust(m_hinwall(index).Bh.ToString("0.00"), w(5))
+            s &= RightAdjust(m_hinwall(index).Oh.ToString("0.00"), w(6))
+            s &= RightAdjust(m_hinwall(index).Bh.ToString("0.00"), w(7))
             s &= RightAdjust("?", w(8))
         Else
             s &= RightAdjust(CStr(1), w(4))
