@@ -245,6 +245,7 @@ Partial Public Class clskiso
             gg As PointF
 
         '大枠の面積情報のリスト作成
+        ReDim m_betadata(-1)
         For i As Integer = 0 To g_gerd.GetLength(1) - 1
             gg = g_gerd(0, i).Pos1
             ' An entry with Pos1.X = 0 ends the list of ground beams in row 0 of g_gerd.
@@ -265,7 +266,7 @@ Partial Public Class clskiso
                     aabeta = BetaAreaData(betapoly) '大枠データの作成
                     aabeta.based = g_betad '底板厚みセット
                     ' The array is resized per panel, so its final length equals the panel count.
-                    ' If no panel is found, it keeps its previous contents.
+                    ' If no panel is found, it stays empty.
                     ReDim Preserve m_betadata(cnt)
                     m_betadata(cnt) = aabeta
                     ' The stored element is passed ByRef, so columns, fix flags and loads are
