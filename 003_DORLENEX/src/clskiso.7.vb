@@ -215,7 +215,7 @@ Partial Public Class clskiso
             ' The loop walks the array passed in. Entries appended by NunoWidthListAdd go into a
             ' new array and are not revisited.
             For li As Integer = 0 To value.Length - 1
-                arr = Split(value(li))
+                arr = Split(value(li), ",")
                 width = CSng(arr(1))
                 index = CInt(arr(0))
                 NunoWidthListAdd(width, index)
@@ -261,7 +261,7 @@ Partial Public Class clskiso
             Dim hensin As Single
             Dim index As Integer
             For li As Integer = 0 To value.Length - 1
-                arr = Split(value(li))
+                arr = Split(value(li), ",")
                 index = CInt(arr(0))
                 hensin = CSng(arr(1))
                 NunoHensinListAdd(hensin, index)
