@@ -134,6 +134,7 @@ Public Class clsopensave
             Select Case value
                 Case taofile.GetFileMode._OPEN, taofile.GetFileMode._SAVE
                     frmfileselect.OpenSave = value
+                    m_opensave = value
                     If value = taofile.GetFileMode._OPEN Then
                         m_form.TaoListView1.TaoMulutiSelectChecked = m_muluti
                     Else
@@ -242,11 +243,11 @@ Public Class clsopensave
 
             Select Case m_filetype
                 Case TaoFileType.taoProject
-                    ProjectType = CType(value, APPTYPE)
+                    ProjectType = g_apptype
                 Case TaoFileType.taoPropfile
                     IniFileType = value
                 Case TaoFileType.taoSiyou
-                    SiyouType = CType(value, TaoSiyou)
+                    SiyouType = m_siyou
             End Select
         End Set
 
