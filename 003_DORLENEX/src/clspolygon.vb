@@ -539,9 +539,10 @@ Public Class clspolygon
                 ElseIf (lap = 2) OrElse (lap = 6) Then
                     'only cross point
                     If Laptrue(pos1, pos2, polyline) = False Then
-                        ' Added without the duplicate check of the branch above, so pc can appear
-                        ' more than once.
-                        arr.Add(pc)
+                        ' Added with the same duplicate check as the branch above.
+                        If arr.Contains(pc) = False Then
+                            arr.Add(pc)
+                        End If
                     End If
                 End If
             Else
@@ -845,12 +846,12 @@ Public Class clspolygon
             ei = po.Length - 3
         End If
         '        top bline to aline
-        posin = zenteNix.taogrfx.PolyInside(m_bpoly, po(ei + 1), m_bmin, m_bmax)
+        posin = zenteNix.taogrfx.PolyInside(m_bpoly, po(po.Length - 1), m_bmin, m_bmax)
         If posin = 0 Then
-            ExcludeLineAdd(po(ei), po(ei + 1), m_aline)
+            ExcludeLineAdd(po(po.Length - 2), po(po.Length - 1), m_aline)
             ei = po.Length - 3
         ElseIf posin = 1 Then
-            IntersectLineAdd(po(ei), po(ei + 1), m_aline)
+            IntersectLineAdd(po(po.Length - 2), po(po.Length - 1), m_aline)
             ei = po.Length - 3
         End If
 
@@ -1098,13 +1099,14 @@ Public Class clspolygon
     End Function
 
     ''' <summary>
-    ''' Returned without PolygonArrayCheck, so lists of any length pass through.
+    ''' Polygons with fewer than 4 points are removed after Lines2Poly.
     ''' </summary>
     Public Function PolygonExclude_B() As ArrayList
         Dim tline() As zenteNix.taogrfx.TaoLine = ExcludeLine_B()
         m_calclinedata = "B_Exclude" & vbCrLf & RegionLineData(tline)
         Dim arr As New ArrayList
         zenteNix.taogrfx.Lines2Poly(tline, arr, True, True)
+        arr = PolygonArrayCheck(arr)
         Return (arr)
     End Function
 
@@ -1719,7 +1721,7 @@ Public Class clspolygon
                         Case zenteNix.taogrfx.TaoInclusion.ExcludeABHit, zenteNix.taogrfx.TaoInclusion.ExcludeBAHit
                             clspoly.Calc(apoly, bpoly)
                             calcarr = clspoly.PolygonExclude_A
-                            arr.Item(ai) = calcarr
+                            arr.Item(ai) = calcarr(0)
                             ' Only the first polygon of the subtraction feeds the next test.
                             apoly = zenteNix.taovalue.ArrayList2PointF(calcarr, 0)
                         Case Else
@@ -1733,7 +1735,7 @@ Public Class clspolygon
                         Case zenteNix.taogrfx.TaoInclusion.ExcludeABHit
                             clspoly.Calc(apoly, bpoly)
                             calcarr = clspoly.PolygonExclude_A
-                            arr.Item(ai) = calcarr
+                            arr.Item(ai) = calcarr(0)
                             apoly = zenteNix.taovalue.ArrayList2PointF(calcarr, 0)
                     End Select
                 Next
