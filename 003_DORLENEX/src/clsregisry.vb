@@ -7,8 +7,12 @@ Public Class Clsregisry
     Public Sub New()
         ' CreateSubKey opens the main key or creates it if absent, so it exists once construction
         ' finishes.
-        If forWriteKey("") Is Nothing Then
+        Dim w As RegistryKey = forWriteKey("")
+        If w Is Nothing Then
             Dim r = Registry.CurrentUser.CreateSubKey(m_mainkey)
+            If r IsNot Nothing Then r.Close()
+        Else
+            w.Close()
         End If
     End Sub
     ''' <summary>
@@ -28,6 +32,7 @@ Public Class Clsregisry
         Else
             reg.SetValue(name, data)
             reg.Close()
+            Return 1
         End If
     End Function
     Friend Sub SetIntegerValue(ByVal key As String, ByVal name As String, ByVal data As Integer)
@@ -92,6 +97,7 @@ Public Class Clsregisry
     ' ใช้เรียกข้อมูลย่อยออกมา
     Friend Function GetSubKeyNames(ByVal keyname As String) As String()
         Dim reg As RegistryKey = forReadKey(keyname)
+        If reg Is Nothing Then Return New String() {}
         Dim k() As String = reg.GetSubKeyNames()
         reg.Close()
         Return k
@@ -127,7 +133,7 @@ Public Class Clsregisry
     Sub ValueType(ByVal key As String, ByVal valuename As String)
         Dim RegKey As String = m_mainkey & key
         Try
-            Dim reg As RegistryKey = Registry.LocalMachine.OpenSubKey(RegKey)
+            Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey(RegKey)
 
             Dim Value As Object = reg.GetValue(ValueName) ' Get value
             reg.Close()
@@ -169,6 +175,7 @@ Public Class Clsregisry
                     ' A version key with its own Version value is complete; its children are
                     ' scanned only when it has none.
                     If name <> "" Then
+                        versionKey.Close()
                         Continue For
                     End If
                     For Each subKeyName As String In versionKey.GetSubKeyNames()
@@ -196,7 +203,9 @@ Public Class Clsregisry
                                 l.Add(m_name)
                             End If
                         End If
+                        subKey.Close()
                     Next
+                    versionKey.Close()
                 End If
             Next
         End Using
@@ -251,6 +260,7 @@ Public Class Clsregisry
     End Sub
     Friend Sub KeyDelete(ByVal key As String, ByVal name As String)
         Dim reg As RegistryKey = Registry.CurrentUser.OpenSubKey(m_mainkey & key, True)
+        If reg Is Nothing Then Return
         ' Deletes child key name under the given key; the same child-key rule applies.
         reg.DeleteSubKey(name, False)
         reg.Close()
