@@ -1151,7 +1151,7 @@ Public Class clsrei46
                 validtotal = m_validmonooki(kaino) + area
                 str = str & m_validmonooki(kaino).ToString("0.000") & " + " & area.ToString("0.000") & " = " & validtotal.ToString("0.000")
                 str = str & vbCrLf
-                m_validarea(kaino) = validtotal
+                m_validarea(kaino - 1) = validtotal
             End If
         End If
         If kaino = 1 Then
@@ -1175,7 +1175,7 @@ Public Class clsrei46
                 End If
                 str = str & " + " & area.ToString("0.000") & " = " & validtotal.ToString("0.000")
                 str = str & vbCrLf
-                m_validarea(kaino) = validtotal
+                m_validarea(kaino - 1) = validtotal
             End If
         End If
         Return str
@@ -1297,6 +1297,7 @@ Public Class clsrei46
             End If
         Else
             str = str & " >= 0.5　OK"
+            str3 = ""
         End If
         ' Building this report text also records a fatal error, so each call for a failing storey
         ' records it again.
