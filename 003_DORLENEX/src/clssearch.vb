@@ -322,7 +322,7 @@ Public Class clssearch
         ' mbuf is a structure, and copying it into sme copies only the reference to its ArrayList.
         ' Each hit therefore gets a new list, so that entries do not share one flag list.
         mbuf.flag = New Collections.ArrayList
-        mbuf.membertype = TaoMemberType.LINE : mbuf.member = mem
+        mbuf.membertype = g_MemberProp(mem).DrawTool : mbuf.member = mem
         Dim bsk As Integer = sk - skaino, bek As Integer = ek - skaino
         For i = bsk To bek
             If i >= 0 Then
@@ -1091,7 +1091,8 @@ Public Class clssearch
         If w45.X = 0 Then Return 0
         Dim tax1 As Integer = JobEnabledData()
         If tax1 = 0 Then Return 0
-        Dim w45of As PointF = New PointF(w45.X - m_originpos.X, w45.Y - m_originpos.Y)
+        Dim w1 As Single = To45Adust(w45.X - m_originpos.X, 4), w2 As Single = To45Adust(w45.Y - m_originpos.Y, 4)
+        Dim w45of As PointF = New PointF(w1, w2)
         Dim kai As Integer, kai2 As Integer
         Dim mem As TaoMember
         Dim index As Integer, sm1 As TaoLoadMember, sm2 As TaoColm, sm3 As TaoRectMember,
