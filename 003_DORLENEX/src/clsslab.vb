@@ -565,7 +565,7 @@ Public Class clsslab
             Case 1.5 <= LYperLx And LYperLx < 1.8
                 R = 0.005
             Case 1.8 <= LYperLx And LYperLx <= 2.0
-                L = (LYperLx - 1.6F)
+                L = (LYperLx - 1.8F)
                 R = -0.001F * L + 0.005F
         End Select
 
