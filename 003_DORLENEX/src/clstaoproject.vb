@@ -1625,7 +1625,7 @@ Public Class clstaoproject
                             g_projectmemo = lst(2)
                         Case 3
                             g_coverdesigner = lst(3)
-                            If g_coverdesigner.IndexOf("1級") > 0 Then g_coverdesigner = Replace(g_coverdesigner, "1級", "一級")
+                            If g_coverdesigner.IndexOf("1級") >= 0 Then g_coverdesigner = Replace(g_coverdesigner, "1級", "一級")
                     End Select
                 Next
             Case "OFFSET"
@@ -1662,6 +1662,7 @@ Public Class clstaoproject
         rtn += "OFFICE=" + g_designeroffice + vbCrLf
         rtn += "COVERDESIGNER=" + g_coverdesigner + vbCrLf
         rtn += "COVERDAY=" + g_coverday.ToString() + vbCrLf
+        rtn += "COVERTITLE=" + g_covertitle + vbCrLf
         Return rtn
     End Function
 
@@ -1744,7 +1745,7 @@ Public Class clstaoproject
         If g_reiXarea <> "" AndAlso g_reiYarea <> "" Then rtn = "REIWIND=" + g_reiXarea + ";" + g_reiYarea + vbCrLf
         If g_reiXAreaSiki <> "" Then rtn += "REIMITUKESIKI_X=" + g_reiXAreaSiki + vbCrLf
         If g_reiYAreaSiki <> "" Then rtn += "REIMITUKESIKI_Y=" + g_reiYAreaSiki + vbCrLf
-        If g_windnewsdata <> "" Then rtn += "WINDNEWSDATA=" + g_windnewsdata + vbCrLf
+        If g_windnewsdata <> "" Then rtn += "WINDNEWSDATA=" + Replace(g_windnewsdata, vbCrLf, g_CR) + vbCrLf
         Return rtn
     End Function
 
@@ -1951,9 +1952,9 @@ Public Class clstaoproject
         Return rtn
     End Function
     Friend Function MixGerdMsgData(Index As Integer) As String
-        Dim rtn As String = g_mixhasira(Index) & vbCrLf
-        rtn &= "重量：" & g_mixhasira.FrameLoad(Index) & vbCrLf
-        rtn &= "剛性EI：" & g_mixhasira.JisinLoad(Index) & vbCrLf
+        Dim rtn As String = g_mixhari(Index) & vbCrLf
+        rtn &= "重量：" & g_mixhari.FrameLoad(Index) & vbCrLf
+        rtn &= "剛性EI：" & g_mixhari.JisinLoad(Index) & vbCrLf
         Return rtn
     End Function
     Public Function SiyouData() As String
