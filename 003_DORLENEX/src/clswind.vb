@@ -1557,7 +1557,7 @@ Public Class Clswind
                     If ct > 0 Then
                         Dim newsxy As XYHoukou
                         Dim hule As Integer
-                        Dim news As taowind.WindNews = XYnews(outpos(n), outpos(n + 1), newsxy)
+                        Dim news As taowind.WindNews = XYnews((outpos(n)), (outpos(n + 1)), newsxy)
                         hule = PolyInside(grouppoly, op4(0), a, b)
                         CutNokiMake(kaiindex + 1, op4(0), op4(1), hule, canty, kailevel, thick, kandk)
                     End If
@@ -1566,7 +1566,7 @@ Public Class Clswind
                     If ct > 0 Then
                         Dim newsxy As XYHoukou
                         Dim hule As Integer
-                        Dim news As taowind.WindNews = XYnews(outpos(n), outpos(n + 1), newsxy)
+                        Dim news As taowind.WindNews = XYnews((outpos(n)), (outpos(n + 1)), newsxy)
                         hule = PolyInside(grouppoly, op4(0), a, b)
                         CutNokiMake(kaiindex + 1, op4(0), op4(1), hule, canty, kailevel, thick, kandk)
                     End If
@@ -1947,7 +1947,7 @@ Public Class Clswind
             newpos = YaneMitukeData(outpos, nz, kaiz, xy)
             MitukeDataAdd(xy, kaino, index, newsw, newpos)
 
-            If i = 1 Then
+            If j = 1 Then
                 newsw = taowind.WindNews.西面
             Else
                 newsw = taowind.WindNews.東面
@@ -1994,7 +1994,7 @@ Public Class Clswind
             nm = PolygonIntersect(poly, cutpoly)
             For j As Integer = 0 To nm.Count - 1
                 ap = nm(j)
-                newpoly = ArrayList2PointF(ap, j)
+                newpoly = ArrayList2PointF(ap, 0)
                 If newpoly.Length > 3 Then
                     MitukeDataAdd(xy, kaino, index, news, newpoly)
                 End If
@@ -2364,7 +2364,7 @@ Public Class Clswind
         Dim newspoly As ArrayList
         ' kaino must be 2 or more, because the rail rows start at storey 2.
         For j As Integer = 0 To m_ebalcoutline(kaino - 2).Count - 1
-            newh = m_ebalcoutline(j)
+            newh = m_ebalcoutline(kaino - 2)(j)
             eaout = ArrayList2PointF(newh, 0)
 
             For i As Integer = 0 To eaout.Length - 2
@@ -2397,7 +2397,7 @@ Public Class Clswind
         Dim newpoly(-1) As PointF
         Dim b As Single = g_tesuri(kaino - 2, index).B
         Dim c As Single = g_tesuri(kaino - 2, index).C
-        Dim d As Single = m_florlevel(kaino)
+        Dim d As Single = m_florlevel(kaino - 1)
         Dim head As ArrayList = New ArrayList
         TesuriMitukeData(pos1, pos2, b, c, d, xy, newpoly, m_mitukewidth, cr1, cr2)
         If newpoly.Length = 5 Then
@@ -2705,8 +2705,6 @@ Public Class Clswind
                         End If
                         membername = LeftAdjust(membername, NAME_N)
                         tot = membername
-
-                        m_area = 0.0!
 
 
                         Dim siki(a - 1) As String
@@ -3180,6 +3178,7 @@ Public Class Clswind
                     ' North and west views are mirrored so they read as seen from outside.
                     ' Polygons with 3 points or fewer are not drawn.
                     If news = taowind.WindNews.北面 OrElse news = taowind.WindNews.西面 Then
+                        poly = CType(poly.Clone(), PointF())
                         PolyChange(poly, news)
                     End If
                     drawcls.PolygonFill(poly, fillcolor)
@@ -3576,6 +3575,8 @@ Public Class Clswind
             For kaino As Integer = m_kaisuu To 1 Step -1
                 ct = 0
                 Dim tsc As Integer = 0
+                ReDim hstring(-1)
+                ReDim mitukeyanehalf(-1)
                 For i As Integer = 0 To newsc
                     Dim k As Integer = mituke(i).kaino
                     Dim nw As taowind.WindNews = mituke(i).news
@@ -3792,7 +3793,7 @@ Public Class Clswind
 
             For kaino As Integer = m_kaisuu To 1 Step -1
                 mado &= kaino.ToString & " 階" & vbCrLf & vbCrLf
-                mado &= m_xtitle & vbCrLf & vbCrLf
+                mado &= m_ytitle & vbCrLf & vbCrLf
                 mado &= m_windp(power, 1).siki(kaino - 1) & vbCrLf & vbCrLf & ChrW(1)
 
             Next kaino
@@ -4103,10 +4104,14 @@ Public Class Clswind
         m_windp(power, xy).kaiarea(kaino - 1) = kaiarea
         m_windp(power, xy).kaipower(kaino - 1) = kaishear
         m_windp(power, xy).kaipowergxy(kaino - 1) = kaishearg
+        gxy = kaishearg / kaishear
         If kaino < m_kaisuu Then
             Dim ar As Single = m_windp(power, xy).area(kaino)
-            Dim psx As Integer = m_windp(power, xy).kaipower(kaino)
-            Dim psxg As Integer = m_windp(power, xy).kaipowergxy(kaino)
+            Dim psx As Integer = m_windp(power, xy).shear(kaino)
+            Dim psxg As Integer = 0
+            For i As Integer = kaino To m_kaisuu - 1
+                psxg += m_windp(power, xy).kaipowergxy(i)
+            Next i
             If hensin = 1 Then
                 strbody &= String.Format(m_totalformat, RightAdjust((kaino + 1).ToString & "F", m_cn(3)) _
                                 , RightAdjust(ar.ToString("0.000"), m_cn(4)) _
@@ -4118,7 +4123,7 @@ Public Class Clswind
                                 , RightAdjust(psx.ToString("0"), m_cn(5))) & vbCrLf
 
             End If
-            ' This adds the storey above's cumulative area (area) and its own force (kaipower).
+            ' This adds the storey above's cumulative area (area) and its cumulative force (shear).
             ' Example: top storey 8000 N, storey below own 6000 N gives 14000 N.
             kaiarea += ar
             kaishear += psx
@@ -4136,7 +4141,7 @@ Public Class Clswind
                                   , RightAdjust(kaishear.ToString("0"), m_cn(5))) & vbCrLf
 
             End If
-            ' gx/gy = Σ(Qw*g) / ΣQw over this storey and the one above. Example: 28000 / 14000 =
+            ' gx/gy = Σ(Qw*g) / ΣQw over this storey and the storeys above. Example: 28000 / 14000 =
             ' 2.000.
             gxy = kaishearg / kaishear
             If hensin = 1 Then
