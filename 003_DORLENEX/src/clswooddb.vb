@@ -246,8 +246,8 @@ Public Class clswooddb
 
 
     ''' <summary>
-    ''' Only fields 0 to 7 are stored; the other four fields that WoodDataCheck requires are not
-    ''' read here. An index outside the array is ignored.
+    ''' Stores all 12 fields that WoodDataCheck requires, y_Fb included. An index outside the array
+    ''' is ignored.
     ''' </summary>
     Private Sub WoodListSet(ByVal Index As Integer, ByVal NewList() As String)
         '樹種リストに追加する
@@ -263,6 +263,10 @@ Public Class clswooddb
         ' Kikaku takes the text by implicit conversion, so field 7 must be numeric text or the
         ' assignment throws.
         mWoodName(Index).Kikaku = NewList(7)
+        mWoodName(Index).JyusyuKubun = zenteNix.taovalue.taoCInt(NewList(8))
+        mWoodName(Index).KyoudoToukyuu = zenteNix.taovalue.taoCInt(NewList(9))
+        mWoodName(Index).JyusyuName = NewList(10)
+        mWoodName(Index).y_Fb = zenteNix.taovalue.taoCSng(NewList(PARAMETACOUNT))
 
         m_woodmodify = True
     End Sub
@@ -567,13 +571,13 @@ Public Class clswooddb
     End Function
 
     ''' <summary>
-    ''' No load-duration factor applies: y_Fb * 100 * 2 / 3 times the laminated factor. E.g. y_Fb 30
+    ''' No load-duration factor applies: WoodFb_y * 100 * 2 / 3 times the laminated factor. E.g. y_Fb 30
     ''' gives 2000, or about 2260 with factor 1.13. The index is not range-checked.
     ''' </summary>
     Public Function AllowFb_Y(ByVal woodindex As Integer, ByVal hei As Single) As Single
         'Y軸まわりの許容曲げ強度
         '幅 < 10cm 同等なら 0.6666
-        Dim y_fb As Single = mWoodName(woodindex).y_Fb
+        Dim y_fb As Single = WoodFb_y(woodindex)
         Dim wy_fb As Single = y_fb * 100
         wy_fb *= 2.0! / 3.0!
         Dim lamifactor As Single = LaminatedWoodAdjustFactor(woodindex, hei)
