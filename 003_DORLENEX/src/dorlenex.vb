@@ -609,7 +609,7 @@ Partial Public Module taowood4
         houkouNo = Houkou(loadmember.Pos1, loadmember.Pos2)
         Dim p1r As Integer
         Dim mtypet As TaoMember
-        Dim listcount As Integer = MemLoadMemberSearch(loadmember, loadtype, kaino, listmem)
+        Dim listcount As Integer = MemLoadMemberSearch(member, loadtype, kaino, listmem)
         ' listmem(0) holds the supporting kind and listmem(1) its slot. With fewer than two
         ' entries nothing supports the first edge, and both results stay 0.
         If listcount > 1 Then
