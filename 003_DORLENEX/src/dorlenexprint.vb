@@ -123,7 +123,7 @@ Partial Module taowood4print
             g_print.TAO_String(jstr, ny, y, StringAlignment.Center, StringAlignment.Far)
         End If
 
-        If itilt = 1 AndAlso iend < m_projmaxjikux Then
+        If itilt = 1 AndAlso iend < m_projmaxjikuy Then
             ly += g_module * m_scale
         End If
         g_print.TAO_Line(x, y, ly, y)
@@ -193,7 +193,7 @@ Partial Module taowood4print
         m_axisposx = ex
         Dim sy As Single = y + addx
         If sy > m_prnheight Then sy = m_prnheight - 10
-        Dim ey As Single = y - (g_xmodule(lasty) - g_xmodule(starty)) * m_scale - addx
+        Dim ey As Single = y - (g_ymodule(lasty) - g_ymodule(starty)) * m_scale - addx
         If ey < y0 + 10 Then ey = y0 + 10
         ' The line style and pen width are restored so that later member drawing is not dotted.
         Dim backstyle = g_print.tao_LineStyle
@@ -688,7 +688,7 @@ Partial Module taowood4print
             ansy = g_print.tao_CurrentY
             g_print.tao_CurrentY = ansy
             g_print.taoCurrentYadd(5)
-            FontSizePop()
+            If job.printitem = Printtype.HorizonJisinX OrElse job.printitem = Printtype.HorizonJisinY Then FontSizePop()
         End If
     End Sub
     Private Sub AnsReiEwalllen(kaino As Integer)
