@@ -368,6 +368,7 @@ Partial Public Class Frmdesign
 			Else
 				m_gene.g_rei46special = 0
 			End If
+			bFlag = True
 		End If
 		
 		Dim fnum() As Single
