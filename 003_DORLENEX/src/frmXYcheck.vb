@@ -89,6 +89,7 @@ Public Class frmXYcheck
             For i = delList.Count - 1 To 0 Step -1
                 cnt = CInt(delList(i))
                 TaoListViewX.taoItems(cnt).Remove()
+                xpos.RemoveAt(cnt)
             Next
         End If
     End Sub
@@ -237,9 +238,11 @@ Public Class frmXYcheck
 
     Private Function XposNearChange(index As Integer, mem As TaoMember, kaiindex As Integer, memindex As Integer, pos As Single, p As Integer) As Single
         Dim newPos As Single
-        ' This needs at least two coordinates, since the first row moves to xpos(1) and the last
-        ' to xpos(index - 1).
-        If index = 0 Then
+        ' With a single coordinate there is no neighbour and the position stays; otherwise the
+        ' first row moves to xpos(1) and the last to xpos(index - 1).
+        If xpos.Count < 2 Then
+            newPos = pos
+        ElseIf index = 0 Then
             newPos = xpos(1)
         ElseIf index = xpos.Count - 1 Then
             newPos = xpos(index - 1)
