@@ -175,6 +175,7 @@ Public Class frmbend
         Dim cmin As Single = zenteNix.taovalue.taoCSng(txtminrigit.Text)
         g_appdata.g_clsbend.m_minck = cmin
         ' The minimum goes both to the calculation object and to the global setting.
+        If g_appdata.g_bendmin <> cmin Then g_appdata.g_modify = True
         g_appdata.g_bendmin = cmin
         '' 計算
         g_appdata.g_clsbend.Calc()
@@ -409,7 +410,7 @@ Public Class frmbend
         ''梁せい
         cmbwoodd.Text = gerds(7)
         ''樹種
-        Dim textint As Integer = gerds(8)
+        Dim textint As Integer = CInt(Val(gerds(8)))
         ' A stored species of 3 selects combo index 2; zero or less leaves the combo as it is.
         If textint > 0 Then
             '' 一覧表はコンボ一覧より１数字が大きい
