@@ -17,7 +17,7 @@ Partial Public Class Frmdesign
         Select Case m_currenttabname
             Case "zaihin"
                 ival = taovalue.taoCInt(txtzainvalue.Text)
-                If ival <= 0 Then
+                If ival < 10 Then
                     retstr = "余裕N値は10以上"
                     Return retstr
                 End If
@@ -33,7 +33,7 @@ Partial Public Class Frmdesign
             Case "mituke"
                 If chkmituke.Checked Then
                     fval = taovalue.taoCSng(txtmituke.Text)
-                    If fval <= 0 Then
+                    If fval <= 0 OrElse fval > 0.3 Then
                         retstr = "外壁厚み考慮の場合、0 以上 0.3 以下を設定ください"
                         Return retstr
                     End If
@@ -67,7 +67,7 @@ Partial Public Class Frmdesign
             Case "column"
                 If chkzakutuhei.Checked Then
                     fval = taovalue.taoCSng(txtcolmgh.Text)
-                    If fval <= 0 Then
+                    If fval < 105 Then
                         retstr = "最小梁せい、105 以上 設定ください"
                         Return retstr
                     End If
