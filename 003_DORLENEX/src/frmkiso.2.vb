@@ -396,6 +396,7 @@ Partial Public Class frmkiso
             isetdata = cmbBar.SelectedIndex
             If .g_barindex <> (isetdata + 1) Then
                 .g_barindex = isetdata + 1
+                bchanged = True
             End If
 
 
@@ -407,6 +408,11 @@ Partial Public Class frmkiso
             isetdata = cmbBaseBar.SelectedIndex
             If .g_basebarindex <> (isetdata + 1) Then
                 .g_basebarindex = isetdata + 1
+                bchanged = True
+            End If
+            isetdata = cmbshearbar.SelectedIndex
+            If .g_shearbarindex <> (isetdata + 1) Then
+                .g_shearbarindex = isetdata + 1
                 bchanged = True
             End If
             scal = taovalue.taoCSng(txtKisoB.Text)
@@ -477,6 +483,11 @@ Partial Public Class frmkiso
                 bchanged = True
             End If
 
+            If chkKisoWeight.Checked Then isetdata = 1 Else isetdata = 0
+            If .g_kisoweicheck <> isetdata Then
+                .g_kisoweicheck = isetdata
+                bchanged = True
+            End If
             If chkKisoBousitu.Checked Then isetdata = 1 Else isetdata = 0
             If .g_kisowccheck <> isetdata Then
                 .g_kisowccheck = isetdata
@@ -502,6 +513,11 @@ Partial Public Class frmkiso
             scal = taovalue.taoCSng(txtBousitu.Text)
             If .g_kisowcwei <> scal Then
                 .g_kisowcwei = scal
+                bchanged = True
+            End If
+            scal = taovalue.taoCSng(txtKisoFactor.Text)
+            If .g_kisofalph <> scal Then
+                .g_kisofalph = scal
                 bchanged = True
             End If
         End With
