@@ -150,7 +150,7 @@ Public Class frmlistview
         If index < Me.yanepos.Length - 1 Then
             line1.pos2 = Me.yanepos(index + 1)
         Else
-            line1.pos2 = Me.yanepos(1)
+            line1.pos2 = Me.yanepos(0)
         End If
         Call taodrawdata.TempLine(line1.pos1, line1.pos2, Color.Red, 2, True)
     End Sub
