@@ -260,6 +260,8 @@ Public Class frmoffset
         Dim index As Integer
         Dim index1n As Integer
         Dim index3n As Integer
+        ReDim index1(-1)
+        ReDim index3(-1)
         For i = 0 To s.Length - 1
             mems = Split(s(i), ",")
             index = CInt(mems(0)) - 1
