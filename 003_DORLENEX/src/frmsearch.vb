@@ -140,6 +140,8 @@ Public Class frmsearch
         cmdcancel.Enabled = be
         ' When members exist, move, parametric and copy are left to JobButtonEnabled.
         If Not be Then
+            ' With the add and delete buttons off, the next search adds again.
+            m_searchjob = 1
             cmdparametric.Enabled = be
             cmddatamove.Enabled = be
             cmddatacopy.Enabled = be
@@ -185,11 +187,13 @@ Public Class frmsearch
     Private Sub cmdsearchadd_Click(sender As Object, e As EventArgs) Handles cmdsearchadd.Click
         Taomainin.SearchFormInit()
         Taomainin.m_searchjob = 1
+        m_searchjob = 1
         SearchModeSet()
     End Sub
     Private Sub cmddel_Click(sender As Object, e As EventArgs) Handles cmddel.Click
         Taomainin.SearchFormInit()
         Taomainin.m_searchjob = 2
+        m_searchjob = 2
         SearchModeSet()
     End Sub
     Private Sub SearchModeSet()
