@@ -300,7 +300,7 @@ Module slab
             Case 1.5 <= LYperLx And LYperLx < 1.8
                 My2 = 0.005
             Case 1.8 <= LYperLx And LYperLx <= 2
-                Lx = LYperLx - 1.6
+                Lx = LYperLx - 1.8
                 My2 = -0.001 * Lx + 0.005
         End Select
         Return My2
@@ -327,7 +327,7 @@ Module slab
                 Mx1 = 0.029 * Lx + 0.0366
             Case 1.4 <= LYperLx And LYperLx < 1.5
                 Lx = LYperLx - 1.4
-                Mx1 = 0.022 * Lx + 0.0395
+                Mx1 = 0.024 * Lx + 0.0395
             Case 1.5 <= LYperLx And LYperLx < 1.6
                 Lx = LYperLx - 1.5
                 Mx1 = 0.02 * Lx + 0.0419
@@ -708,7 +708,7 @@ Module slab
         Select Case True
             Case LYperLx < 1.1
                 Lx = LYperLx - 1
-                My2 = -0.003 * Lx + 0.0167
+                My2 = -0.009 * Lx + 0.0167
             Case 1.1 <= LYperLx And LYperLx < 1.2
                 Lx = LYperLx - 1.1
                 My2 = -0.01 * Lx + 0.0158
@@ -763,7 +763,7 @@ Module slab
     ''' This is the three-fixed case. A single load w scales every coefficient, and the report gets
     ''' a heading chosen by SprtXY.
     ''' </summary>
-    Public Function Slab3FixCalc(ByVal Lx As Single, ByVal Ly As Single, ByVal SprtXY As Integer, ByVal w As Single, ByVal mX1 As Single, ByVal mX2 As Single, ByVal mY1 As Single, ByVal mY2 As Single) As String
+    Public Function Slab3FixCalc(ByVal Lx As Single, ByVal Ly As Single, ByVal SprtXY As Integer, ByVal w As Single, ByRef mX1 As Single, ByRef mX2 As Single, ByRef mY1 As Single, ByRef mY2 As Single) As String
         Dim Lt As Single
         Dim Lp As Single
         Dim strResult As String = ""
@@ -990,7 +990,7 @@ Module slab
     ''' This is the two-fixed, two-supported case. It has the same scaling and report layout as
     ''' Slab3FixCalc, with no support selector.
     ''' </summary>
-    Public Function Slab2FixCalc(ByVal Lx As Single, ByVal Ly As Single, ByVal w As Single, ByVal mX1 As Single, ByVal mX2 As Single, ByVal mY1 As Single, ByVal mY2 As Single) As String
+    Public Function Slab2FixCalc(ByVal Lx As Single, ByVal Ly As Single, ByVal w As Single, ByRef mX1 As Single, ByRef mX2 As Single, ByRef mY1 As Single, ByRef mY2 As Single) As String
         Dim Lt As Single
         Dim Lp As Single
         If Lx < Ly Then
@@ -1039,8 +1039,8 @@ Module slab
                          , ByVal D1 As Single, ByVal D2 As Single _
                      , ByVal Dt1 As Single, ByVal Dt2 As Single _
                     , ByVal Ft As Single _
-                    , ByVal Ax1 As Single, ByVal Ax2 As Single _
-                    , ByVal Ay1 As Single, ByVal Ay2 As Single _
+                    , ByRef Ax1 As Single, ByRef Ax2 As Single _
+                    , ByRef Ay1 As Single, ByRef Ay2 As Single _
                      ) As String
         '短辺方向に生ずる曲げモーメント
         Dim d As Single = D1 - Dt1
