@@ -306,7 +306,7 @@ Module sortswap
                                 minAns = SingleCompare(maxweakval, lmem(kaiindex, maxi).Pos1.Y)
                                 If minAns = 1 Then maxweakval = lmem(kaiindex, maxi).Pos1.Y : mini = maxi
                             ElseIf minAns = 1 Then
-                                weakval = lmem(kaiindex, maxi).Pos1.X : mini = maxi
+                                weakval = lmem(kaiindex, maxi).Pos1.X : maxweakval = lmem(kaiindex, maxi).Pos1.Y : mini = maxi
                             End If
                         Case 2
                             minAns = SingleCompare(maxweakval, lmem(kaiindex, maxi).Pos1.Y)
@@ -314,7 +314,7 @@ Module sortswap
                                 minAns = SingleCompare(weakval, lmem(kaiindex, maxi).Pos1.X)
                                 If minAns = 1 Then weakval = lmem(kaiindex, maxi).Pos1.X : mini = maxi
                             ElseIf minAns = 1 Then
-                                maxweakval = lmem(kaiindex, maxi).Pos1.Y : mini = maxi
+                                maxweakval = lmem(kaiindex, maxi).Pos1.Y : weakval = lmem(kaiindex, maxi).Pos1.X : mini = maxi
                             End If
                         Case 3, 4
                             minAns = SingleCompare(weakval, lmem(kaiindex, maxi).Pos1.X)
@@ -605,7 +605,7 @@ Module sortswap
                                 minAns = SingleCompare(maxweakval, tline(maxi).pos1.Y)
                                 If minAns = 1 Then maxweakval = tline(maxi).pos1.Y : mini = maxi
                             ElseIf minAns = 1 Then
-                                weakval = tline(maxi).pos1.X : mini = maxi
+                                weakval = tline(maxi).pos1.X : maxweakval = tline(maxi).pos1.Y : mini = maxi
                             End If
                         Case 2
                             minAns = SingleCompare(maxweakval, tline(maxi).pos1.Y)
@@ -613,7 +613,7 @@ Module sortswap
                                 minAns = SingleCompare(weakval, tline(maxi).pos1.X)
                                 If minAns = 1 Then weakval = tline(maxi).pos1.X : mini = maxi
                             ElseIf minAns = 1 Then
-                                maxweakval = tline(maxi).pos1.Y : mini = maxi
+                                maxweakval = tline(maxi).pos1.Y : weakval = tline(maxi).pos1.X : mini = maxi
                             End If
                         Case 3, 4
                             minAns = SingleCompare(weakval, tline(maxi).pos1.X)
