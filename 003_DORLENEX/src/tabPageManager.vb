@@ -57,7 +57,7 @@ Friend Class tabPageManager
     End Sub
 
     Public Sub ChangeTabPageEnabled(index As Integer, v As Boolean)
-        _tabControl.TabPages(index).Enabled = v
+        _tabPageInfos(index).TabPage.Enabled = v
     End Sub
 
     Public Sub ChangeTabPageEnabled(pagename As String, v As Boolean)
@@ -136,6 +136,9 @@ Friend Class tabPageManager
         FormatText.Alignment = StringAlignment.Center
         e.Graphics.FillRectangle(BackBrush, e.Bounds)
         e.Graphics.DrawString(_tabControl.TabPages(e.Index).Text, _tabControl.Font, ForeBrush, TabRect, FormatText)
+        FormatText.Dispose()
+        ForeBrush.Dispose()
+        BackBrush.Dispose()
     End Sub
 
 
