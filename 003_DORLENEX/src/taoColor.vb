@@ -43,7 +43,7 @@ Public Module TaoColor
     ''' <summary>ﾒﾝﾊﾞｰの色設定</summary>
     Public Function MemberBrs(ByVal BrushNo As Integer) As Brush
         ' Any number outside 0 to 6 gets this new white brush.
-        Dim tmpBrs As Brush = New SolidBrush(Color.White)
+        Dim tmpBrs As Brush
         ' Numbers 0 to 6 return shared module brushes, so callers must not dispose or change them.
         Select Case BrushNo
             Case 0 : tmpBrs = gbrs_eyuka
@@ -53,6 +53,7 @@ Public Module TaoColor
             Case 4 : tmpBrs = gbrs_eyane
             Case 5 : tmpBrs = gbrs_yane
             Case 6 : tmpBrs = gbrs_memload
+            Case Else : tmpBrs = New SolidBrush(Color.White)
         End Select
         Return tmpBrs
     End Function
