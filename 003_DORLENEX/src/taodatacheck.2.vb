@@ -588,10 +588,10 @@ Partial Module taodatacheck
         ' Extra passes, at most six, run until the settled count equals count. CrossCheck runs
         ' afterwards whether or not that is reached.
         Dim cond As Integer = GerdSupportCheck(kaiindex, gersups)
-        If cond < count Then
+        If cond < count + 1 Then
             For i As Integer = 0 To 5
                 cond = GerdSupportCheck(kaiindex, gersups)
-                If cond = count Then Exit For
+                If cond = count + 1 Then Exit For
             Next
         End If
         CrossCheck(kaiindex, gersups)
@@ -711,13 +711,13 @@ Partial Module taodatacheck
             h2 = h1 Mod 10
             h3 = h1 \ 10
             If h2 > 2 AndAlso h2 < 6 Then
-                If h3 > 2 AndAlso h3 < 6 Then
+                If h3 > 2 AndAlso h3 < 6 AndAlso gsp.centercreoss1 = 0 Then
                     gsp.centercreoss1 = i + 1
                 End If
             End If
-            ' The scan stops at the first beam that completes both ends or gives a centre
-            ' crossing, so only the first crossing beam is stored.
-            If gsp.supn = 3 OrElse gsp.centercreoss1 > 0 Then Exit For
+            ' The scan stops at the first beam that completes both ends, and only the first
+            ' crossing beam is stored.
+            If gsp.supn = 3 Then Exit For
         Next
 
         gsup(index) = gsp
