@@ -240,10 +240,9 @@ Partial Module taodatacheck
                 If g_tuka(kai - fkai, i).Pos.X = 0 Then Exit For
                 supno = MoyaSearch(kai, g_tuka(kai - fkai, i).Pos)
                 If supno = -1 Then
-                    ' Here a return of -1 means no upper support, while the lower check below
-                    ' treats 0 as none.
+                    ' Here a return of 0 means no upper support, as in the lower check below.
                     supno = ColmSupportMember(g_tuka(kai - fkai, i).Pos, kai, 1)
-                    If supno = -1 Then
+                    If supno = 0 Then
                         errstr += String.Format(errmsg1, kai.ToString, (i + 1).ToString) + vbCrLf
                     End If
                 End If
@@ -308,8 +307,8 @@ Partial Module taodatacheck
                 pewallwidth = PointPointLength(g_pewall(kai, i).Pos1, g_pewall(kai, i).Pos2)
                 ' A wall under 0.6 is rechecked joined to one neighbour with the same spec A whose
                 ' end meets it exactly, measured between the outer ends. For example, pieces of
-                ' 0.4 and 0.3 give 0.7 and pass. Only the next slot is tried, except in the last
-                ' slot, which looks back at the previous one.
+                ' 0.4 and 0.3 give 0.7 and pass. The next slot is tried first, and if the wall is
+                ' still short, the previous slot is tried.
                 If SingleCompare(pewallwidth, 0.6) < 0 Then
                     If i < AlHi Then
                         If g_pewall(kai, i).A = g_pewall(kai, i + 1).A Then
@@ -317,7 +316,8 @@ Partial Module taodatacheck
                                 pewallwidth = PointPointLength(g_pewall(kai, i).Pos1, g_pewall(kai, i + 1).Pos2)
                             End If
                         End If
-                    Else
+                    End If
+                    If SingleCompare(pewallwidth, 0.6) < 0 AndAlso i > 0 Then
                         If g_pewall(kai, i).A = g_pewall(kai, i - 1).A Then
                             If PointPointLength(g_pewall(kai, i - 1).Pos2, g_pewall(kai, i).Pos1) = 0 Then
                                 pewallwidth = PointPointLength(g_pewall(kai, i - 1).Pos1, g_pewall(kai, i).Pos2)
