@@ -302,7 +302,9 @@ Partial Module taodatacheck
                 retstr &= VerticalMemberCheck(member, kaiindex, index, TaoMember.KABE)
                 retstr &= VerticalMemberCheck(member, kaiindex, index, TaoMember.PEWALL)
                 retstr &= VerticalMemberColmCheck(member, kaiindex, index, TaoMember.HASIRA)
-                retstr &= VerticalMemberColmCheck(TaoMember.PEWALL, kaiindex, index, TaoMember.HASIRA)
+                Dim ewmem As TaoLoadMember = LoadMemberData(member, kaiindex, index)
+                Dim hinindex As Integer = EwallSameHinwall(kaiindex + 1, ewmem.Pos1, ewmem.Pos2)
+                If hinindex >= 0 Then retstr &= VerticalMemberColmCheck(TaoMember.PEWALL, kaiindex, hinindex, TaoMember.HASIRA)
             Case TaoMember.HASIRA
                 retstr &= VerticalColmCheck(member, kaiindex, index, TaoMember.KABE)
                 retstr &= VerticalColmCheck(member, kaiindex, index, TaoMember.EWALL)
@@ -730,7 +732,7 @@ Partial Module taodatacheck
                 Else
                     '交点から柱のずれを対応する必要
                     dst1 = zenteNix.taovalue.PointPointLength(gerdpos1, gerdpos2)  '勾配梁の長さ
-                    levelset = (gerdleveld - gerdlevele) / dst1
+                    levelset = (gerdlevele - gerdleveld) / dst1
                     For k As Integer = 0 To gerdlist.Count - 1
                         colmindex = CInt(gerdlist(k))
                         colmpos = g_colm(i - 1, colmindex).Pos
@@ -818,7 +820,7 @@ Partial Module taodatacheck
 
         '片寄せ　↑が一番タカイと仮定
         If tf <> 0 Then
-            retval = levela - levelb
+            retval = levelb - levela
             '勾配
             Dim gerdlen As Single = taovalue.PointPointLength(gerda.Pos1, gerda.Pos2)
             Dim addlen As Single
@@ -864,7 +866,6 @@ Partial Module taodatacheck
         ' LineMemberCheck runs only when the wall count check returned nothing.
         If tempmsg <> "" Then
             '引数の数が違う場合
-            msg &= tempmsg
         Else
             tempmsg = LineMemberCheck(TaoMember.EWALL)
         End If
