@@ -476,9 +476,9 @@ Partial Module taodatacheck
                 temhari2 = g_ewall(kai, i).Pos2
                 hait1 = TaoValue.PointPointLength(Temhari1, temhari2)
                 total += hait1
-                ' EwallLapLength stops at the first lower wall that overlaps. A wall spanning two
-                ' lower walls is credited with only one overlap. For example, a 3.64 wall over
-                ' lower walls of 1.82 and 1.82 adds 1.82 to direct.
+                ' EwallLapLength sums the overlaps with every lower wall and reports the first
+                ' one's number. For example, a 3.64 wall over lower walls of 1.82 and 1.82 adds
+                ' 3.64 to direct.
                 hait2 = EwallLapLength(smallkai, Temhari1, temhari2, kaiEwalllindex1)
 
                 If hait2 > 0 Then
@@ -523,9 +523,8 @@ Partial Module taodatacheck
             If spos1.X = 0 Then Exit For
             spos2 = g_ewall(kaiindex, i).Pos2
             If taogrfx.LineOverlapLine(pos1, pos2, spos1, spos2, bpos1, bpos2) = 1 Then
-                lap = CSng(CSng(TaoValue.PointPointLength(bpos1, bpos2)))
-                index = i
-                Exit For
+                lap += CSng(CSng(TaoValue.PointPointLength(bpos1, bpos2)))
+                If index < 0 Then index = i
             End If
         Next
         EwallLapLength = lap
