@@ -156,6 +156,7 @@ Partial Module taodatacheck
                 Dim tpt As TaoPolyType = PolyType(tpoly)
                 Lak = PointPointLength(A, oldcp)
                 Lab = PointPointLength(B, oldcp)
+                Lcd = PointPointLength(A, poly(index1 + 1))
                 If tpt <> TaoPolyType.DrawPoly Then Lcd = area / Lab
                 ' Lcd has already been taken from the B-to-oldcp distance. Only after that is Lab
                 ' reset to the B to poly(index1 + 1) edge, so moving this line up would change
