@@ -412,7 +412,7 @@ Partial Module taodatacheck
                 Return str
             End If
         End If
-        str = EwallPwallCrossCheck(d)
+        If str = "" Then str = EwallPwallCrossCheck(d)
         Return str
     End Function
 
