@@ -85,8 +85,8 @@ Module taodrawdata
 
         Dim tool As TaoMemberType = g_MemberProp(member).DrawTool
         Dim fkai As Integer = g_curkai - g_MemberProp(member).FirstKai
-        ' The snap lists are indexed by storey number - 1, independent of the member's FirstKai.
-        Dim curkaiindex As Integer = g_curkai - 1
+        ' The snap lists are indexed by storey number, independent of the member's FirstKai.
+        Dim curkaiindex As Integer = g_curkai
 
         Select Case tool
             Case TaoMemberType.POINT
@@ -491,6 +491,7 @@ Module taodrawdata
                 reg = New Region(rect1)
                 reg.Intersect(rect2)
                 grfx.FillRegion(gbrs_lap, reg)
+                reg.Dispose()
 
             Next
         Next
@@ -1248,7 +1249,7 @@ Module taodrawdata
                     ' PEWALL draws the A side only when A is positive, and the B side only when B
                     ' is positive.
                     If member(kaiindex, x).A > 0 Then
-                        If zenteNix.taogrfx.ParaLine(spos(0), spos(1), mw, pos, bos) > 0 Then grfx.DrawLine(pn, spos(0), spos(1))
+                        If zenteNix.taogrfx.ParaLine(spos(0), spos(1), mw, pos, bos) > 0 Then grfx.DrawLine(pn, pos, bos)
                     End If
 
                     If member(kaiindex, x).B > 0 Then
@@ -1538,6 +1539,7 @@ Module taodrawdata
         End Using
 
         OffSetLine()
+        lpn.Dispose()
 
     End Sub
 
@@ -1555,6 +1557,7 @@ Module taodrawdata
         crds1 = ClientValue(g_scaleleft, g_module * 3)
         crds2 = ClientValue(g_scaleright, g_module * 3)
         grfx.DrawLine(pn2, crds1, crds2)
+        pn2.Dispose()
 
     End Sub
 
@@ -2197,8 +2200,8 @@ Module taodrawdata
         g_scaley = INCHMETER * drawScale / g_dpix
         g_scaleheight = drawcanvas.Height * g_scaley
         g_scalewidth = drawcanvas.Width * g_scalex
-        g_scaletop = g_scaleheight
-        g_scaleright = g_scalewidth
+        g_scaletop = g_scalebottom + g_scaleheight
+        g_scaleright = g_scaleleft + g_scalewidth
         g_scale = drawScale
 
         ReDrawJob()
@@ -2310,11 +2313,11 @@ Module taodrawdata
     ''' </summary>
     Friend Sub SetScale(ByVal pos As Point, ByVal scale As Single, ByVal picbox As PictureBox)
 
+        Dim pinput As PointF = ScaleValue(pos)
         PixelToScale(scale)
         g_scalewidth = picbox.Width * g_scalex
         g_scaleheight = picbox.Height * g_scaley
 
-        Dim pinput As PointF = ScaleValue(pos)
         PictureBoxCenterMove(pinput, picbox)
 
     End Sub
@@ -2350,6 +2353,7 @@ Module taodrawdata
     ''' </summary>
     Public Sub ReDrawJob()
 
+        If grfx IsNot Nothing Then grfx.Dispose()
         grfx = NewAutoGraphics(Taomainin.PicDraw)
         drawcanvas = Taomainin.PicDraw
         ReDraw(grfx, g_curkai)
@@ -2422,8 +2426,8 @@ Module taodrawdata
 
         Dim pw = g_scalewidth
         Dim ph = g_scaleheight
-        Dim mx1 As Single = (pw / 2) - Pos.X
-        Dim my1 As Single = (ph / 2) - Pos.Y
+        Dim mx1 As Single = g_scaleleft + (pw / 2) - Pos.X
+        Dim my1 As Single = g_scalebottom + (ph / 2) - Pos.Y
         Dim left As Single = g_scaleleft - mx1
         Dim bottom As Single = g_scalebottom - my1
         If left < 0 Then left = 0
@@ -2477,8 +2481,9 @@ Module taodrawdata
         End If
 
         ' With a positive kaino, the storey below is searched as well.
+        result = 0
         If kaino > 0 Then result = TaoMemberCrossPoint(pos, crosspos, kaino - 1)
-        If result = 2 Then
+        If result = 1 Then
             Return 1
         End If
 
@@ -2681,7 +2686,7 @@ Module taodrawdata
     Friend Function LineMemberSearch(ByVal pos As PointF, ByVal member As TaoMember, ByVal kaino As Integer) As Integer
 
         Dim dmember(,) As TaoLoadMember = LoadMemberData(member)
-        If dmember Is Nothing Then Return 0
+        If dmember Is Nothing Then Return -1
         Dim kaiindex As Integer
         Dim mpos1, mpos2, crosspos As PointF
         Dim dis1, min As Single
@@ -3626,7 +3631,7 @@ Module taodrawdata
 
                 z = zenteNix.taovalue.PointPointLength(New PointF, dmember.Pos2)
                 If zenteNix.taovalue.SingleCompare(zm, z) = 1 Then
-                    apos = dmember.Pos1
+                    apos = dmember.Pos2
                 End If
 
 
@@ -3685,7 +3690,7 @@ Module taodrawdata
 
                 z = zenteNix.taovalue.PointPointLength(New PointF, mem.Pos2)
                 If zenteNix.taovalue.SingleCompare(zm, z) = 1 Then
-                    apos = mem.Pos1
+                    apos = mem.Pos2
                 End If
 
         End Select
