@@ -96,7 +96,7 @@ Module taoinifile
     Friend Sub SankouFolderAdd(folder As String)
         ' Skipped when the folder is already listed in Folder or SankouFolder, so no duplicate is
         ' added.
-        Dim num = ExistFolder(folder)
+        Dim num = ExistFolder(taoRelativePath(folder))
         If num <> 0 Then
             Exit Sub
         End If
