@@ -233,12 +233,12 @@ Module taoload
     End Function
 
     Friend Function PloadDeltaMaxSiki() As String
-        Dim siki As String = "δmax = P * b * (L^2 - a^2) * sqr(3 *(L^2 - a^2)) / 27"
+        Dim siki As String = "δmax = P * b * (L^2 - b^2) * sqr(3 *(L^2 - b^2)) / (27 * L)"
         Return siki
     End Function
 
     Friend Function PloadDeltaMaxPosSiki() As String
-        Dim siki As String = "x = sqr(P * b * (L^2 - b^2) / 3)"
+        Dim siki As String = "x = sqr((L^2 - b^2) / 3)"
         Return siki
     End Function
 
@@ -1358,8 +1358,8 @@ Module taoload
 
         If x < 0.0F OrElse x > span Then Return -1.0F
         Dim b As Single = span - a
-        Dim deltax As Single = p * b * x * (a * (a + 2.0F * b) - x ^ 2) / (24.0F * span)
-        If a < x Then deltax = p * a * (span - x) * (b * (2.0F * a + b) - (span - x) ^ 2) / (24.0F * span)
+        Dim deltax As Single = p * b * x * (a * (a + 2.0F * b) - x ^ 2) / (6.0F * span)
+        If a < x Then deltax = p * a * (span - x) * (b * (2.0F * a + b) - (span - x) ^ 2) / (6.0F * span)
         Return deltax
 
     End Function
@@ -1374,12 +1374,10 @@ Module taoload
 
     '集中荷重たわみとたわみ角度
     Friend Function PloadMaxDelta(ByVal p As Single, ByVal a As Single, ByVal span As Single, ByRef maxpos As Single) As Single
-        ' The search is confined to 0.8a..1.2a around the load point, so maxpos always lands
-        ' inside that range. Example: a = 2.5 gives 2.0 to 3.0. With a = 0 both ends are 0, the
-        ' loop never runs and maxpos is 0. The Double literals are narrowed to Single on
-        ' assignment.
-        Dim x1 As Single = a * 0.8#
-        Dim x2 As Single = a * 1.2#
+        ' The search covers the whole span, over which the slope falls from θA to θB, so maxpos
+        ' lands where the slope is zero.
+        Dim x1 As Single = 0.0F
+        Dim x2 As Single = span
         Dim p1 As Single
         Dim p2 As Single
 
@@ -1418,7 +1416,7 @@ Module taoload
     'R=0角度B端反を求める
     Friend Function R0AngleReactionB(ByVal w1 As Single, ByVal a As Single, ByVal b As Single, ByVal span As Single) As Single
         Dim c As Single = span - a - b
-        Dim ra As Single = w1 * b * (3.0F * a + 2.0F * b)
+        Dim ra As Single = w1 * b * (3.0F * a + b)
         ra /= 6.0F * span
         Return ra
     End Function
@@ -1753,7 +1751,7 @@ Module taoload
 
     '舟荷重最大モーメント
     Friend Function TrapezoidMaxMoment(ByVal w1 As Single, ByVal w2 As Single, ByVal a As Single, ByVal b As Single, ByVal span As Single, ByRef maxpos As Single) As Single
-        Dim rc() As Single = TrapezoidReaction(w1, w2, a, b, span)
+        Dim rc() As Single = {R0AngleReactionA(w1, a, b, span), L0AngleReactionA(w2, a, b, span)}
         ' Outside the loaded length the shear is constant, so a sign change, and with it the
         ' moment peak, can only lie between a and a+b. If b is 0.001 or less, the loop never runs
         ' and maxpos is 0.
@@ -1877,7 +1875,7 @@ Module taoload
     Friend Function CantyTrapezoidSita(ByVal w1 As Single, ByVal w2 As Single, ByVal a As Single, ByVal b As Single, ByVal span As Single) As Single
         Dim c As Single = span - a - b
         Dim sita1 As Single = -w1 * b * (3.0F * b ^ 2 + 8.0F * b * c + 6.0F * c ^ 2)
-        sita1 -= w2 * (b ^ 2 + 4.0F * b * c + 6.0F * c ^ 2)
+        sita1 -= w2 * b * (b ^ 2 + 4.0F * b * c + 6.0F * c ^ 2)
         sita1 /= 24.0F
         Return sita1
     End Function
@@ -1886,7 +1884,7 @@ Module taoload
     Friend Function CantyTrapezoidDelta(ByVal w1 As Single, ByVal w2 As Single, ByVal a As Single, ByVal b As Single, ByVal span As Single) As Single
         Dim c As Single = span - a - b
         Dim deltaa1 As Single = w1 * b * (11.0F * b ^ 3 + 40.0F * b ^ 2 * c + 50.0F * b * c ^ 2 + 20.0F * c ^ 3)
-        deltaa1 += 5.0F * (3.0F * b ^ 2 + 8.0F * b * c + 6.0F * c ^ 2) * a
+        deltaa1 += w1 * b * 5.0F * (3.0F * b ^ 2 + 8.0F * b * c + 6.0F * c ^ 2) * a
         deltaa1 += w2 * b * (5.0F * (b ^ 2 + 4.0F * b * c + 6.0F * c ^ 2) * a + 4.0F * (b ^ 3 + 5.0F * b ^ 2 * c + 10.0F * b * c ^ 2 + 5.0F * c ^ 3))
         deltaa1 /= 120.0F
         Return deltaa1
@@ -2009,8 +2007,8 @@ Module taoload
         Dim xa As Single = span - x
         Dim b As Single = span - a
         Dim pb As Single = p * b
-        Dim ma1 As Single = CantyTrapezoidMoment(0.0F, pb, a, b, b)
-        Dim deltaxx As Single = -CantyTrapezoidMoment(xa, ma1, 0.0F, b, a) '片持集中たわみ
+        Dim deltaxx As Single = p * b ^ 2 * (3.0F * xa - b) / 6.0F
+        If a < x Then deltaxx = p * xa ^ 2 * (3.0F * b - xa) / 6.0F '片持集中たわみ
         Return deltaxx
     End Function
 
@@ -2221,7 +2219,7 @@ Module taoload
 
     '片持舟荷重　　（梁の先端から先端からa+bの距離における曲げモーメント重心位置）
     Friend Function TrapezoidWeightPos(ByVal w1 As Single, ByVal w2 As Single, ByVal a As Single, ByVal b As Single, ByVal span As Single) As Single
-        Dim wp As Single = a + (w1 + 2.0F * w2) / 3 * (w1 + w2)
+        Dim wp As Single = a + b * (w1 + 2.0F * w2) / (3.0F * (w1 + w2))
         Return wp
     End Function
 
@@ -2344,12 +2342,12 @@ Module taoload
             weigh = UniformlyWeightX(x, 0.0F, w1, a)
         End If
         If a < x AndAlso x < a + b Then
-            weigh += TrapezoidWeightX(x, w1, w2, a, b, span)
+            weigh += w1 * a / 2.0F + TrapezoidWeightX(x, w1, w2, a, b, span)
         End If
         If a + b <= x AndAlso x <= span Then
             Dim c As Single = span - a - b
             Dim x2 As Single = x - a - b
-            weigh += w2 * x2 * (1.0F - c / 2.0F)
+            weigh += w1 * a / 2.0F + (w1 + w2) * b / 2.0F + w2 * x2 * (1.0F - x2 / (2.0F * c))
         End If
         Dim sheel As Single = reac(0) - weigh
 
@@ -2443,7 +2441,7 @@ Module taoload
         ' maxpos is reused. The moment position must be copied here, before TrapezoidMaxDelta
         ' overwrites maxpos with the deflection position, which then goes into moshearpos.
         cmq.maxmopos = maxpos
-        cmq.delta = TrapezoidMaxDelta(w1, w2, a, b, span, maxpos, ra, sita)
+        cmq.delta = TrapezoidMaxDelta(w1, w2, a, b, span, maxpos, {R0AngleReactionA(w1, a, b, span), L0AngleReactionA(w2, a, b, span)}, sita)
         cmq.moshearpos = maxpos
 
         Return cmq
