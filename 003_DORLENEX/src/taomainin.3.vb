@@ -302,7 +302,6 @@ Partial Public Class Taomainin
     Private Sub RaberRectDraw(Pos As Point)
         m_raber_rect.X = Pos.X
         m_raber_rect.Y = Pos.Y
-        PicDraw.Refresh()
         Dim blupen = New Pen(Color.Blue, 2)
         Using blupen
             ingrfx.DrawRectangle(blupen, m_raber_rect)
