@@ -939,23 +939,24 @@ Module taoundoredo
         Next
     End Sub
     Private Sub DeleteUndoRedo(ByVal job As Clshistory.Job, ByVal data As String)
-        ' The items are "|"-separated "member,floor,index,data".
+        ' The items are "|"-separated "member/floor/index/data".
         Dim member() As String = Split(data, "|")
         Dim undoredo() As String
         Dim mem As TaoMember
         Dim memkai, addkai, memindex, delstk As Integer
         Dim memdata As String
         For i As Integer = 0 To member.Length - 1
-            undoredo = Split(member(i), ",")
+            undoredo = Split(member(i), "/")
             mem = CInt(undoredo(0))
             memkai = CInt(undoredo(1))
+            addkai = memkai
             memindex = CInt(undoredo(2))
             memdata = undoredo(3)
             If job = Clshistory.Job.UndoJob Then
                 MemberAdd(mem, addkai, memdata)
             Else
                 delstk = UndoMemberIndex(mem, addkai, memdata)
-                MemberDel(mem, memkai, delstk)
+                MemberDel(mem, memkai - g_MemberProp(mem).FirstKai, delstk)
             End If
         Next
         undo_searchcls.SearchSort()
@@ -1046,6 +1047,7 @@ Module taoundoredo
             mtype = CInt(addarr(0))
             memkai = addarr(1)
             MemberAdd(mtype, memkai, addarr(2))
+            If Not mem.Contains(mtype) Then mem.Add(mtype)
         Next
         ' Returns the floor read from the last line, or -1 if there are none.
         Return memkai
@@ -1291,13 +1293,12 @@ Module taoundoredo
 
 
             For i As Integer = 0 To delnum - 1
-                savedata(i) = MemberSaveData(mem1, delindex(i))
+                savedata(i) = mem1 & "/" & g_curKai & "/" & MemberSaveData(mem1, delindex(i))
                 MemberDel(mem1, delkai, delindex(i))
             Next
-            ' The mem1 items follow "del:member/floor/" and are joined by spaces. The mem3 items
-            ' go on a CRLF line without the tag, or carry the tag when mem1 had none. delkai uses
-            ' mem1's FirstKai for both types.
-            undostring = "del:" & mem1 & "/" & g_curKai & "/"
+            ' Each item is "member/floor/data" and all items are joined by spaces after a single
+            ' "del:" tag. delkai uses mem1's FirstKai for both types.
+            undostring = "del:"
             undostring &= Join(savedata, " ")
             MemberSort(mem1, g_curKai)
         End If
@@ -1305,13 +1306,13 @@ Module taoundoredo
             delindex = ArrayList2IntegerArray(mem3index)
             ReDim savedata(demnum - 1)
             For i As Integer = 0 To demnum - 1
-                savedata(i) = MemberSaveData(mem3, delindex(i))
+                savedata(i) = mem3 & "/" & g_curKai & "/" & MemberSaveData(mem3, delindex(i))
                 MemberDel(mem3, delkai, delindex(i))
             Next
             If undostring <> "" Then
-                undostring &= vbCrLf & mem3 & "/" & g_curKai & "/"
+                undostring &= " "
             Else
-                undostring = "del:" & mem3 & "/" & g_curKai & "/"
+                undostring = "del:"
             End If
             undostring &= Join(savedata, " ")
             MemberSort(mem3, g_curKai)
@@ -1474,7 +1475,7 @@ Module taoundoredo
             Return mem
         End If
         Dim pnt As PointF() = Point2Poly(mem.Pos1, mem.Pos2)
-        ' For X, a flag of -1 or the pair {0,2} moves both corners, {1,2} moves Pos2.X and {3,4}
+        ' For X, a flag of -1 or the pair {0,2} moves both corners, {1,2} moves Pos2.X and {0,3}
         ' moves Pos1.X. For Y, -1 or {0,2} moves both, {2,3} moves Pos2.Y and {0,1} moves Pos1.Y.
         ' For example, offset (5,0) with flag {1,2} takes Pos2.X from 20 to 25.
         If offpos.X <> 0 Then
@@ -1483,7 +1484,7 @@ Module taoundoredo
                 mem.Pos2.X += offpos.X
             ElseIf (flag.Contains(1) AndAlso flag.Contains(2)) Then
                 mem.Pos2.X += offpos.X
-            ElseIf (flag.Contains(3) AndAlso flag.Contains(4)) Then
+            ElseIf (flag.Contains(0) AndAlso flag.Contains(3)) Then
                 mem.Pos1.X += offpos.X
             End If
         Else
