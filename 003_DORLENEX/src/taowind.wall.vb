@@ -55,9 +55,11 @@ Module wallyane
             ' index. PointLevel takes them in that order, plane then edge, here and for
             ' SearchNokisaki below.
             yaneindex = SearchOutotu(kabe, nokiindex, 1, kt)
-            pos3 = PointLevel(nokiindex, yaneindex, kabe, 1, True)
-            If pos3.x > 0 AndAlso Not al.Contains(pos3) Then
-                al.Add(pos3)
+            If yaneindex >= 0 AndAlso nokiindex >= 0 Then
+                pos3 = PointLevel(nokiindex, yaneindex, kabe, 1, True)
+                If pos3.x > 0 AndAlso Not al.Contains(pos3) Then
+                    al.Add(pos3)
+                End If
             End If
         Else
             yaneindex = SearchNokisaki(kabe, nokiindex, 1)
@@ -76,9 +78,11 @@ Module wallyane
 
         If kt = 3 OrElse kt = -3 Then
             yaneindex = SearchOutotu(kabe, nokiindex, 2, kt)
-            pos3 = PointLevel(nokiindex, yaneindex, kabe, 2, True)
-            If pos3.x > 0 AndAlso Not al.Contains(pos3) Then
-                al.Add(pos3)
+            If yaneindex >= 0 AndAlso nokiindex >= 0 Then
+                pos3 = PointLevel(nokiindex, yaneindex, kabe, 2, True)
+                If pos3.x > 0 AndAlso Not al.Contains(pos3) Then
+                    al.Add(pos3)
+                End If
             End If
         Else
             yaneindex = SearchNokisaki(kabe, nokiindex, 2)
@@ -232,7 +236,7 @@ Module wallyane
                             min = len
                             pind = i2
                             setnen = i
-                        ElseIf k = 0 Then
+                        ElseIf k = 0 AndAlso setnen >= 0 Then
 
                             Dim pa3 As PointF
                             Dim len1 As Single
@@ -373,7 +377,7 @@ Module wallyane
                         min = len
                         pind = i2
                         setnen = i
-                    ElseIf k = 0 Then
+                    ElseIf k = 0 AndAlso setnen >= 0 Then
 
                         Dim pa3 As PointF
                         Dim len1 As Single
@@ -444,7 +448,7 @@ Module wallyane
         Dim i99 As Integer
         i98 = i0 + 1
         i5 = Corner(m_yukaPoly, m_yukaPoly(i98))
-        If i2 = 0 Then
+        If i2 <= 0 Then
             i99 = maxcou
         Else
             i99 = i2 - 1
@@ -653,9 +657,9 @@ Module wallyane
             p1 = PolyInside(m_yanepoly, pos1)
             p2 = PolyInside(m_yanepoly, pos2)
             pincut = KabeLineCutType(p1, p2)
-            ' Return, not a skip: the first wall whose end codes are not both above 0 ends the
-            ' alignment for every later wall of this storey.
-            If pincut <> 1 Then Return
+            ' A wall whose end codes are not both above 0 is skipped, and alignment goes on
+            ' with the later walls of this storey.
+            If pincut <> 1 Then Continue For
 
 
             al1 = SamePoint(i, 1)
@@ -688,19 +692,19 @@ Module wallyane
         For ii As Integer = 0 To cou - 1
             i = arr(ii)
             If pos = 1 Then
-                If i < 100 Then
+                If i < m_wc Then
                     k = m_wall(i).B
                     m_wall(wallindex).B = k
                 Else
-                    sl = m_wall(i - 100).C
+                    sl = m_wall(i - m_wc).C
                     m_wall(wallindex).B = sl
                 End If
             Else
-                If i < 100 Then
+                If i < m_wc Then
                     k = m_wall(i).B
                     m_wall(wallindex).C = k
                 Else
-                    sl = m_wall(i - 100).C
+                    sl = m_wall(i - m_wc).C
                     m_wall(wallindex).C = sl
                 End If
             End If
@@ -731,10 +735,9 @@ Module wallyane
                 End If
                 If PointPointLength(pos2, m_wall(i).Pos2) = 0 Then
                     If SingleCompare(setindex, m_wall(i).C) <> 0 Then
-                        ' Pos2 matches come back as index + 100 and Pos1 matches as the plain
-                        ' index. Pos1Level undoes this, so the two kinds stay apart only while
-                        ' m_wc is below 100.
-                        al.Add(i + 100)
+                        ' Pos2 matches come back as index + m_wc and Pos1 matches as the plain
+                        ' index. Pos1Level undoes this.
+                        al.Add(i + m_wc)
                     End If
                 End If
             End If
