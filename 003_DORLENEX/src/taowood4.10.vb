@@ -320,7 +320,7 @@ Partial Public Module taowood4
         Dim ext As String = GetExtension(filename)
         Dim project As String = ".twh"
         ' The extension check ignores case, and the file must also exist.
-        If project.IndexOf(ext, StringComparison.OrdinalIgnoreCase) >= 0 Then
+        If ext.IndexOf(project, StringComparison.OrdinalIgnoreCase) >= 0 Then
             If taofilesys.FileExists(filename) = True Then Return True
         End If
 
@@ -618,6 +618,7 @@ Partial Public Module taowood4
         '横
         lines(0).pos1.X = x1 : lines(0).pos1.Y = y1
         lines(0).pos2.X = x2 : lines(0).pos2.Y = y1
+        lines(0).prop = 1
         lines(1).pos1.X = x2 : lines(1).pos1.Y = y1
         lines(1).pos2.X = x2 : lines(1).pos2.Y = y2
 
@@ -796,6 +797,7 @@ Partial Public Module taowood4
         If num = 0 Then Return nanko1lines
         '線データー大枠
         If (nanko1num * nanko2num) > 0 Then AddLines(nanko1lines, nanko2lines)
+        If nanko1num = 0 Then nanko1lines = nanko2lines
         nanko1num = OverLapLineDel(nanko1lines)
 
         '壁範囲はずし
