@@ -478,9 +478,13 @@ Partial Public Module taowood4
         Dim lc1 As Integer = GetLines(kaino, TaoMember.EBALC, rvTaoLines)
         Dim lc2 As Integer = GetLines(kaino, TaoMember.EBALC3, rvTaoLines24)
         If lc1 + lc2 = 0 Then Return 0
-        ' The polygon-member lines are merged in only when both kinds produced lines.
+        ' The polygon-member lines are merged in when both kinds produced lines, and used alone
+        ' when only they did.
         If lc1 * lc2 > 0 Then
             lc1 = AddLines(rvTaoLines, rvTaoLines24, 0)
+        ElseIf lc1 = 0 Then
+            rvTaoLines = rvTaoLines24
+            lc1 = lc2
         End If
         If lc1 = 0 Then
             rvTaoLines = {}
