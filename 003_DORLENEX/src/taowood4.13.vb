@@ -10,8 +10,8 @@ Partial Public Module taowood4
         '--開口を取り込むので既存のPolyremove機能は使わない
         '
         Dim lc As Integer = tline.Length
-        ' With no load lines the empty list is returned, so the caller gets no divided areas.
-        If lc <= 0 Then Return ptr
+        ' With no load lines and other than a single support the empty list is returned, so the caller gets no divided areas.
+        If lc <= 0 AndAlso sup.Length <> 1 Then Return ptr
         '
         Dim sc As Integer = sup.Length
         Dim rary As New ArrayList
@@ -131,7 +131,7 @@ Partial Public Module taowood4
                     Dim l As Single = PointPointLength(p3, p4)
                     Dim ls As Single = PointPointLength(p4, ip)
                     If SingleCompare(l, ls) = 1 Then
-                        p2 = ip
+                        p4 = ip
                     End If
                 End If
                 '
