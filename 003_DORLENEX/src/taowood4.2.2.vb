@@ -76,6 +76,7 @@ Partial Public Module taowood4
         Dim divideary As Single() = taoundoredo.m_propfrm.MemberProp
         If divideary.Length > 0 Then
             AutoDivideArray2Member(arrydivide, divideary, lmember, pmember)
+            area = PolyDirection(poly)
             Return AutoDivideLapCheck(lmember, pmember, area, owner)        '重複チェック
         Else
             Call WarningMsgShow("プロパティの取得に失敗しました", "自動分割データ作成", "閉じる", owner)
