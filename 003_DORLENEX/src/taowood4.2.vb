@@ -333,7 +333,7 @@ Partial Public Module taowood4
                     supmem.member = mem
                     supmem.kaiindex = kaiindex
                     supmem.linemember = memprop(kaiindex, im)
-                    If loadtype = TaoMember.YANEMEN Then
+                    If loadtype = TaoMember.YANEMEN AndAlso PolyLineCliping(poly, sp1, sp2, supline) > 0 Then
                         supmem.linemember.Pos1 = supline(0).pos1
                         supmem.linemember.Pos2 = supline(0).pos2
                         If supline.Length > 1 Then
@@ -694,8 +694,8 @@ Partial Public Module taowood4
     Public Function WindKzCalc() As Single()
         Dim kzhei() As Single = WindKzHeight()
         Dim kc As Integer = kzhei.Length - 1
-        ' The last array entry is the reference height for every storey's factor.
-        Dim hei As Single = kzhei(kc)
+        ' The entry at g_kaisuu holds the earth height, the reference height for every storey's factor.
+        Dim hei As Single = kzhei(g_kaisuu)
         Dim zone As Integer = g_appdata.g_wzoneindex
         Dim kz(kc) As Single
         For i = kc To 0 Step -1
