@@ -19,6 +19,9 @@ Partial Public Module taowood4
         ' Row 0 of a member array holds that member's first floor. Example: FirstKai 2 and
         ' kaino 3 give row 1.
         Dim kaiindex As Integer = kaino - g_MemberProp(member).FirstKai
+        If kaiindex < 0 Then
+            Return -1
+        End If
         For n = 0 To rectmemberarray.GetLength(1) - 1
             ' A slot with Pos1.X = 0 counts as unused and ends the row when exitfor is True.
             ' With exitfor False the whole row is compared.
@@ -791,7 +794,7 @@ Partial Public Module taowood4
         posyarray.Sort()
         counter = posxarray.Count
         ' With no x values at all, the extent stays Nothing.
-        If counter > 0 Then
+        If counter > 0 AndAlso posyarray.Count > 0 Then
             xpos = posxarray(0)
             ypos = posyarray(0)
             maxpos.pos1 = New PointF(xpos, ypos)
