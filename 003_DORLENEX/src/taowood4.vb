@@ -336,7 +336,7 @@ Partial Public Module taowood4
         Dim longval As String = (g_appdata.g_snowlongvalue / 100.0!).ToString("0.00")
         Select Case st
             Case ColmStressType.GP7S, ColmStressType.MGP7S
-                If shortval <> "0.70" Then stname = Replace(stname, "0.7", longval)
+                If longval <> "0.70" Then stname = Replace(stname, "0.7", longval)
             Case ColmStressType.GPXS, ColmStressType.GPYS
                 If shortval <> "0.35" Then
                     pos = stname.IndexOf("0.35S")
