@@ -82,6 +82,7 @@ Partial Module taowood4print
         Next i
 
         FontSizePop()
+        HorizonUtiwake = over
 
     End Function
 
@@ -222,7 +223,7 @@ Partial Module taowood4print
             ' A zero area marks the first unused stair entry.
             If g_kaidan3(replaceid, k).Area = 0.0 Then Exit For
 
-            cent = New PointF(g_gousei3(replaceid, k).Gx, g_gousei3(replaceid, k).Gy)
+            cent = New PointF(g_kaidan3(replaceid, k).Gx, g_kaidan3(replaceid, k).Gy)
 
             ret = AreaPoint(m_cliparea.pos1, m_cliparea.pos2, cent)
             If ret = 0 Then
@@ -800,6 +801,7 @@ Partial Module taowood4print
         Dim hei As Single
         hei = FusezuHanreiHei(job)
         hei = KaiFusezuHei(g_totalkaisuu)
+        FusezuTopPageHei = hei
     End Function
 
     Friend Sub MultiJobPrint(ByRef calcitem As Printitemlist, ByVal prnitem() As Printitemlist)
