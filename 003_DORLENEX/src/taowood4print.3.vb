@@ -358,6 +358,7 @@ Partial Module taowood4print
                 g_appdata.g_clsrei46.YukaAreaCalc()
                 g_appdata.g_clscalc.EWallLenCalc()
                 g_appdata.g_clswind.ReiMitukeCalc()
+                If g_appdata.g_clsjisin Is Nothing Then g_appdata.g_clsjisin = New Clsjisin()
                 g_appdata.g_clsjisin.JisinPCalc()
 
             Case Printtype.EarthWeight
@@ -598,6 +599,7 @@ Partial Module taowood4print
 
         ' Starts from a default Printjob, so any field not assigned below keeps its default.
         Dim jobinfo As Printjob = Nothing
+        jobinfo.rightspace = 20
         Select Case job
             Case Printtype.Fusezu
             Case Printtype.YukaMemseki
@@ -617,7 +619,6 @@ Partial Module taowood4print
         jobinfo.jobtype = job
         jobinfo.topspace = 10
         jobinfo.leftspace = 30
-        jobinfo.rightspace = 20
         jobinfo.bottomspace = 20
         jobinfo.starttop = 10
 
