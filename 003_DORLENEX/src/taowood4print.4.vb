@@ -569,7 +569,7 @@ Partial Module taowood4print
         'X,Y方向ゾーン寸法描画
 
         PenWidthPush(0.1!)
-        Dim ocurrentdashstyle As Integer
+        Dim ocurrentdashstyle As Drawing2D.DashStyle
         ocurrentdashstyle = g_print.tao_LineStyle
 
         g_print.tao_LineStyle = Drawing2D.DashStyle.Solid
@@ -645,7 +645,7 @@ Partial Module taowood4print
                 qmpos2.X = qmpos1.X
                 g_print.TAO_Line(qmpos1.X, qmpos1.Y + sagiy, qmpos2.X, qmpos2.Y + sagix, -1, taoLineStyle.tao_solid)
                 'zones dimension out
-                g_print.TAO_String((kaiyuka * 1000).ToString("0,000"), qmpos1, qmpos2, False, StringAlignment.Far)
+                g_print.TAO_String((kaiyuka * 1000).ToString("#,##0"), qmpos1, qmpos2, False, StringAlignment.Far)
                 If seikaku = 0 OrElse seikaku = 2 Then
                     g_print.TAO_Line(qmpos1.X - 20, qmpos1.Y, qmpos1.X, qmpos1.Y, -1, taoLineStyle.tao_solid)
                     ' kaiorg is a model length and is multiplied by taoload.m_scale to give the
@@ -657,7 +657,7 @@ Partial Module taowood4print
                     toppos2 = qmpos1
                     toppos2.X = toppos2.X - 7
                     toppos2.Y = toppos2.Y - kaiorg * taoload.m_scale
-                    g_print.TAO_String((kaiorg * 1000).ToString("0,000"), toppos1, toppos2, False, StringAlignment.Far)
+                    g_print.TAO_String((kaiorg * 1000).ToString("#,##0"), toppos1, toppos2, False, StringAlignment.Far)
                 End If
                 If seikaku = 0 OrElse seikaku = 1 Then
                     g_print.TAO_Line(qmpos2.X - 20, qmpos2.Y, qmpos2.X, qmpos2.Y, -1, taoLineStyle.tao_solid)
@@ -668,7 +668,7 @@ Partial Module taowood4print
                     toppos1.Y = toppos1.Y + kaiorg * taoload.m_scale
                     toppos2 = qmpos2
                     toppos2.X = toppos2.X - 7
-                    g_print.TAO_String((kaiorg * 1000).ToString("0,000"), toppos1, toppos2, False, StringAlignment.Far)
+                    g_print.TAO_String((kaiorg * 1000).ToString("#,##0"), toppos1, toppos2, False, StringAlignment.Far)
                 End If
                 g_print.tao_CurrentY = m_axisposy + 5
             Case Printtype.QuaterValueY
@@ -689,7 +689,7 @@ Partial Module taowood4print
                 qmpos2.Y = qmpos1.Y
                 g_print.TAO_Line(qmpos1.X + sagiy, qmpos1.Y, qmpos2.X + sagix, qmpos2.Y, -1, taoLineStyle.tao_solid)
                 'zones dimension out
-                g_print.TAO_String((kaiyuka * 1000).ToString("0,000"), qmpos1, qmpos2, False, StringAlignment.Far)
+                g_print.TAO_String((kaiyuka * 1000).ToString("#,##0"), qmpos1, qmpos2, False, StringAlignment.Far)
                 If seikaku = 0 OrElse seikaku = 2 Then
                     g_print.TAO_Line(qmpos1.X, qmpos1.Y, qmpos1.X, qmpos1.Y - 20, -1, taoLineStyle.tao_solid)
                     g_print.TAO_Line(qmpos1.X + kaiorg * taoload.m_scale, qmpos1.Y - 7, qmpos1.X + kaiorg * taoload.m_scale, qmpos1.Y - 20, -1, taoLineStyle.tao_solid)
@@ -699,7 +699,7 @@ Partial Module taowood4print
                     toppos2 = qmpos1
                     toppos2.Y = toppos2.Y - 7
                     toppos2.X = toppos2.X + kaiorg * taoload.m_scale
-                    g_print.TAO_String((kaiorg * 1000).ToString("0,000"), toppos1, toppos2, False, StringAlignment.Far)
+                    g_print.TAO_String((kaiorg * 1000).ToString("#,##0"), toppos1, toppos2, False, StringAlignment.Far)
                 End If
                 If seikaku = 0 OrElse seikaku = 1 Then
                     g_print.TAO_Line(qmpos2.X, qmpos2.Y, qmpos2.X, qmpos2.Y - 20, -1, taoLineStyle.tao_solid)
@@ -710,12 +710,13 @@ Partial Module taowood4print
                     toppos1.Y = toppos1.Y - 7
                     toppos2 = qmpos2
                     toppos2.Y = toppos2.Y - 7
-                    g_print.TAO_String((kaiorg * 1000).ToString("0,000"), toppos1, toppos2, False, StringAlignment.Far)
+                    g_print.TAO_String((kaiorg * 1000).ToString("#,##0"), toppos1, toppos2, False, StringAlignment.Far)
                 End If
                 g_print.tao_CurrentY = m_axisposy + 25
         End Select
 
         FontSizePop()
+        g_print.tao_LineStyle = ocurrentdashstyle
         PenWidthPop()
 
         Return g_print.tao_CurrentY
