@@ -943,11 +943,11 @@ Partial Module taowood4print
         Dim gz As String = nuno.glweight.ToString("0.000")
         Dim n As String = nuno.stress.ToString("0.00")
         Dim l As String = gz & vbCrLf & n
-        DrawOrignScaleChange(pos1, pos2, disx, disy)
+        DrawOrignScaleChange(pos3, pos4, disx, disy)
         Dim pos5 As PointF
         Dim pos6 As PointF
         ' The offset of 3 is in sheet units because the points were already converted.
-        zenteNix.taogrfx.ParaLine(pos1, pos2, 3, pos5, pos6)
+        zenteNix.taogrfx.ParaLine(pos3, pos4, 3, pos5, pos6)
         g_print.TAO_String(l, pos5, pos6, True, StringAlignment.Far)
     End Sub
 
