@@ -52,6 +52,7 @@ Partial Module taowood4print
             pos2 = beta.pos2
             Dim p1, p2 As PointF
             Dim res = zenteNix.taogrfx.LineCliping(m_cliparea.pos1, m_cliparea.pos2, pos1, pos2, p1, p2)
+            If res = False Then Continue For
             Dim str = StringAlignment.Center
             DrawOrignScaleChange(pos1, pos2, disx, disy)
             Dim pos = taocaddata.CenterPos(pos1, pos2)
@@ -416,12 +417,12 @@ Partial Module taowood4print
             markname = "ﾓﾉｵｷ"
             g_print.tao_LineStyle = DashStyle.Dash
             For i = 0 To data.GetLength(1) - 1
-                ' The rectangle rows of this pass are read at ind+1, the polygon rows at ind.
-                If data(ind + 1, i).Pos1.X = 0 Then Exit For
-                If data(ind + 1, i).B > 0 Then
+                ' The rectangle rows and the polygon rows of this pass are both read at ind.
+                If data(ind, i).Pos1.X = 0 Then Exit For
+                If data(ind, i).B > 0 Then
                     res1 += 1
-                    pos1 = data(ind + 1, i).Pos1
-                    pos2 = data(ind + 1, i).Pos2
+                    pos1 = data(ind, i).Pos1
+                    pos2 = data(ind, i).Pos2
                     Rect2ClipingDraw(pos1, pos2, markname & res1.ToString, disx, disy)
                 End If
             Next i
