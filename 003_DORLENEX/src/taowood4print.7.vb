@@ -33,8 +33,8 @@ Partial Module taowood4print
         g_print.TAO_String("筋かい", cx + 7.5, cy - 1, StringAlignment.Center, StringAlignment.Far)
 
         ' Marks the ends where the brace has column base and column head fittings.
-        g_print.TAO_String("柱脚付", cx, cy + 5, StringAlignment.Center)
-        g_print.TAO_String("柱頭付", cx + 15, cy + 5, StringAlignment.Center)
+        g_print.TAO_String("柱脚付", 30, cy + 5, StringAlignment.Center)
+        g_print.TAO_String("柱頭付", 45, cy + 5, StringAlignment.Center)
         g_print.taoCurrentYadd(5)
         PenWidthPop()
 
@@ -586,7 +586,8 @@ Partial Module taowood4print
                 ' AreaPoint returns 0. This is the same condition NedaLoadNoOut tests through
                 ' intype.
                 If cliping = 0 Then
-                    g_print.TAO_String(loadname + loadno, xp, yp, _
+                    Dim pc As PointF = DrawOrignScaleChange(New PointF(xp, yp), disx, disy)
+                    g_print.TAO_String(loadname + loadno, pc.X, pc.Y, _
                     StringAlignment.Near, StringAlignment.Near, , True)
                 End If
 
@@ -637,7 +638,8 @@ Partial Module taowood4print
 
                 cliping = AreaPoint(m_cliparea.pos1.X, m_cliparea.pos1.Y, m_cliparea.pos2.X, m_cliparea.pos2.Y, xp, yp, True)
                 If cliping = 0 Then
-                    g_print.TAO_String(loadname + loadno, xp, yp, _
+                    Dim pc As PointF = DrawOrignScaleChange(New PointF(xp, yp), disx, disy)
+                    g_print.TAO_String(loadname + loadno, pc.X, pc.Y, _
                     StringAlignment.Near, StringAlignment.Near, , True)
                 End If
 
