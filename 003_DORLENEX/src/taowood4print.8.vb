@@ -182,7 +182,7 @@ Partial Module taowood4print
             sindex = eindex - 2
 
             ypos = x2levelhei + 10
-            If ypos > m_prnheight Then
+            If ypos + m_jikugumizupit > m_prnheight Then
                 g_print.TAO_EndPage()
                 ypos = 5
                 m_jikuorgY = 0
@@ -832,7 +832,7 @@ Partial Module taowood4print
             datas.RemoveAt(0)
             str = ArrayStringJoin(datas, vbCrLf)
             ' Only X lines take plan Y as the position along the line.
-            If xy = XYTooRi.Xtoori Then
+            If xy = XYTooRi.Xtoori OrElse xy = XYTooRi.Xnaname Then
                 x = St.Y
             Else
                 x = St.X
