@@ -163,9 +163,9 @@ Partial Module taowood4print
             Dim h1 As Single = imageSize.Width / imageSize.Height
             Dim h2 As Single = rogow / rogoh
             If h1 > h2 Then
-                imageSize.Height = rogow / imageSize.Width
+                rogoh = rogow / h1
             Else
-                imageSize.Width = rogoh / imageSize.Height
+                rogow = rogoh * h1
             End If
         End If
 
@@ -322,8 +322,8 @@ Partial Module taowood4print
         Dim comment As String = g_appdata.g_notecomment
         If comment = "" Then
             comment = DesignComment()
-            title &= comment
         End If
+        title &= comment
 
         Dim posx As Single = job.startx
         g_print.TAO_String(title, posx)
