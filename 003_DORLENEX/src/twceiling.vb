@@ -239,18 +239,19 @@ Public Class twceiling
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function Delete(ByVal Index As Integer) As Boolean
-        If Index > mCount OrElse Index < 0 Then
+        If Index >= mCount OrElse Index < 0 Then
             '範囲を超える場合は抜ける
             Return False
         End If
         For i As Integer = Index To Data.Length - 2
             Data(i) = Data(i + 1)
         Next
-        mCount = Data.Length - 1
+        mCount = mCount - 1
 
         ReDim Preserve Data(mCount - 1)
 
         mModify = True
+        Return True
     End Function
 #End Region
 
