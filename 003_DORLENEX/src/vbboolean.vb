@@ -484,8 +484,8 @@ Module taopolygon
         tline.Add(bline1)
         tline.Add(bline2)
         MakeHorizons(bline1, bline2, upper, lower)
-        If upper.pos1.X > 0 Then tline.Add(upper)
-        If lower.pos1.X > 0 Then tline.Add(lower)
+        If PointPointLength(upper.pos1, upper.pos2) > 0 Then tline.Add(upper)
+        If PointPointLength(lower.pos1, lower.pos2) > 0 Then tline.Add(lower)
         BooleanLineAdd = tline.Count
     End Function
 
