@@ -101,4 +101,18 @@ Public Class GeneTests
         Assert.Equal(1, taowood4.g_appdata.g_balcquater)
     End Sub
 
+    ''' <summary>設計条件 (Frmdesign): 地震地域係数（下限 1）の欄を空にして離れると、範囲のメッセージで止まる</summary>
+    <Fact>
+    Public Sub DesignEmptiedZoneFactorAsksForItsLowerLimit()
+        OpenSample()
+        Using frm As New Frmdesign
+            frm.m_gene = taowood4.g_appdata
+            frm.Show()
+            frm.txtezonevalue.Text = ""
+            Dim e As New System.ComponentModel.CancelEventArgs
+            GetType(Control).GetMethod("OnValidating", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm.txtezonevalue, {e})
+            Assert.True(e.Cancel)
+            Assert.Equal("1 以上の値としてください", taoeventhandler.FormError())
+        End Using
+    End Sub
 End Class

@@ -177,4 +177,34 @@ Public Class MainTests
         Assert.Equal(taowood4.TaoMember.KAIDAN, taowood4.PareMember(taowood4.TaoMember.KAIDAN3))
     End Sub
 
+    ''' <summary>
+    ''' The save prompt of an edited house closed with the window's close box, not a button, is a
+    ''' cancel: File → New goes no further and the edit stays in the open house, still unsaved.
+    ''' </summary>
+    <Fact>
+    Public Sub SavePromptClosedWithoutAButtonCancels()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.memhasira.PerformClick()
+        Click(frm, 5.46!, 5.46!)
+        Dim house As clstaoproject = taowood4.g_appdata
+        Assert.True(house.g_modify)
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If TypeOf f Is frmtaomsgbox Then
+                                   f.Close()
+                               ElseIf f IsNot Nothing Then
+                                   shown &= f.GetType.Name & " " : f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        frm.mnuNewJW.PerformClick()
+        t.Stop()
+        Assert.True(shown = "", shown)
+        Assert.Same(house, taowood4.g_appdata)
+        Assert.True(taowood4.g_appdata.g_modify)
+        taowood4.g_appdata.g_modify = False
+    End Sub
 End Class

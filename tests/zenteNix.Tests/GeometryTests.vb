@@ -64,6 +64,19 @@ Public Class GeometryTests
         Assert.Equal(135.0F, Point2Angle(P(0, 0), P(-1, 1), True), 3)
     End Sub
 
+    ' 凹角が同じ線上に3つ（切欠き1つと段1つ）: 凸多角形3つに分かれ、面積の和は元の 12 + 2 + 4 = 18
+    <Fact>
+    Public Sub InCornerCut_ThreeCornersOnOneLine()
+        Dim poly() As PointF = {P(10, 10), P(16, 10), P(16, 12), P(14, 12), P(14, 14), P(13, 14), P(13, 12), P(12, 12), P(12, 14), P(10, 14), P(10, 10)}
+        Dim parts As ArrayList = PolyInCornerCut(poly)
+        Assert.Equal(3, parts.Count)
+        Dim sum As Single = 0
+        For i As Integer = 0 To parts.Count - 1
+            sum += PolyArea(taovalue.ArrayList2PointF(parts, i))
+        Next
+        Assert.Equal(18.0F, sum, 3)
+    End Sub
+
     ' メッセージボックスのフォームはリソース（画像・アイコン）を読み込んで作られる
     <Fact>
     Public Sub MessageBoxFormLoadsResources()
