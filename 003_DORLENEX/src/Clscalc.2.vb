@@ -896,8 +896,8 @@ TaoMember.TUMAKABE, TaoMember.WLOAD})
                 suport.c = span - (suport.a + suport.b)
                 XyQSuportSet(suport, sprt(0), sprt(1))
                 sa += QabW(suport, 6)
+                bhelin = 1
             End If
-            bhelin = 1
         End If
 
         If sprt(supin).arr IsNot Nothing AndAlso CInt(sprt(supin).arr(0)) = 100 Then
@@ -915,8 +915,8 @@ TaoMember.TUMAKABE, TaoMember.WLOAD})
                 suport.c = span - (suport.a + suport.b)
                 XyQSuportSet(suport, sprt(supin - 1), sprt(supin))
                 sa += QabW(suport, 6)
+                supin -= 1
             End If
-            supin -= 1
         End If
 
         suport = xq
