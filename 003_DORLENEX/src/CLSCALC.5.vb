@@ -442,6 +442,7 @@ Partial Public Class Clscalc
                     PCalcE2(kaino, ew, member, memno, pos, ew.Qa, sprt, saiki, 1)
                 ElseIf r = 3 Then 'がらんと構法の秤のモーメントは"H"を元に行う必要有り
                     'EWALLに接続する片持ち梁の計算
+                    supary(2) = pos
                     EPCalcCanty(kaino, ew, supary, ew.Qa, saiki, 1)
                 End If
             End If
@@ -461,6 +462,7 @@ Partial Public Class Clscalc
                     PCalcE2(kaino, ew, member, memno, pos, ew.Qb, sprt, saiki, 2)
                 ElseIf r = 3 Then 'がらんと構法の秤のモーメントは"H"を元に行う必要有り
                     'EWALLに接続する片持ち梁の計算
+                    supary(2) = pos
                     EPCalcCanty(kaino, ew, supary, ew.Qb, saiki, 2)
                 End If
             End If
