@@ -274,4 +274,16 @@ Public Class CalcTests
         Assert.Contains("M = 409.5 * 0.910^2 / 8 = " & m.ToString("0.00"), text)
         Assert.Contains("σb/fb = " & (m * 100).ToString("0") & " / ( 60.8 * 814.0 ) = " & (m * 100 / (60.75 * 814)).ToString("0.00"), text)
     End Sub
+
+    ''' <summary>
+    ''' Sill species group for the anchor-bolt table (clscalc.8): べいつが is group 2, although its name
+    ''' holds the group-1 name つが.
+    ''' </summary>
+    <Fact>
+    Public Sub HemlockSillIsGroupTwo()
+        OpenSample()
+        Dim name As String = "べいつが"
+        Assert.Equal(2, New Clscalc().DodaiJyusyuGroup(name))
+        Assert.Equal("べいつが", name)
+    End Sub
 End Class
