@@ -307,6 +307,7 @@ Module taodrawdata
 
             ' The previous Graphics clears its surface to the canvas colour before it is replaced.
             If grfx IsNot Nothing Then grfx.Clear(drawcanvas.BackColor)
+            If grfx IsNot Nothing Then grfx.Dispose()
 
             grfx = NewAutoGraphics(drawcanvas)
 
