@@ -93,6 +93,7 @@ Partial Public Class clscaddata
 
     ''' <param name="xy">１ｘ軸　２y軸</param>
     Private Function JikuName(jiku As String, xy As Integer) As String
+        If jiku = "" Then Return jiku
         Dim posc() As String = Split(jiku, vbCrLf)
         Dim docoma() As String
         Dim pos(posc.Length - 1) As PointF
