@@ -395,6 +395,7 @@ Public Class clsdraw : Implements IDisposable
         fm.LineAlignment = v
         grfx.DrawString(txt, myfont, Brushes.Black, cpos, fm)
         myfont.Dispose()
+        fm.Dispose()
     End Sub
 
     ''' <summary>
