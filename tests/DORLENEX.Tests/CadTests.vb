@@ -81,6 +81,31 @@ Public Class CadTests
     End Sub
 
     ''' <summary>
+    ''' JW-CAD text of the sample's 2F plan: every line is a command, with no template line left
+    ''' holding its "{0} {1}" placeholders and no bare "ci" from a storey without posts.
+    ''' </summary>
+    <Fact>
+    Public Sub FramingPlanExportsAsJwwTextWithoutBogusCommands()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dorlenex_cad_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        Dim twh As String = CalcTests.SampleHouse()
+        taowood4.g_apptype = taowooddata.ProjFileAppTag(twh)
+        taowood4.g_appdata = New clstaoproject(twh)
+        taowood4.g_appdata.NewJob(twh)
+        taowooddata.TaoMemberRead(twh)
+
+        Dim text As String
+        Using frm As New frmsakuzu
+            text = frm.SakuzuData(2, False)
+        End Using
+        Dim lines() As String = text.Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Contains(lines, Function(l) l.StartsWith("pt "))
+        Assert.DoesNotContain(lines, Function(l) l.Contains("{0}") OrElse l.Trim = "ci")
+    End Sub
+
+    ''' <summary>
     ''' 入力支援 → 選択部材重複部分削除 on the sample's 1F 地震床 rectangle (X1–X9, Y1–Y7) under a
     ''' polygon 地震床 over X7–X9 and beyond: the overlap is cut, the rectangle becomes the polygon
     ''' X1–X7 (5.46 × 5.46) beside the other one (3.64 × 5.46)
