@@ -590,7 +590,7 @@ Public Class clsslab
                 R = 0.029F * L + 0.0366F
             Case 1.4 <= LYperLx And LYperLx < 1.5
                 L = (LYperLx - 1.4F)
-                R = 0.022F * L + 0.0395F
+                R = 0.024F * L + 0.0395F
             Case 1.5 <= LYperLx And LYperLx < 1.6
                 L = (LYperLx - 1.5F)
                 R = 0.020F * L + 0.0419F
@@ -952,7 +952,7 @@ Public Class clsslab
         Select Case True
             Case LYperLx < 1.1
                 L = (LYperLx - 1.0F)
-                R = -0.003F * L + 0.0167F
+                R = -0.009F * L + 0.0167F
             Case 1.1 <= LYperLx And LYperLx < 1.2
                 L = (LYperLx - 1.1F)
                 R = -0.01F * L + 0.0158F
