@@ -102,6 +102,20 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Bending about the width (wind beams, AllowFb_Y) of the sample's first wood, a sawn 無等級 wood
+    ''' whose table row holds no y_Fb: Fb × 100 × 2/3, the value its formula text prints.
+    ''' </summary>
+    <Fact>
+    Public Sub YAxisBendingAllowanceOfSawnWood()
+        OpenSample()
+        Dim wood As clswooddb = taowood4.g_appdata.g_clsjyusyu
+        Assert.Equal(taowood4.TaoWoodKikaku.Mutoukyu, wood.JyusyuKikaku(0))
+        Dim fb As Single = wood.WoodFb(0) * 100 * 2 / 3
+        Assert.Equal(fb, wood.AllowFb_Y(0, 105), 1)
+        Assert.EndsWith(" = " & fb.ToString("0.0") & " N/cm2", wood.AllowFb_YSiki(0, 105))
+    End Sub
+
+    ''' <summary>
     ''' Column N-value (N-value method): a top-floor corner column with a 2.5 wall on each side,
     ''' A·B = 2.5 × 0.8 = 2.00, L = 0.4, N = 1.60 → hardware ほ; a wall-end column on a side,
     ''' 2.5 × 0.5 = 1.25, L = 0.6, N = 0.65 → ろ.

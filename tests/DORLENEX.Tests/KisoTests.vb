@@ -111,6 +111,23 @@ Public Class KisoTests
     End Sub
 
     ''' <summary>
+    ''' The weight factor typed on the form (1.1 → 1.2) is the one the strip footing bears:
+    ''' σ = (N × 1.2 + 1.44 × L) / (L × 0.5) after the form calculates.
+    ''' </summary>
+    <Fact>
+    Public Sub EditedWeightFactorIsUsedByTheCalculation()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim nuno As NunoKiso = kiso.NunoData(0)
+            Dim n As Single = taowood4.g_appdata.g_clscalc.ColmListTotalN(1, VloadType.GP1LOAD, nuno.columlist, "")
+            frm.txtKisoFactor.Text = "1.2"
+            frm.KisoCalc()
+            Dim len As Single = kiso.NunoData(0).length
+            Assert.Equal((n * 1.2F + 1.44F * len) / (len * 0.5F), kiso.NunoData(0).stress, 2)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' A strip row saved with its own width (布巾 600, read back from the house file) bears on that
     ''' width when the form calculates: the same load over 600 instead of 500, σe × 500 / 600.
     ''' </summary>
