@@ -82,6 +82,26 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub CoverTitleAndWindNotesOfManyLinesSurviveSaveAndOpen()
+        taowood4.g_appdata = Nothing
+        Dim main As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
+        main.m_taolicence = New zenteNix.taoLicence
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        OpenProject(CalcTests.SampleHouse())
+        taowood4.g_appdata.g_covertitle = "耐震診断書"
+        taowood4.g_appdata.g_windnewsdata = "一行目" & vbCrLf & "二行目"
+
+        Dim saved As String = Path.Combine(dir, "saved.twh")
+        Assert.True(taowooddata.ProjectSave(saved, ".twh"))
+
+        OpenProject(saved)
+        Assert.Equal("耐震診断書", taowood4.g_appdata.g_covertitle)
+        Assert.Equal("一行目" & vbCrLf & "二行目", taowood4.g_appdata.g_windnewsdata)
+    End Sub
+
+    <Fact>
     Public Sub IniValueWrittenIsReadBackAndOtherLinesStay()
         Dim dir As String = TempDir()
         Dim ini As String = Path.Combine(dir, "a.ini")

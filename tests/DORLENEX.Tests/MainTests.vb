@@ -167,6 +167,34 @@ Public Class MainTests
         IO.File.Delete(saved)
     End Sub
 
+    ''' <summary>
+    ''' 部材検索 (frmsearch) on the sample house: a found 1F column is added to the selection,
+    ''' [削除] then takes it out on the same find, and with the selection empty a find adds again.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchDeleteButtonTakesFoundMembersOut()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.mnuSearchJob.PerformClick()
+        Dim srch As frmsearch = taoundoredo.m_searchform
+        Dim found As taowood4.TaoSeachedMember
+        found.member = taowood4.TaoMember.HASIRA
+        found.kaino = 1
+        found.kaiindex = 1 - taowood4.g_MemberProp(taowood4.TaoMember.HASIRA).FirstKai
+        found.index = 0
+        found.membertype = taowood4.TaoMemberType.POINT
+        found.pos = taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)(found.kaiindex, 0).Pos
+        found.flag = New ArrayList({3})
+        srch.SearchDataSet({found})
+        Assert.True(srch.cmddatadel.Enabled)
+        srch.cmddel.PerformClick()
+        srch.SearchDataSet({found})
+        Assert.False(srch.cmddatadel.Enabled)
+        srch.SearchDataSet({found})
+        Assert.True(srch.cmddatadel.Enabled)
+        srch.Close()
+    End Sub
+
     <Fact>
     Public Sub MemberButtonsDrawTheirOwnMemberPolygonTwinsTheirBase()
         ' TaoMemberDrawTool draws PareMember of the clicked button: purlin and strut are their own
