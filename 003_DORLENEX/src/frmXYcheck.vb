@@ -132,6 +132,7 @@ Public Class frmXYcheck
             For i = delList.Count - 1 To 0 Step -1
                 cnt = CInt(delList(i))
                 TaoListViewY.taoItems(cnt).Remove()
+                ypos.RemoveAt(cnt)
             Next
         End If
     End Sub
@@ -296,7 +297,9 @@ Public Class frmXYcheck
 
     Private Function YposNearChange(index As Integer, mem As TaoMember, kaiindex As Integer, memindex As Integer, pos As Single, p As Integer) As Single
         Dim newPos As Single
-        If index = 0 Then
+        If ypos.Count < 2 Then
+            newPos = pos
+        ElseIf index = 0 Then
             newPos = ypos(1)
         ElseIf index = ypos.Count - 1 Then
             newPos = ypos(index - 1)
