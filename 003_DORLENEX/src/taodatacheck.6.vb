@@ -875,7 +875,6 @@ Partial Module taodatacheck
         If g_appdata.g_calcpewall = 1 Then
             tempmsg = HinwallCountCheck()
             If tempmsg <> "" Then
-                msg &= tempmsg
             Else
                 tempmsg = LineMemberCheck(TaoMember.PEWALL)
             End If
