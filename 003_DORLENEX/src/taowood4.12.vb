@@ -148,6 +148,9 @@ Partial Public Module taowood4
 
         If c1 * c2 > 0 Then
             c1 = AddLines(lst1, lst2)
+        ElseIf c1 = 0 Then
+            lst1 = lst2
+            c1 = c2
         End If
 
         lines = lst1
