@@ -202,6 +202,41 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' 耐力壁直下率 (EwallDirectlyUnder), 2F over 1F: a 1F wall cut into two halves still lies
+    ''' wholly under its 2F wall, so the ratio stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub BearingWallOverTwoLowerWallsIsWhollyDirectlyOver()
+        OpenSample()
+        Dim ans As String = ""
+        Dim before As Single = taodatacheck.EwallDirectlyUnder(2, ans)
+        Dim n As Integer = taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1)
+        Dim w As taowood4.TaoLoadMember = taowood4.g_ewall(0, 0)
+        Dim mid As New PointF((w.Pos1.X + w.Pos2.X) / 2, (w.Pos1.Y + w.Pos2.Y) / 2)
+        taowooddata.TaoMemberPreserveDim(taowood4.TaoMember.EWALL, taowood4.g_ewall.GetLength(1))
+        taowood4.g_ewall(0, n) = w
+        taowood4.g_ewall(0, n).Pos1 = mid
+        taowood4.g_ewall(0, 0).Pos2 = mid
+        Assert.Equal(before, taodatacheck.EwallDirectlyUnder(2, ans))
+    End Sub
+
+    ''' <summary>
+    ''' Wind factor Kz (WindKzCalc) with a penthouse storey: the storeys below it and the roof keep
+    ''' the factors they have without one, all taken against the earth height.
+    ''' </summary>
+    <Fact>
+    Public Sub WindKzWithPenthouseTakesTheEarthHeight()
+        OpenSample()
+        Dim kz As Single() = taowood4.WindKzCalc()
+        taowood4.g_phkaisuu = 1
+        taowood4.g_totalkaisuu = taowood4.g_kaisuu + taowood4.g_phkaisuu
+        Dim kzph As Single() = taowood4.WindKzCalc()
+        taowood4.g_phkaisuu = 0
+        taowood4.g_totalkaisuu = taowood4.g_kaisuu
+        Assert.Equal(kz, kzph.Take(kz.Length).ToArray)
+    End Sub
+
+    ''' <summary>
     ''' 梁上耐力壁 (Calc → 曲げ影響を受ける耐力壁) data check: each floor's bearing walls are looked up
     ''' with the beams above and below them; one wall fewer on 1F than on 2F is no fault, and a 2F
     ''' wall with no 3F beam above is reported.

@@ -195,6 +195,20 @@ Public Class MainTests
         srch.Close()
     End Sub
 
+    ''' <summary>
+    ''' adding a braced bearing wall (区分 1 to 5) 0.455 m long on the sample house's 1F: refused by
+    ''' the input check (90 cm at least), though it meets no other wall
+    ''' </summary>
+    <Fact>
+    Public Sub ShortBracedBearingWallIsRefused()
+        CalcTests.OpenSample()
+        taowood4.g_curkai = 1
+        taowood4.g_curmember = taowood4.TaoMember.EWALL
+        Dim d As New taowood4.TaoLoadMember With {.Pos1 = New PointF(3.64!, 2.73!), .Pos2 = New PointF(4.095!, 2.73!)}
+        d.A = Enumerable.Range(1, 50).First(Function(i) taowood4.g_appdata.g_clsewall.BraceType(i) > 0)
+        Assert.Equal("筋かいは 90cm 以上としてください", taodatacheck.InPutCheck(d))
+    End Sub
+
     <Fact>
     Public Sub MemberButtonsDrawTheirOwnMemberPolygonTwinsTheirBase()
         ' TaoMemberDrawTool draws PareMember of the clicked button: purlin and strut are their own
