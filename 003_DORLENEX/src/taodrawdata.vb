@@ -3647,7 +3647,7 @@ Module taodrawdata
 
                 z = zenteNix.taovalue.PointPointLength(New PointF, dmember.Pos2)
                 If zenteNix.taovalue.SingleCompare(zm, z) = 1 Then
-                    apos = dmember.Pos1
+                    apos = dmember.Pos2
                 End If
             Case TaoMemberType.POINT
                 Dim dmember As TaoColm = ColmMemberData(member, kaiindex, index)
