@@ -129,6 +129,25 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' Two 2F columns deleted in one step, as the property list's delete does (indexes from the
+    ''' back), then 元に戻す and やり直し: each item of the undo record carries its member and floor.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleTwoColumnsDeleteUndoRedo()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf2.PerformClick()
+        Dim colms As Integer = taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2)
+        taoundoredo.UndoDelSet(taowood4.TaoMember.HASIRA, New ArrayList({1, 0}), taowood4.TaoMember.HASIRA, New ArrayList)
+        Assert.Equal(colms - 2, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2))
+        frm.undo.PerformClick()
+        Assert.Equal(colms, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2))
+        frm.redo.PerformClick()
+        Assert.Equal(colms - 2, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2))
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' 座標チェック (frmXYcheck) on the sample house: 1F X 6.37 (columns 7 and 8) and [修正] moves
     ''' both columns to the nearest listed X, and the row leaves the list.
     ''' </summary>
