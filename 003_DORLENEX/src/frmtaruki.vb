@@ -198,10 +198,13 @@ Public Class frmtaruki
     '----------------------------------------------------------------
     Private Sub cmdcalc_Click(sender As Object, e As EventArgs) Handles cmdcalc.Click
         ' The rows as listed are copied into the class first, so unsaved rows are included.
+        Dim saved() As String = m_cls.DataList()
         m_cls.Add(TaoListView1.GetItemDataes())
         taowood4print.StartDoc(MemberTitle())
         m_cls.Calc()
         taowood4print.EndDoc(Me)
+        ' The stored rows are put back so only SaveCheck keeps list changes.
+        m_cls.Add(saved)
     End Sub
 
     Private Sub cmdexit_Click(sender As Object, e As EventArgs) Handles cmdexit.Click
