@@ -888,7 +888,7 @@ Public Class Clscolmcalc
         rtn = StanderdStress(st, st2)
         s = StanderdPa(pa)
         rtn &= s
-        s = StanderdJudge(st, False)
+        s = StanderdJudge(st, st2, False)
         rtn &= s
         st = CType(ColmStressType.MGPKX, StressType)
         st2 = CType(ColmStressType.MGPKY, StressType)
