@@ -116,6 +116,25 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Seismic weight (Clsjisin), a 2F wall (2.7 m storey, mid-height 1.35) whose ends lie on both
+    ''' sides of mid-height, 5.46 long, 1200 N/㎡: 0.35 to 3.35 high, the part above mid-height is a
+    ''' triangle 2 high over the far 2/3, 2 × 5.46 × 2/3 / 2 × 1200 = 4368, its centroid 1/3 of that
+    ''' base from the high end, y = 8.19 − 1.213 − 2.73 = 4.247; the other way round (3.35 to 0.35)
+    ''' the same weight with y = 2.73 + 1.213 − 2.73 = 1.213.
+    ''' </summary>
+    <Fact>
+    Public Sub SeismicWeightOfWallCrossingMidHeight()
+        OpenSample()
+        taowood4.g_wall(1, 0).B = 0.35!
+        taowood4.g_wall(1, 0).C = 3.35!
+        taowood4.g_wall(1, 1).B = 3.35!
+        taowood4.g_wall(1, 1).C = 0.35!
+        Dim text As String = PrintText(taowood4print.Printtype.EarthWeight, "地震重量の算定")
+        Assert.Matches("5\.460\s+-1\.000\s+2\.000\s+4368\s+0\.000\s+0\s+4\.247\s", text)
+        Assert.Matches("5\.460\s+2\.000\s+-1\.000\s+4368\s+7\.280\s+\d+\s+1\.213\s", text)
+    End Sub
+
+    ''' <summary>
     ''' Column N-value (N-value method): a top-floor corner column with a 2.5 wall on each side,
     ''' A·B = 2.5 × 0.8 = 2.00, L = 0.4, N = 1.60 → hardware ほ; a wall-end column on a side,
     ''' 2.5 × 0.5 = 1.25, L = 0.6, N = 0.65 → ろ.
