@@ -309,7 +309,7 @@ Partial Public Class Clscalc
             ' Reads from m_hqlfileno, so this works only while the record file of the current case
             ' is open.
             FileGet(m_hqlfileno, w, rno)
-            XyewString(w, lr, s)
+            XyewString(w, ew.saikilr, s)
             st = st & s & vbCrLf
             wlr = w.saikilr
 
@@ -442,6 +442,7 @@ Partial Public Class Clscalc
                     PCalcE2(kaino, ew, member, memno, pos, ew.Qa, sprt, saiki, 1)
                 ElseIf r = 3 Then 'がらんと構法の秤のモーメントは"H"を元に行う必要有り
                     'EWALLに接続する片持ち梁の計算
+                    supary(2) = pos
                     EPCalcCanty(kaino, ew, supary, ew.Qa, saiki, 1)
                 End If
             End If
@@ -461,6 +462,7 @@ Partial Public Class Clscalc
                     PCalcE2(kaino, ew, member, memno, pos, ew.Qb, sprt, saiki, 2)
                 ElseIf r = 3 Then 'がらんと構法の秤のモーメントは"H"を元に行う必要有り
                     'EWALLに接続する片持ち梁の計算
+                    supary(2) = pos
                     EPCalcCanty(kaino, ew, supary, ew.Qb, saiki, 2)
                 End If
             End If
@@ -531,7 +533,7 @@ Partial Public Class Clscalc
         Dim ewrec As Xyew
         ewrec = pew
 
-        supindex = SearchColm(kaino - 1, pos)
+        supindex = SearchColm(kaino - 1, memlr.pos2)
 
         ewrec.pn1 = pn
         ewrec.pn2 = 0
@@ -621,7 +623,7 @@ Partial Public Class Clscalc
         Dim supindex As Integer
         S = taovalue.PointPointLength(memlr.pos1, memlr.pos2)
         a = taovalue.PointPointLength(memlr.pos2, pos)
-        supindex = SearchColm(eq.kaino - 1, pos)
+        supindex = SearchColm(eq.kaino - 1, memlr.pos2)
 
         eq.span = -S
         eq.a = a

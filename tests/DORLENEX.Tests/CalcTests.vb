@@ -102,6 +102,39 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Bending about the width (wind beams, AllowFb_Y) of the sample's first wood, a sawn 無等級 wood
+    ''' whose table row holds no y_Fb: Fb × 100 × 2/3, the value its formula text prints.
+    ''' </summary>
+    <Fact>
+    Public Sub YAxisBendingAllowanceOfSawnWood()
+        OpenSample()
+        Dim wood As clswooddb = taowood4.g_appdata.g_clsjyusyu
+        Assert.Equal(taowood4.TaoWoodKikaku.Mutoukyu, wood.JyusyuKikaku(0))
+        Dim fb As Single = wood.WoodFb(0) * 100 * 2 / 3
+        Assert.Equal(fb, wood.AllowFb_Y(0, 105), 1)
+        Assert.EndsWith(" = " & fb.ToString("0.0") & " N/cm2", wood.AllowFb_YSiki(0, 105))
+    End Sub
+
+    ''' <summary>
+    ''' Seismic weight (Clsjisin), a 2F wall (2.7 m storey, mid-height 1.35) whose ends lie on both
+    ''' sides of mid-height, 5.46 long, 1200 N/㎡: 0.35 to 3.35 high, the part above mid-height is a
+    ''' triangle 2 high over the far 2/3, 2 × 5.46 × 2/3 / 2 × 1200 = 4368, its centroid 1/3 of that
+    ''' base from the high end, y = 8.19 − 1.213 − 2.73 = 4.247; the other way round (3.35 to 0.35)
+    ''' the same weight with y = 2.73 + 1.213 − 2.73 = 1.213.
+    ''' </summary>
+    <Fact>
+    Public Sub SeismicWeightOfWallCrossingMidHeight()
+        OpenSample()
+        taowood4.g_wall(1, 0).B = 0.35!
+        taowood4.g_wall(1, 0).C = 3.35!
+        taowood4.g_wall(1, 1).B = 3.35!
+        taowood4.g_wall(1, 1).C = 0.35!
+        Dim text As String = PrintText(taowood4print.Printtype.EarthWeight, "地震重量の算定")
+        Assert.Matches("5\.460\s+-1\.000\s+2\.000\s+4368\s+0\.000\s+0\s+4\.247\s", text)
+        Assert.Matches("5\.460\s+2\.000\s+-1\.000\s+4368\s+7\.280\s+\d+\s+1\.213\s", text)
+    End Sub
+
+    ''' <summary>
     ''' Column N-value (N-value method): a top-floor corner column with a 2.5 wall on each side,
     ''' A·B = 2.5 × 0.8 = 2.00, L = 0.4, N = 1.60 → hardware ほ; a wall-end column on a side,
     ''' 2.5 × 0.5 = 1.25, L = 0.6, N = 0.65 → ろ.
@@ -185,6 +218,41 @@ Public Class CalcTests
         Next
         Dim msg As String = taodatacheck.JobCalcDataCheck(taowood4print.Printtype.EwallValue)
         Assert.Contains("2F", msg)
+    End Sub
+
+    ''' <summary>
+    ''' 耐力壁直下率 (EwallDirectlyUnder), 2F over 1F: a 1F wall cut into two halves still lies
+    ''' wholly under its 2F wall, so the ratio stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub BearingWallOverTwoLowerWallsIsWhollyDirectlyOver()
+        OpenSample()
+        Dim ans As String = ""
+        Dim before As Single = taodatacheck.EwallDirectlyUnder(2, ans)
+        Dim n As Integer = taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1)
+        Dim w As taowood4.TaoLoadMember = taowood4.g_ewall(0, 0)
+        Dim mid As New PointF((w.Pos1.X + w.Pos2.X) / 2, (w.Pos1.Y + w.Pos2.Y) / 2)
+        taowooddata.TaoMemberPreserveDim(taowood4.TaoMember.EWALL, taowood4.g_ewall.GetLength(1))
+        taowood4.g_ewall(0, n) = w
+        taowood4.g_ewall(0, n).Pos1 = mid
+        taowood4.g_ewall(0, 0).Pos2 = mid
+        Assert.Equal(before, taodatacheck.EwallDirectlyUnder(2, ans))
+    End Sub
+
+    ''' <summary>
+    ''' Wind factor Kz (WindKzCalc) with a penthouse storey: the storeys below it and the roof keep
+    ''' the factors they have without one, all taken against the earth height.
+    ''' </summary>
+    <Fact>
+    Public Sub WindKzWithPenthouseTakesTheEarthHeight()
+        OpenSample()
+        Dim kz As Single() = taowood4.WindKzCalc()
+        taowood4.g_phkaisuu = 1
+        taowood4.g_totalkaisuu = taowood4.g_kaisuu + taowood4.g_phkaisuu
+        Dim kzph As Single() = taowood4.WindKzCalc()
+        taowood4.g_phkaisuu = 0
+        taowood4.g_totalkaisuu = taowood4.g_kaisuu
+        Assert.Equal(kz, kzph.Take(kz.Length).ToArray)
     End Sub
 
     ''' <summary>
@@ -273,5 +341,17 @@ Public Class CalcTests
         Dim m As Double = 900 * 0.455 * 0.91 ^ 2 / 8
         Assert.Contains("M = 409.5 * 0.910^2 / 8 = " & m.ToString("0.00"), text)
         Assert.Contains("σb/fb = " & (m * 100).ToString("0") & " / ( 60.8 * 814.0 ) = " & (m * 100 / (60.75 * 814)).ToString("0.00"), text)
+    End Sub
+
+    ''' <summary>
+    ''' Sill species group for the anchor-bolt table (clscalc.8): べいつが is group 2, although its name
+    ''' holds the group-1 name つが.
+    ''' </summary>
+    <Fact>
+    Public Sub HemlockSillIsGroupTwo()
+        OpenSample()
+        Dim name As String = "べいつが"
+        Assert.Equal(2, New Clscalc().DodaiJyusyuGroup(name))
+        Assert.Equal("べいつが", name)
     End Sub
 End Class

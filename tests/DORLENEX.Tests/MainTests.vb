@@ -129,6 +129,25 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' Two 2F columns deleted in one step, as the property list's delete does (indexes from the
+    ''' back), then 元に戻す and やり直し: each item of the undo record carries its member and floor.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleTwoColumnsDeleteUndoRedo()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf2.PerformClick()
+        Dim colms As Integer = taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2)
+        taoundoredo.UndoDelSet(taowood4.TaoMember.HASIRA, New ArrayList({1, 0}), taowood4.TaoMember.HASIRA, New ArrayList)
+        Assert.Equal(colms - 2, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2))
+        frm.undo.PerformClick()
+        Assert.Equal(colms, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2))
+        frm.redo.PerformClick()
+        Assert.Equal(colms - 2, taowood4.TaoMemberKaiCount(taowood4.TaoMember.HASIRA, 2))
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' 座標チェック (frmXYcheck) on the sample house: 1F X 6.37 (columns 7 and 8) and [修正] moves
     ''' both columns to the nearest listed X, and the row leaves the list.
     ''' </summary>
@@ -167,6 +186,48 @@ Public Class MainTests
         IO.File.Delete(saved)
     End Sub
 
+    ''' <summary>
+    ''' 部材検索 (frmsearch) on the sample house: a found 1F column is added to the selection,
+    ''' [削除] then takes it out on the same find, and with the selection empty a find adds again.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchDeleteButtonTakesFoundMembersOut()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.mnuSearchJob.PerformClick()
+        Dim srch As frmsearch = taoundoredo.m_searchform
+        Dim found As taowood4.TaoSeachedMember
+        found.member = taowood4.TaoMember.HASIRA
+        found.kaino = 1
+        found.kaiindex = 1 - taowood4.g_MemberProp(taowood4.TaoMember.HASIRA).FirstKai
+        found.index = 0
+        found.membertype = taowood4.TaoMemberType.POINT
+        found.pos = taowood4.ColmMemberData(taowood4.TaoMember.HASIRA)(found.kaiindex, 0).Pos
+        found.flag = New ArrayList({3})
+        srch.SearchDataSet({found})
+        Assert.True(srch.cmddatadel.Enabled)
+        srch.cmddel.PerformClick()
+        srch.SearchDataSet({found})
+        Assert.False(srch.cmddatadel.Enabled)
+        srch.SearchDataSet({found})
+        Assert.True(srch.cmddatadel.Enabled)
+        srch.Close()
+    End Sub
+
+    ''' <summary>
+    ''' adding a braced bearing wall (区分 1 to 5) 0.455 m long on the sample house's 1F: refused by
+    ''' the input check (90 cm at least), though it meets no other wall
+    ''' </summary>
+    <Fact>
+    Public Sub ShortBracedBearingWallIsRefused()
+        CalcTests.OpenSample()
+        taowood4.g_curkai = 1
+        taowood4.g_curmember = taowood4.TaoMember.EWALL
+        Dim d As New taowood4.TaoLoadMember With {.Pos1 = New PointF(3.64!, 2.73!), .Pos2 = New PointF(4.095!, 2.73!)}
+        d.A = Enumerable.Range(1, 50).First(Function(i) taowood4.g_appdata.g_clsewall.BraceType(i) > 0)
+        Assert.Equal("筋かいは 90cm 以上としてください", taodatacheck.InPutCheck(d))
+    End Sub
+
     <Fact>
     Public Sub MemberButtonsDrawTheirOwnMemberPolygonTwinsTheirBase()
         ' TaoMemberDrawTool draws PareMember of the clicked button: purlin and strut are their own
@@ -177,4 +238,34 @@ Public Class MainTests
         Assert.Equal(taowood4.TaoMember.KAIDAN, taowood4.PareMember(taowood4.TaoMember.KAIDAN3))
     End Sub
 
+    ''' <summary>
+    ''' The save prompt of an edited house closed with the window's close box, not a button, is a
+    ''' cancel: File → New goes no further and the edit stays in the open house, still unsaved.
+    ''' </summary>
+    <Fact>
+    Public Sub SavePromptClosedWithoutAButtonCancels()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.memhasira.PerformClick()
+        Click(frm, 5.46!, 5.46!)
+        Dim house As clstaoproject = taowood4.g_appdata
+        Assert.True(house.g_modify)
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If TypeOf f Is frmtaomsgbox Then
+                                   f.Close()
+                               ElseIf f IsNot Nothing Then
+                                   shown &= f.GetType.Name & " " : f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        frm.mnuNewJW.PerformClick()
+        t.Stop()
+        Assert.True(shown = "", shown)
+        Assert.Same(house, taowood4.g_appdata)
+        Assert.True(taowood4.g_appdata.g_modify)
+        taowood4.g_appdata.g_modify = False
+    End Sub
 End Class
