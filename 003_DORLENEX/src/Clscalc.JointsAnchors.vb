@@ -979,7 +979,7 @@ Partial Public Class Clscalc
         Dim gy As Single = g_appdata.g_clsjisin.KaiJisinGy(kaiindex)
         Dim kr As Single = nx + ny
         Dim dx, dy As Single
-        ret = Structure_Renamed.HensinRitu(gx, gy, lx, ly, skx, sky, kr, dx, dy, rex, rey)
+        ret = StructuralFormulas.HensinRitu(gx, gy, lx, ly, skx, sky, kr, dx, dy, rex, rey)
         If ret <> 0 Then Return ret + 10
         ret = NejireHosei(gx, gy, lx, ly, dx, dy, sx, sy, ax, ay)
         If ret <> 0 Then Return ret + 20

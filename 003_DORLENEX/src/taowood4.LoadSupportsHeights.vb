@@ -1,4 +1,4 @@
-Imports TAOWOOD4.Structure_Renamed
+Imports TAOWOOD4.StructuralFormulas
 Imports System.Drawing
 Imports zenteNix.Geometory
 Imports zenteNix.taogrfx

@@ -2,7 +2,7 @@ Option Compare Text
 
 Imports zenteNix
 
-Module Structure_Renamed
+Module StructuralFormulas
     '添え梁高さの計算
     Public Function BildingTt(ByRef Hh As Single, ByRef Hs As Single) As Single
 
