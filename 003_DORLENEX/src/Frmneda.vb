@@ -62,7 +62,7 @@ Public Class Frmneda
         txtname.Text = item.name
         txtspan.Text = item.span.ToString("0.000")
         txtpit.Text = item.pit.ToString
-        optflor.Checked = (item.member = 28)
+        optflor.Checked = (item.member = TaoMember.YUKA)
         txtweight.Text = item.weight.ToString
         txtb.Text = item.b.ToString
         txtd.Text = item.d.ToString
@@ -207,7 +207,7 @@ Public Class Frmneda
         txtpit.Text = taoCSng(d(2)).ToString("0")
         Dim ichi As Integer = d(3)
         ' 28 is floor and any other code is balcony, matching the 28/29 that EditData writes.
-        If ichi = 28 Then
+        If ichi = TaoMember.YUKA Then
             optflor.Checked = True
         Else
             optbalc.Checked = True

@@ -59,7 +59,7 @@ Public Class Clsneda : Implements IDisposable
             .name = "標準床根太",
             .span = span,
             .pit = woodtype.Pit,
-            .member = 28,
+            .member = TaoMember.YUKA,
             .weight = Weight(1, 0, 0),
             .load = 1,
             .b = strs(0),
@@ -133,7 +133,7 @@ Public Class Clsneda : Implements IDisposable
         Dim txt As String = "[ " & neda.name & " ]" & vbCrLf & vbCrLf
 
         Dim [rem] As String
-        If neda.member = 28 Then
+        If neda.member = TaoMember.YUKA Then
             [rem] = "床荷重　" & g_appdata.g_yukaload(neda.load)
         Else
             [rem] = "バルコニー荷重　" & g_appdata.g_balcload(neda.load)
