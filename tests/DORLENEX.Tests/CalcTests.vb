@@ -15,7 +15,7 @@ Public Class CalcTests
     Friend Shared Function SampleHouse() As String
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
         Do While d IsNot Nothing
-            Dim f As String = Path.Combine(d, "003_DORLENEX", "src", "sample", "sample_2.twh")
+            Dim f As String = Path.Combine(d, "DORLENEX", "src", "sample", "sample_2.twh")
             If File.Exists(f) Then Return f
             d = Path.GetDirectoryName(d)
         Loop

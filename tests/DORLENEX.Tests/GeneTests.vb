@@ -19,7 +19,7 @@ Public Class GeneTests
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
         Dim f As String = ""
         Do While d IsNot Nothing
-            f = Path.Combine(d, "003_DORLENEX", "src", folder, name)
+            f = Path.Combine(d, "DORLENEX", "src", folder, name)
             If File.Exists(f) Then Exit Do
             d = Path.GetDirectoryName(d)
         Loop
