@@ -306,12 +306,12 @@ Partial Module taowood4print
                 End If
             Case Else
                 Dim nyy As Single
-                Dim qqq As Single
-                Dim qqqsss As String
+                Dim maxsa As Single
+                Dim katasujistr As String
                 If job.printitem = Printtype.EwallValue Then
                     If g_appdata.g_katasujikai = 1 Then
-                        qqqsss = KatasujiCheck(qqq)
-                        nyy = g_print.TAO_String(qqqsss, 5)
+                        katasujistr = KatasujiCheck(maxsa)
+                        nyy = g_print.TAO_String(katasujistr, 5)
                         g_print.tao_CurrentY = nyy + 5
                     End If
                 End If
