@@ -102,7 +102,7 @@ Partial Public Module taogrfx
         Dim aa As Single
         Dim bb As Single
         Dim cc As Single
-        Dim aaa As Single
+        Dim discriminant As Single
 
         If RadiasX = 0 OrElse RadiasY = 0 Then Return -1  '半径が0のときはエラー
 
@@ -181,11 +181,11 @@ Partial Public Module taogrfx
         aa = K1 ^ 2 + (RadiasY / RadiasX) ^ 2
         bb = 2 * K1 * M
         cc = M ^ 2 - (RadiasX ^ 2) * ((RadiasY / RadiasX) ^ 2)
-        aaa = (bb ^ 2 - 4.0 * aa * cc)
-        aaa = To45Adust(aaa, 5)
+        discriminant = (bb ^ 2 - 4.0 * aa * cc)
+        discriminant = To45Adust(discriminant, 5)
         ' The sign of the discriminant chooses between no crossing, one touching point and two
         ' crossings.
-        Select Case Math.Sign(aaa)
+        Select Case Math.Sign(discriminant)
             Case -1 : Return 0
             Case 0
                 ReDim CrossPos(0)
@@ -195,7 +195,7 @@ Partial Public Module taogrfx
             Case 1
                 ReDim CrossPos(1)
                 Dim tt As Single
-                tt = Math.Sqrt(aaa)
+                tt = Math.Sqrt(discriminant)
                 ' aa is always positive here, so (-bb + tt) / 2aa is the larger root and
                 ' CrossPos(0) gets the larger x.
                 CrossPos(0).X = CenterPos.X + (-bb + tt) / (2.0 * aa)
@@ -758,31 +758,31 @@ ByVal Line1Pos2 As PointF, ByVal Line2Pos1 As PointF,
         '360度測定　原点と点１、回転度数がangle 
         '（座標移動）
         ' 座標回転した点２を返す
-        Dim ddd, ccc As Single
-        Dim ddd2, ccc2 As Integer
-        ccc = Math.Cos(rotateangle)
-        ddd = Math.Sin(rotateangle)
+        Dim sinangle, cosangle As Single
+        Dim newy, newx As Integer
+        cosangle = Math.Cos(rotateangle)
+        sinangle = Math.Sin(rotateangle)
 
-        ccc2 = CInt((((pos2.X - pos1.X) * ccc) + ((pos2.Y - pos1.Y) * (-ddd))))
-        ddd2 = CInt((((pos2.X - pos1.X) * ddd) + ((pos2.Y - pos1.Y) * ccc)))
-        ccc2 = ccc2 + pos1.X
-        ddd2 = ddd2 + pos1.Y
-        pos2 = New Point(ccc2, ddd2)
+        newx = CInt((((pos2.X - pos1.X) * cosangle) + ((pos2.Y - pos1.Y) * (-sinangle))))
+        newy = CInt((((pos2.X - pos1.X) * sinangle) + ((pos2.Y - pos1.Y) * cosangle)))
+        newx = newx + pos1.X
+        newy = newy + pos1.Y
+        pos2 = New Point(newx, newy)
     End Sub
     Public Sub RotateMove(ByVal pos1 As PointF, ByRef pos2 As PointF, ByVal rotateangle As Single)
         '360度測定　原点と点１、回転度数がangle 
         '（座標移動）
         ' 座標回転した点２を返す
-        Dim ddd, ccc As Single
-        Dim ddd2, ccc2 As Single
-        ccc = Math.Cos(rotateangle)
-        ddd = Math.Sin(rotateangle)
+        Dim sinangle, cosangle As Single
+        Dim newy, newx As Single
+        cosangle = Math.Cos(rotateangle)
+        sinangle = Math.Sin(rotateangle)
 
-        ccc2 = (((pos2.X - pos1.X) * ccc) + ((pos2.Y - pos1.Y) * (-ddd)))
-        ddd2 = (((pos2.X - pos1.X) * ddd) + ((pos2.Y - pos1.Y) * ccc))
-        ccc2 = ccc2 + pos1.X
-        ddd2 = ddd2 + pos1.Y
-        pos2 = New PointF(ccc2, ddd2)
+        newx = (((pos2.X - pos1.X) * cosangle) + ((pos2.Y - pos1.Y) * (-sinangle)))
+        newy = (((pos2.X - pos1.X) * sinangle) + ((pos2.Y - pos1.Y) * cosangle))
+        newx = newx + pos1.X
+        newy = newy + pos1.Y
+        pos2 = New PointF(newx, newy)
     End Sub
 
     Public Function Point2Angle(ByVal Pos1 As Point, ByVal Pos2 As Point, Optional Degree As Boolean = False) As Single        '方向係数を返す
