@@ -174,7 +174,7 @@ Partial Public Module taogrfx
         pos2.X = 1000
         siki = ""
         Dim s2() As PointF = poly
-        Dim aaa As String = ""
+        Dim areasiki As String = ""
         Dim area As Single = 0
         Dim ab(-1) As TaoLine
         Dim bb(-1) As TaoLine
@@ -186,23 +186,23 @@ Partial Public Module taogrfx
             pos2.Y = y(i)
             ' s2 is passed ByRef and replaced by the piece left after each cut, so each strip is
             ' measured once.
-            area += PolyPosCutArea(s2, pos1, pos2, aaa)
+            area += PolyPosCutArea(s2, pos1, pos2, areasiki)
             ' " + " is added only between two non-empty parts, so the formula never starts or ends
             ' with it.
-            If siki <> "" AndAlso aaa <> "" Then
+            If siki <> "" AndAlso areasiki <> "" Then
                 siki &= " + "
             End If
-            siki &= aaa
+            siki &= areasiki
         Next
         ' A remainder of two points or fewer has no area and adds nothing.
         If s2.Length > 2 Then
-            area += PolyArea(s2, aaa)
-            If siki <> "" AndAlso aaa <> "" Then
+            area += PolyArea(s2, areasiki)
+            If siki <> "" AndAlso areasiki <> "" Then
                 siki &= " + "
             End If
-            siki &= aaa
+            siki &= areasiki
         Else
-            aaa = aaa
+            areasiki = areasiki
         End If
         Return area
     End Function
@@ -255,7 +255,7 @@ Partial Public Module taogrfx
         pos2.Y = 1000
         siki = ""
         Dim s2() As PointF = poly
-        Dim aaa As String = ""
+        Dim areasiki As String = ""
         Dim area As Single = 0
         Dim ab(-1) As TaoLine
         Dim bb(-1) As TaoLine
@@ -264,17 +264,17 @@ Partial Public Module taogrfx
             ' Each cut is a vertical segment from y = 0 to y = 1000 at this x.
             pos1.X = x(i)
             pos2.X = x(i)
-            area += PolyPosCutArea(s2, pos1, pos2, aaa)
-            If siki <> "" AndAlso aaa <> "" Then
+            area += PolyPosCutArea(s2, pos1, pos2, areasiki)
+            If siki <> "" AndAlso areasiki <> "" Then
                 siki &= " + "
             End If
-            siki &= aaa
+            siki &= areasiki
         Next
-        area += PolyArea(s2, aaa)
-        If siki <> "" AndAlso aaa <> "" Then
+        area += PolyArea(s2, areasiki)
+        If siki <> "" AndAlso areasiki <> "" Then
             siki &= " + "
         End If
-        siki &= aaa
+        siki &= areasiki
         Return area
     End Function
 #End Region
@@ -283,7 +283,7 @@ Partial Public Module taogrfx
     Private Function PolyPosCutArea(ByRef poly() As PointF, ByVal pos1 As PointF, ByVal pos2 As PointF, ByRef siki As String) As Single
         siki = "" '返回的式子
         Dim ss() As PointF = poly
-        Dim aaa As String = ""
+        Dim areasiki As String = ""
         Dim retarea As Single = 0   '返回的值
         Dim ab(-1) As TaoLine
         Dim bb(-1) As TaoLine
@@ -292,11 +292,11 @@ Partial Public Module taogrfx
         ' bb becomes the shape left for the next cut.
         PolyLineCutLR(ss, pos1, pos2, ab, bb, False)
         Lines2Poly(ab, cc, True, True)
-        retarea += PolyArea(cc, aaa)
-        If siki <> "" AndAlso aaa <> "" Then
+        retarea += PolyArea(cc, areasiki)
+        If siki <> "" AndAlso areasiki <> "" Then
             siki &= " + "
         End If
-        siki &= aaa
+        siki &= areasiki
 
         ' cc is reused here. Lines2Poly with arraynew True starts a new list, so the ab rings have
         ' already been counted and are discarded.
@@ -731,7 +731,7 @@ Partial Public Module taogrfx
         Return False
     End Function
     Public Function PolygonSelfCross(ByVal poly() As PointF) As Boolean
-        Dim aaa As PointF
+        Dim crosspoint As PointF
         '生成一个对称型的环
         Dim foot As Integer = poly.Length - 1     '结尾数字
         Dim a As Single = PointPointLength(poly(0), poly(foot))
@@ -752,11 +752,11 @@ Partial Public Module taogrfx
                 If (i - k) < -1 OrElse (i - k) > 1 Then
                     p3 = poly(k)
                     p4 = poly((k + 1) Mod poly.Length)
-                    k1 = LineCrossPoint(p1, p2, p3, p4, aaa, 4)
+                    k1 = LineCrossPoint(p1, p2, p3, p4, crosspoint, 4)
                     ' A crossing counts only when LineCrossPoint and then LineAndPoint both give a
                     ' result strictly between LP_FIRSTEND and LP_SECONDEND.
                     If k1 > TaoLINEPOINT.LP_FIRSTEND AndAlso k1 < TaoLINEPOINT.LP_SECONDEND Then
-                        k1 = LineAndPoint(p3, p4, aaa)
+                        k1 = LineAndPoint(p3, p4, crosspoint)
                         If k1 > TaoLINEPOINT.LP_FIRSTEND AndAlso k1 < TaoLINEPOINT.LP_SECONDEND Then
                             Return True
                         End If
