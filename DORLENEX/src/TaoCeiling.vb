@@ -216,11 +216,11 @@ Partial Public Module taowood4
         '
         Public Function PosData() As String
             ' pos must be set. An empty pos writes empty X, Y and Z lists.
-            Dim ccc As Integer = pos.Length - 1
+            Dim lastindex As Integer = pos.Length - 1
             Dim data As String = ""
-            Dim cx(ccc) As String
-            Dim cy(ccc) As String
-            For ii As Integer = 0 To ccc
+            Dim cx(lastindex) As String
+            Dim cy(lastindex) As String
+            For ii As Integer = 0 To lastindex
                 cx(ii) = pos(ii).X.ToString("0.0000")
                 cy(ii) = pos(ii).Y.ToString("0.0000")
             Next
@@ -230,8 +230,8 @@ Partial Public Module taowood4
             ' A missing Z is allocated as zeros, but the text written holds empty entries. Three
             ' vertices write ";;".
             If Z Is Nothing Then
-                ReDim Z(ccc)
-                Dim z2(ccc) As String
+                ReDim Z(lastindex)
+                Dim z2(lastindex) As String
                 data = data & Join(z2, ";")
             ElseIf pos.Length <> Z.Length Then
                 Dim zarr As Single() = Z
