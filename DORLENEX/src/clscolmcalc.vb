@@ -2039,16 +2039,16 @@ Public Class Clscolmcalc
     ''' Header for the over-bearing measures.
     ''' </summary>
     Friend Function MerikomiTypeHeader(material As ColmMaterial) As String
-        Dim s, abc As String
+        Dim s, steeltitle As String
         Dim z, val1, val2 As Single
         MerikomiTypeHeader = ""
         Select Case material.merikomi
             Case 0
             Case 1
-                abc = "鋼板挿入　厚み=" & m_merikomi_t.ToString
+                steeltitle = "鋼板挿入　厚み=" & m_merikomi_t.ToString
                 val1 = (material.ukeb + m_merikomi_L) * material.ukeb
                 val2 = m_merikomi_t * m_merikomi_t / 600
-                s = abc & "　a = " & material.ukeb.ToString & "x"
+                s = steeltitle & "　a = " & material.ukeb.ToString & "x"
                 s &= "(" & material.ukeb.ToString & "+" & m_merikomi_L.ToString & ")"
                 If material.hb > 0 Then
                     val1 -= material.hb * material.hd
@@ -2110,7 +2110,7 @@ Public Class Clscolmcalc
         calb2 = (mtr.d + steelL) * sb / 100
 
         Dim calfbc As String
-        Dim iii As Integer
+        Dim stressdata As Integer
         Dim q As Single
         Dim fb As Single
         Dim fs As Single
@@ -2121,8 +2121,8 @@ Public Class Clscolmcalc
         t = FmValueSiki(jy, CType(st, StressType), jy2)
         s &= ColmCalcMerikomiRatio(fm, CType(st, StressType), t, calcdata, mera)
         ratio = calcdata.data(st).ratio
-        iii = calcdata.data(st).stressdata
-        q = iii / mera
+        stressdata = calcdata.data(st).stressdata
+        q = stressdata / mera
 
         fs = stellF
         fb = SteelFb(fs, st)
@@ -2883,7 +2883,7 @@ Public Class Clscolmcalc
         Dim jyusyuindex As Integer
         Dim i20, a20, z20, hei, d As Single
         Dim kika As TaoWoodKikaku
-        Dim zz, wa As String
+        Dim fbsiki, fssiki As String
         Dim ho As ColmCalcdata
         Dim limem, lamh, laka As Single
         Dim wind As Single
@@ -2927,17 +2927,17 @@ Public Class Clscolmcalc
         Else
             t = "　fk=3000*{0}/λ^2="
         End If
-        zz = ""
-        wa = ""
+        fbsiki = ""
+        fssiki = ""
         Dim fcv, fkv, fbv, fsv As Single
         If g_appdata.g_snowbd = 0 Then
             fcv = FcValue(jyusyuindex, ColmStressType.GPWM)
-            fbv = FbValue(jyusyuindex, ColmStressType.GPWM, d, limem, zz)
-            fsv = FsValue(jyusyuindex, StressType.Young, wa)
+            fbv = FbValue(jyusyuindex, ColmStressType.GPWM, d, limem, fbsiki)
+            fsv = FsValue(jyusyuindex, StressType.Young, fssiki)
         Else
             fcv = FcValue(jyusyuindex, ColmStressType.GPWMS)
-            fbv = FbValue(jyusyuindex, ColmStressType.GPWMS, d, limem, zz)
-            fsv = FsValue(jyusyuindex, CType(ColmStressType.GPWMS, StressType), wa)
+            fbv = FbValue(jyusyuindex, ColmStressType.GPWMS, d, limem, fbsiki)
+            fsv = FsValue(jyusyuindex, CType(ColmStressType.GPWMS, StressType), fssiki)
         End If
         fcv = zenteNix.taovalue.ToRoundDown(fcv, 0)
         fbv = zenteNix.taovalue.ToRoundDown(fbv, 0)
@@ -2957,14 +2957,14 @@ Public Class Clscolmcalc
 
         wind = fbv * z20 * laka
         wind = zenteNix.taovalue.ToRoundDown(wind, 0)
-        s &= "　" & zz
+        s &= "　" & fbsiki
         s &= "　∴Ma=" & fbv.ToString("0") & "*" & z20.ToString("0.0")
         s &= "=" & wind.ToString("0")
         s &= " N・cm" & vbCrLf
 
         sheer = CInt(fsv * a20 / 1.5)
         sheer = CInt(zenteNix.taovalue.ToRoundDown(sheer, 0))
-        s &= "　" & wa
+        s &= "　" & fssiki
         s &= "　∴Qa=" & fsv.ToString("0") & "*" & a20.ToString("0.00") & "/1.5=" & sheer.ToString("0")
         s &= " N"
         Return s
