@@ -1258,22 +1258,22 @@ Partial Public Class clsgerdcalc : Implements IDisposable
     ''' </summary>
     Private Sub PnnKaiData(ByVal gpsk As GPSKtype, ByVal fileno As Integer)
         Dim fldtype As System.ValueType = Me.mxyq
-        Dim yyy As Integer = 1
+        Dim recno As Integer = 1
         Dim maxno As Long = LOF(fileno) \ Len(mxyq)
         For kaino As Integer = m_kaisuu To m_minkai Step -1
             Dim kaiindex As Integer = kaino - m_minkai
             Do
                 ' FileGet fills a boxed ValueType, so the result is unboxed back into mxyq after
                 ' each read.
-                FileGet(fileno, fldtype, yyy)
+                FileGet(fileno, fldtype, recno)
                 Me.mxyq = CType(fldtype, Clscalc.Xyq)
                 If mxyq.kaino < 0 Then
-                    yyy = yyy + 1
+                    recno = recno + 1
                     Exit Do
                 End If
                 If mxyq.isupx > 0 Or mxyq.jsupx > 0 Then
                     Dim saikiload As String = ""
-                    Dim saikino As Integer = yyy
+                    Dim saikino As Integer = recno
                     ' A record that points to another through saikiNo takes that record's member
                     ' and number, and that record number becomes the duplicate key.
                     If mxyq.saikiNo > 0 Then
@@ -1288,8 +1288,8 @@ Partial Public Class clsgerdcalc : Implements IDisposable
                         PnDataSetA(kaiindex, gpsk, mxyq, saikino, saikiload)
                     End If
                 End If
-                yyy = yyy + 1
-                If yyy > maxno Then Exit Sub
+                recno = recno + 1
+                If recno > maxno Then Exit Sub
             Loop
         Next
 
@@ -1553,7 +1553,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
         Dim arr() As GPSKdata = w
         Dim gd As GPSKdata
         Dim kk As Integer = 0
-        Dim ww As Integer
+        Dim weight As Integer
         Dim wstring As String
         Dim headstr As String
         Dim retstr As String = ""
@@ -1563,8 +1563,8 @@ Partial Public Class clsgerdcalc : Implements IDisposable
             gd = w(0)
             If gd.weight1 <> 0 OrElse gd.weight2 <> 0 Then
                 If gd.weight1 = gd.weight2 Then
-                    ww = gd.weight1
-                    wstring = ww.ToString
+                    weight = gd.weight1
+                    wstring = weight.ToString
                 Else
                     wstring = gd.weight1.ToString & _
                              "(" & gd.weight2.ToString & ")"
