@@ -310,11 +310,11 @@ Partial Public Class clskiso
         ly = To45Adust(menseki / m_outpolylx, 3)
         ' Section modulus of the equivalent rectangle, b*h^2/6. For example, area 60 and Lx 10
         ' give Ly = 6 and Z = 6*100/6 = 100.
-        Dim zz As Single = ly * m_outpolylx * m_outpolylx / 6
+        Dim zx As Single = ly * m_outpolylx * m_outpolylx / 6
         sstr &= " 　　 Ly = " & menseki.ToString(keisiki) & " / " & m_outpolylx.ToString(keisiki) & " = " & ly.ToString(keisiki) & vbNewLine
         sstr &= "Y方向 Ly = " & m_outpolyly.ToString(keisiki) & vbNewLine
         lx = To45Adust(menseki / m_outpolyly, 3)
-        Dim xx As Single = lx * m_outpolyly * m_outpolyly / 6
+        Dim zy As Single = lx * m_outpolyly * m_outpolyly / 6
         sstr &= " 　　 Lx = " & menseki.ToString(keisiki) & " / " & m_outpolyly.ToString(keisiki) & " = " & lx.ToString(keisiki) & vbNewLine
         g_betasize.Width = lx
         g_betasize.Height = ly
