@@ -186,9 +186,9 @@ Partial Public Module taowood4
         Dim gx As Single
         Dim gy As Single
         area = taogrfx.PolyArea(pos, gx, gy)
-        Dim xxx As New ArrayList
-        Dim yyy As New ArrayList
-        taovalue.PointF2ArrayList(pos, xxx, yyy)
+        Dim xa As New ArrayList
+        Dim ya As New ArrayList
+        taovalue.PointF2ArrayList(pos, xa, ya)
         Dim poly As TaoPolyLoad = PolyMemberData(mem, kaiindex, index)
 
         Dim z() As Single = poly.Z
@@ -234,8 +234,8 @@ Partial Public Module taowood4
                                    area As Single, gx As Single, gy As Single)
         Dim pl As New TaoPolyLoad
         If mem = TaoMember.YANEMEN Then
-            Dim nnn As Integer = pos.Length
-            If nnn > 5 Then nnn = nnn
+            Dim poscount As Integer = pos.Length
+            If poscount > 5 Then poscount = poscount
         End If
         Dim j As Integer = PolyMemberData(mem, kaiindex, index, pl)
         If j = index Then
