@@ -636,14 +636,14 @@ Partial Public Module taowood4
     Public Function LineMemberLap(ByVal kaino As Integer, ByVal member As TaoMember, ByVal data As TaoLoadMember, ByRef lap As Integer) As Integer
         Dim gm(,) As TaoLoadMember
         Dim kaim As Integer
-        Dim qqq As Integer
+        Dim overlap As Integer
         gm = LoadMemberData(member)
         kaim = kaino - g_MemberProp(member).FirstKai
         For kamegawa As Integer = 0 To gm.GetLength(1) - 1
             If gm(kaim, kamegawa).Pos1.X = 0 Then Exit For
-            qqq = LineOverLap(data.Pos1, data.Pos2, gm(kaim, kamegawa).Pos1, gm(kaim, kamegawa).Pos2)
-            If LineOverLapTrue(qqq) Then
-                lap = qqq
+            overlap = LineOverLap(data.Pos1, data.Pos2, gm(kaim, kamegawa).Pos1, gm(kaim, kamegawa).Pos2)
+            If LineOverLapTrue(overlap) Then
+                lap = overlap
                 Return kamegawa
             End If
         Next
@@ -652,7 +652,7 @@ Partial Public Module taowood4
 
     Public Function PolyMemberlap(ByVal kaino As Integer, ByVal member As TaoMember, ByVal data As TaoPolyLoad, ByRef lap As Integer) As Integer
         Dim kaim As Integer
-        Dim qqq As Integer
+        Dim overlap As Integer
         Dim gm(,) As TaoPolyLoad
         Dim psp() As PointF
 
@@ -661,9 +661,9 @@ Partial Public Module taowood4
         psp = data.pos
         For kamegawa As Integer = 0 To gm.GetLength(1) - 1
             If gm(kaim, kamegawa).Area = 0 Then Exit For
-            qqq = PolyOverlap(psp, gm(kaim, kamegawa).pos)
-            If qqq > 0 Then
-                lap = qqq
+            overlap = PolyOverlap(psp, gm(kaim, kamegawa).pos)
+            If overlap > 0 Then
+                lap = overlap
                 Return kamegawa
             End If
         Next
@@ -675,7 +675,7 @@ Partial Public Module taowood4
     ''' </summary>
     Public Function PolyMemberlap(ByVal kaino As Integer, ByVal member As TaoMember, ByVal data As TaoPolyLoad) As Integer
         Dim kaim As Integer
-        Dim qqq As Integer
+        Dim matchcount As Integer
         Dim gm(,) As TaoPolyLoad
         Dim psp() As PointF
         Dim aki As PointF
@@ -700,15 +700,15 @@ Partial Public Module taowood4
             ' Vertex counts must be equal before any point is compared.
             If ccn = hk.Length Then
                 If PointPointLength(aki, gp) = 0 Then
-                    qqq = 0
+                    matchcount = 0
                     For kami As Integer = 0 To ccn - 2
                         mm = psp(kami)
                         For yama As Integer = 0 To ccn - 2
-                            If PointPointLength(mm, hk(yama)) = 0 Then qqq += 1
+                            If PointPointLength(mm, hk(yama)) = 0 Then matchcount += 1
                         Next
                     Next
-                    If qqq = ccn - 1 Then
-                        Return qqq + 1
+                    If matchcount = ccn - 1 Then
+                        Return matchcount + 1
                     End If
                 End If
             End If
