@@ -810,8 +810,8 @@ Partial Public Module taowood4
             Next
             Dim ss As String = Join(s1, " ")
             Dim ds1 As Integer = CType(membertype, Integer)
-            Dim ddd() As String = {d1.ToString, kaiindex.ToString, index.ToString, pos.X.ToString("0.0000"), pos.Y.ToString("0.0000"), ss, ds1.ToString}
-            Return Join(ddd, ",")
+            Dim fields() As String = {d1.ToString, kaiindex.ToString, index.ToString, pos.X.ToString("0.0000"), pos.Y.ToString("0.0000"), ss, ds1.ToString}
+            Return Join(fields, ",")
         End Function
     End Structure
 #Region "enum定数宣言"
