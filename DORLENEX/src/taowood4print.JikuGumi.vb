@@ -268,11 +268,11 @@ Partial Module taowood4print
         Dim y As Single
         Dim clipst As PointF
         Dim clipet As PointF
-        Dim ddd() As String = Split(linedata, vbCrLf)
+        Dim lines() As String = Split(linedata, vbCrLf)
         Dim fg As Boolean
         PenWidthPush(penwidth)
-        For i As Integer = 0 To ddd.Length - 1
-            datas = Split(ddd(i), ",")
+        For i As Integer = 0 To lines.Length - 1
+            datas = Split(lines(i), ",")
             x = CSng(datas(0))
             y = CSng(datas(1))
             St = New PointF(x, y)
@@ -296,13 +296,13 @@ Partial Module taowood4print
     ''' gives 60 + m_jikuorgY.
     ''' </summary>
     Private Sub JikuDrawPosChange(ByRef pos1 As PointF, ByRef pos2 As PointF, disx As Single, nokih As Single)
-        Dim iii As Single
-        Dim hh As Single
-        hh = g_module * 3
+        Dim belownoki As Single
+        Dim shiftx As Single
+        shiftx = g_module * 3
         Dim p5 As PointF
-        p5.X = pos1.X - hh
+        p5.X = pos1.X - shiftx
         Dim p6 As PointF
-        p6.X = pos2.X - hh
+        p6.X = pos2.X - shiftx
         If Not disx = 0 Then
             p5.X -= disx
             p6.X -= disx
@@ -312,10 +312,10 @@ Partial Module taowood4print
         p5.X += m_jikuorgX
         p6.X += m_jikuorgX
 
-        iii = nokih - pos1.Y
-        p5.Y = iii
-        iii = nokih - pos2.Y
-        p6.Y = iii
+        belownoki = nokih - pos1.Y
+        p5.Y = belownoki
+        belownoki = nokih - pos2.Y
+        p6.Y = belownoki
         p5.Y = p5.Y * m_scale
         p6.Y = p6.Y * m_scale
         p5.Y += m_jikuorgY
@@ -857,7 +857,7 @@ Partial Module taowood4print
         Dim s() As String
         Dim str As String
         Dim h As Single
-        Dim hh As Boolean
+        Dim currentyset As Boolean
         Dim va As Single
         Dim colno As Integer
         Dim ind As Integer
@@ -908,15 +908,15 @@ Partial Module taowood4print
                             ' Page Y grows downward, so adding half the storey height moves the
                             ' label down from kailevel to the middle of the storey.
                             h = kailevel + g_height(kaiindex + 1) * m_scale / 2
-                            hh = False
+                            currentyset = False
                         End If
                     End If
                 End If
             End If
             If kitei = StringAlignment.Near Then
-                g_print.TAO_String(str, x + 0.7, h, kitei, StringAlignment.Near, 0, hh)
+                g_print.TAO_String(str, x + 0.7, h, kitei, StringAlignment.Near, 0, currentyset)
             Else
-                g_print.TAO_String(str, x, h, kitei, StringAlignment.Near, 0, hh)
+                g_print.TAO_String(str, x, h, kitei, StringAlignment.Near, 0, currentyset)
             End If
         End If
     End Sub
