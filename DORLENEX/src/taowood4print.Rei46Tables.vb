@@ -587,7 +587,7 @@ Partial Module taowood4print
     End Function
 #Region "コメント"
     Private Sub CalcEffect(ByRef job As Printitemlist)
-        Dim xxx As String
+        Dim resultstr As String
         Dim sstr As String = ""
         ' The summary always starts on a fresh page and is registered in the contents with its
         ' page number.
@@ -597,25 +597,25 @@ Partial Module taowood4print
         ' An empty warning list means no fatal item was recorded, so only the success box is
         ' printed.
         If sstr = "" Then
-            xxx = "*********　　　計算処理結果　　　*********" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "*　　　　正常に計算処理されました　　　　*" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "******************************************"
-            g_print.TAO_String(xxx, 50, 50)
+            resultstr = "*********　　　計算処理結果　　　*********" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "*　　　　正常に計算処理されました　　　　*" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "******************************************"
+            g_print.TAO_String(resultstr, 50, 50)
         Else
-            xxx = "*********　　　計算処理結果　　　*********" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "*　　　　以下の項目を検証ください　　　　*" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
-            xxx &= "******************************************"
-            xxx &= vbCrLf & vbCrLf
-            xxx &= sstr
-            g_print.TAO_String(xxx, 50, 50)
+            resultstr = "*********　　　計算処理結果　　　*********" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "*　　　　以下の項目を検証ください　　　　*" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "*　　　　　　　　　　　　　　　　　　　　*" & vbCrLf
+            resultstr &= "******************************************"
+            resultstr &= vbCrLf & vbCrLf
+            resultstr &= sstr
+            g_print.TAO_String(resultstr, 50, 50)
         End If
     End Sub
 #End Region
