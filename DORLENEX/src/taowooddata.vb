@@ -545,9 +545,9 @@ Module taowooddata
         If project = "" Then '設定ファイルはTOPページの２番目　対応
             project = TaoKeyData(FileTopdata, KEY_TOP)
             If project <> "" Then
-                Dim ttt As String()
-                ttt = Strings.Split(project, DBSEP)
-                project = ttt(0)
+                Dim topfields As String()
+                topfields = Strings.Split(project, DBSEP)
+                project = topfields(0)
             End If
         End If
         Return project
@@ -577,10 +577,10 @@ Module taowooddata
         If memo = "" Then '設定ファイルはTOPページの2行目　対応
             FileTopdata = TaoKeyData(FileTopdata, KEY_TOP)
             If FileTopdata <> "" Then
-                Dim ttt As String()
-                ttt = Strings.Split(FileTopdata, DBSEP)
+                Dim topfields As String()
+                topfields = Strings.Split(FileTopdata, DBSEP)
                 ' TOPPAGE needs at least three comma fields; the memo is the third.
-                memo = ttt(2)
+                memo = topfields(2)
             Else
                 'KEY等がない場合 memoはTOPから空白でないよう２ｂｙｔｅｓ目以降　20191115修正
                 For i = 0 To filedata.Length - 1
@@ -613,9 +613,9 @@ Module taowooddata
         If project = "" Then '設定ファイルはTOPページの２番目　
             project = TaoKeyData(FileTopdata, KEY_TOP)
             If project <> "" Then
-                Dim ttt As String()
-                ttt = Strings.Split(project, DBSEP)
-                GetProjectNameMemo.projname = ttt(0)
+                Dim topfields As String()
+                topfields = Strings.Split(project, DBSEP)
+                GetProjectNameMemo.projname = topfields(0)
             End If
         Else
             GetProjectNameMemo.projname = project
@@ -625,9 +625,9 @@ Module taowooddata
         If memo = "" Then '設定ファイルはTOPページの2行目
             FileTopdata = TaoKeyData(FileTopdata, KEY_TOP)
             If FileTopdata <> "" Then
-                Dim ttt As String()
-                ttt = Strings.Split(FileTopdata, DBSEP)
-                GetProjectNameMemo.projmemo = ttt(2)
+                Dim topfields As String()
+                topfields = Strings.Split(FileTopdata, DBSEP)
+                GetProjectNameMemo.projmemo = topfields(2)
             End If
         Else
             GetProjectNameMemo.projmemo = memo
@@ -765,18 +765,18 @@ Module taowooddata
         Select Case taofiletype
             Case TaoFileType.taoDataFile, TaoFileType.taoProject, TaoFileType.taoPropfile
                 Dim kcnt As Integer
-                Dim ddd(-1) As String
+                Dim keydata(-1) As String
                 kcnt = key.Length
-                ReDim ddd(kcnt - 1)
-                TaoDataRead(filename, key, ddd)
+                ReDim keydata(kcnt - 1)
+                TaoDataRead(filename, key, keydata)
                 ' With one key, the value is split into lines. With several keys, each element
                 ' holds one key's whole value, unsplit.
                 If kcnt = 1 Then
-                    If ddd(0) <> "" Then
-                        retstr = Strings.Split(ddd(0), vbCrLf)
+                    If keydata(0) <> "" Then
+                        retstr = Strings.Split(keydata(0), vbCrLf)
                     End If
                 Else
-                    retstr = ddd
+                    retstr = keydata
                 End If
 
             Case TaoFileType.taoSiyou
@@ -1352,12 +1352,12 @@ Module taowooddata
     Friend Function ProjectDataSaveAs(ByRef FileName As String, ByVal owner As Form) As Boolean
         Dim fname As String
         fname = FileName
-        Dim ttt As String
-        ttt = g_appdata.g_datatype
+        Dim dtype As String
+        dtype = g_appdata.g_datatype
         If fname = "" Then
             Dim fsp As taofile.Appfiletype
             fsp = Nothing
-            Select Case ttt 'filetype　設定ファイルはシステムファイルの出る場所に
+            Select Case dtype 'filetype　設定ファイルはシステムファイルの出る場所に
                 Case ".twi" 'Tao設定ファイル
                     fsp.filter = "TAOWOOD設定ファイル(*.twi)|*.twi"
                     fsp.initdir = taofile.OptionFolder(TaoFileType.taoPropfile)
@@ -1370,7 +1370,7 @@ Module taowooddata
                     fsp.name = "プロジェクトファイル"
             End Select
             fsp.filterindex = 1
-            fsp.ext = ttt
+            fsp.ext = dtype
             ' A cancelled dialog returns an empty name, which skips the save and returns False.
             ' Data types other than .twi, .zah and .twh leave the filter, folder and title empty.
             fname = taofile.GetFileTypeFileName(owner, fsp, taofile.GetFileMode._SAVE, False, False)
@@ -1384,7 +1384,7 @@ Module taowooddata
             ' when ProjectSave succeeds, so a failed save leaves an existing file as it was.
             ' FileName changes only on success.
             midname = taofile.ProjectTempFile(fname)
-            retb = ProjectSave(midname, ttt)
+            retb = ProjectSave(midname, dtype)
             If retb = True Then
                 taofile.FileMove(midname, fname, True)
                 FileName = fname
