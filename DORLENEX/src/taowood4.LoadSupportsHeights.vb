@@ -112,7 +112,7 @@ Partial Public Module taowood4
         Dim cdeletesup As ArrayList = New ArrayList
         Dim alldeletesup As ArrayList = New ArrayList
         Dim lp As TaoLINEPOINT
-        Dim lllm As TaoLoadMember
+        Dim upperlm As TaoLoadMember
         ' The support whose Pos1 is nearest the load line (by perpendicular distance) becomes lm1.
         ' Purlins are never removal candidates.
         For i As Integer = 0 To spm.Length - 1
@@ -160,8 +160,8 @@ Partial Public Module taowood4
             lm = spm(ui)
             For up = 0 To uppersup.Count - 1
                 lessonu = CInt(uppersup(up))
-                lllm = spm(lessonu).linemember
-                lp = LineAndPoint(lm.linemember.Pos1, lm.linemember.Pos2, lllm.Pos1)
+                upperlm = spm(lessonu).linemember
+                lp = LineAndPoint(lm.linemember.Pos1, lm.linemember.Pos2, upperlm.Pos1)
                 ' A remaining support is dropped if any purlin's Pos1 falls in LineAndPoint codes
                 ' 1 to 7 against it.
                 If lp >= 1 AndAlso lp <= 7 Then
