@@ -770,10 +770,10 @@ Public Class Clswind
     Private Function XYnews(ByRef pos1 As PointF, ByRef pos2 As PointF, ByRef xy As XYHoukou) As taowind.WindNews
         Dim cf As Boolean
         Dim news As taowind.WindNews
-        Dim dummy As taowind.WindNews
+        Dim foundnews As taowind.WindNews
         ' For an X-direction edge, the ByRef points come back with X and Y exchanged. If neither
         ' axis applies, the default enum value is returned and xy is not set.
-        cf = XYTrue(XYHoukou.XHoukou, pos1, pos2, dummy)
+        cf = XYTrue(XYHoukou.XHoukou, pos1, pos2, foundnews)
         If cf Then
             xy = XYHoukou.XHoukou
             Dim x As Single = pos1.X
@@ -786,12 +786,12 @@ Public Class Clswind
             Swap(y, x)
             pos2.Y = x
             pos2.X = y
-            Return dummy
+            Return foundnews
         Else
-            cf = XYTrue(XYHoukou.YHoukou, pos1, pos2, dummy)
+            cf = XYTrue(XYHoukou.YHoukou, pos1, pos2, foundnews)
             If cf Then
                 xy = XYHoukou.YHoukou
-                Return dummy
+                Return foundnews
             End If
         End If
         Return news
