@@ -2914,7 +2914,7 @@ Public Class Clswind
         Dim membername As String
         Dim a As Single
         Dim sh As String
-        Dim aa As String
+        Dim areastr As String
         Dim titile As String = ""
         titile &= kaino.ToString & " 階" & vbCrLf
         area = 0.0!
@@ -2926,8 +2926,8 @@ Public Class Clswind
                     membername = g_MemberProp(mituke.member).Name
                     a = mituke.area
                     area += a
-                    aa = a.ToString("0.000")
-                    aa = RightAdjust(aa, 10)
+                    areastr = a.ToString("0.000")
+                    areastr = RightAdjust(areastr, 10)
                     sh = mituke.areasiki
                     Select Case mituke.member
                         Case TaoMember.YANEMEN
@@ -2950,7 +2950,7 @@ Public Class Clswind
                     sh = membername & ": " & sh
                     ' Label and formula are padded to 69 columns, then "=" and the area in 10,
                     ' giving 80. The rule and total are right-aligned to 80 as well.
-                    sh = LeftAdjust(sh, 69) & "=" & aa
+                    sh = LeftAdjust(sh, 69) & "=" & areastr
                     titile &= sh & vbCrLf
                 End If
             End If
