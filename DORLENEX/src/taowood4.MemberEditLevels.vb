@@ -233,10 +233,6 @@ Partial Public Module taowood4
     Friend Sub TaoPolyMemberPosSet(mem As TaoMember, kaiindex As Integer, index As Integer, pos() As PointF, z() As Single, _
                                    area As Single, gx As Single, gy As Single)
         Dim pl As New TaoPolyLoad
-        If mem = TaoMember.YANEMEN Then
-            Dim poscount As Integer = pos.Length
-            If poscount > 5 Then poscount = poscount
-        End If
         Dim j As Integer = PolyMemberData(mem, kaiindex, index, pl)
         If j = index Then
             pl.Area = area

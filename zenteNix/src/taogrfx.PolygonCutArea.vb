@@ -201,8 +201,6 @@ Partial Public Module taogrfx
                 siki &= " + "
             End If
             siki &= areasiki
-        Else
-            areasiki = areasiki
         End If
         Return area
     End Function
