@@ -943,19 +943,18 @@ Module taoundoredo
         Dim member() As String = Split(data, "|")
         Dim undoredo() As String
         Dim mem As TaoMember
-        Dim memkai, addkai, memindex, delstk As Integer
+        Dim memkai, memindex, delstk As Integer
         Dim memdata As String
         For i As Integer = 0 To member.Length - 1
             undoredo = Split(member(i), "/")
             mem = CInt(undoredo(0))
             memkai = CInt(undoredo(1))
-            addkai = memkai
             memindex = CInt(undoredo(2))
             memdata = undoredo(3)
             If job = Clshistory.Job.UndoJob Then
-                MemberAdd(mem, addkai, memdata)
+                MemberAdd(mem, memkai, memdata)
             Else
-                delstk = UndoMemberIndex(mem, addkai, memdata)
+                delstk = UndoMemberIndex(mem, memkai, memdata)
                 MemberDel(mem, memkai - g_MemberProp(mem).FirstKai, delstk)
             End If
         Next
