@@ -344,7 +344,7 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
-    ''' Sill species group for the anchor-bolt table (clscalc.8): べいつが is group 2, although its name
+    ''' Sill species group for the anchor-bolt table (Clscalc.DodaiJyusyuGroup): べいつが is group 2, although its name
     ''' holds the group-1 name つが.
     ''' </summary>
     <Fact>
