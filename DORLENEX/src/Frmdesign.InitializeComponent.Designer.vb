@@ -320,7 +320,7 @@ Partial Class Frmdesign
         Me.lblhorizonX = New System.Windows.Forms.Label()
         Me.GroupBox39 = New System.Windows.Forms.GroupBox()
         Me.chknokiura = New System.Windows.Forms.CheckBox()
-        ' Controls that Frmdesign.vb and Frmdesign.3.vb declare: made and set out like the ones above.
+        ' Controls that Frmdesign.vb and Frmdesign.WallLoadTabs.vb declare: made and set out like the ones above.
         Me.chkmitukeauto = New System.Windows.Forms.CheckBox()
         Me.chkwindhoukou = New System.Windows.Forms.CheckBox()
         Me.chkKz = New System.Windows.Forms.CheckBox()
