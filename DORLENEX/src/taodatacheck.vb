@@ -72,7 +72,7 @@ Partial Module taodatacheck
                 End If
             ' The kinds whose enum values fall in 23 to 25 and 28 to 30 share the table-size range
             ' rule.
-            Case TaoMember.EWALL, TaoMember.KABE, TaoMember.INWALL, TaoMember.TUMAKABE, TaoMember.PEWALL, CType(23, TaoMember) To CType(25, TaoMember), CType(28, TaoMember) To CType(30, TaoMember)
+            Case TaoMember.EWALL, TaoMember.KABE, TaoMember.INWALL, TaoMember.TUMAKABE, TaoMember.PEWALL, TaoMember.EYUKA To TaoMember.EYANE, TaoMember.YUKA To TaoMember.YANE
                 If a < 0 OrElse a > count Then
                     msg = String.Format("は、1以上かつ{0}以下", count)
                 End If

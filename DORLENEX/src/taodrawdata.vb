@@ -798,7 +798,7 @@ Module taodrawdata
 
         ' The enum value alone decides whether the rect or the line-rect data array is read. This
         ' overload draws on the module grfx.
-        If mem < 28 Then
+        If mem < TaoMember.YUKA Then
             'RECT Member
             Dim rmember(,) As TaoRectMember = RectMemberData(mem)
             If rmember Is Nothing OrElse rmember.Length = 0 Then Exit Sub

@@ -18,7 +18,7 @@ Partial Public Module taowood4
         ' Within one kind, the comma items of PropName line up by position with help, editabled
         ' and value. Item i of each list describes the same input field, so a new field has to be
         ' added to all four lists at the same position.
-        With g_MemberProp(23)
+        With g_MemberProp(TaoMember.EYUKA)
             .Name = "地震床"
             .KeyName = "EYUKA"
             .DrawTool = TaoMemberType.RECT
@@ -47,7 +47,7 @@ Partial Public Module taowood4
         ' This is the polygon twin of slot 23: the same fields, brush and pen, with POLY as the
         ' tool and * before loadname. The same pairing holds for 24/33, 25/34, 28/37, 29/38,
         ' 30/39, 26/35 and _MAXMEM/40. The KeyName of every twin ends in 3.
-        With g_MemberProp(32)
+        With g_MemberProp(TaoMember.EYUKA3)
             .Name = "多角形地震床"
             .KeyName = "EYUKA3"
             .DrawTool = TaoMemberType.POLY
@@ -66,7 +66,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeSingle, VType.vTypeInteger, VType.vTypeInteger}
         End With
 
-        With g_MemberProp(24)
+        With g_MemberProp(TaoMember.EBALC)
             .Name = "地震バルコニー"
             .KeyName = "EBALC"
             .DrawTool = TaoMemberType.RECT
@@ -84,7 +84,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vtypecomb, VType.vtype01, VType.vtype01}
         End With
 
-        With g_MemberProp(33)
+        With g_MemberProp(TaoMember.EBALC3)
             .Name = "多角形地震バルコニー"
             .KeyName = "EBALC3"
             .DrawTool = TaoMemberType.POLY
@@ -102,7 +102,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeInteger, VType.vTypeInteger}
         End With
 
-        With g_MemberProp(25)
+        With g_MemberProp(TaoMember.EYANE)
             .Name = "地震屋根"
             .KeyName = "EYANE"
             .DrawTool = TaoMemberType.RECT
@@ -122,7 +122,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeSingle, VType.vTypeInteger}
         End With
 
-        With g_MemberProp(34)
+        With g_MemberProp(TaoMember.EYANE3)
             .Name = "多角形地震屋根"
             .KeyName = "EYANE3"
             .DrawTool = TaoMemberType.POLY
@@ -140,7 +140,7 @@ Partial Public Module taowood4
             .help = New String() {"リスト選択", "レベル(m)", "グループ番号(1以上昇順)"}
         End With
 
-        With g_MemberProp(1)
+        With g_MemberProp(TaoMember.EWALL)
             .Name = "耐力壁"
             .KeyName = "EWALL"
             .DrawTool = TaoMemberType.LINE
@@ -162,7 +162,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeInteger, VType.vTypeSingle, VType.vTypeInteger, VType.vTypeSingle}
         End With
 
-        With g_MemberProp(9)
+        With g_MemberProp(TaoMember.PEWALL)
             .Name = "準耐力壁"
             .KeyName = "PEWALL"
             .DrawTool = TaoMemberType.LINE
@@ -180,7 +180,7 @@ Partial Public Module taowood4
             .help = New String() {"リスト選択", "リスト選択", "低い場合負値入力", "通常=0 立面傾斜=1(平面傾斜のとき不可)", "通常=0 柱頭移動量 m単位"}
         End With
 
-        With g_MemberProp(2)
+        With g_MemberProp(TaoMember.HASIRA)
             .Name = "柱"
             .KeyName = "COLM"
             .DrawTool = TaoMemberType.POINT
@@ -199,7 +199,7 @@ Partial Public Module taowood4
             .help = New String() {"上階との通し柱設定 = 1 通し柱解除 = 0", "通常 = 0 上階レベルとの差入力(m)", "通常 = 0　X方向差(m)　XY同時設定不可", "通常 = 0　Y方向差(m)　XY同時設定不可"}
         End With
 
-        With g_MemberProp(12)
+        With g_MemberProp(TaoMember.EV)
             .Name = "エレベータ"
             .KeyName = "EEV"
             .DrawTool = TaoMemberType.RECT
@@ -214,7 +214,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger}
         End With
 
-        With g_MemberProp(7)
+        With g_MemberProp(TaoMember.HARI)
             .Name = "梁"
             .KeyName = "GERD"
             .DrawTool = TaoMemberType.LINE
@@ -233,7 +233,7 @@ Partial Public Module taowood4
             .help = New String() {"樹種リスト選択", "梁巾リスト選択または入力(mm)", "梁背リスト選択または入力(mm)", "始点ﾚﾍﾞﾙ入力(m)", "終点ﾚﾍﾞﾙ入力(m)", "片持(自動判定 0:通常梁  1:始点 2:終点 3:両端)"}
         End With
 
-        With g_MemberProp(8)
+        With g_MemberProp(TaoMember.FG)
             .Name = "地中梁"
             .KeyName = "FG"
             .DrawTool = TaoMemberType.LINE
@@ -254,7 +254,7 @@ Partial Public Module taowood4
             .help = New String() {"梁巾入力(mm)", "梁背入力(mm)", "始点ﾚﾍﾞﾙ入力(m)", "終点ﾚﾍﾞﾙ入力(m)", "片持(自動判定 1:始点 2:終点 3:両端)", "布ベース巾(mm)　０は布基礎設定巾"}
         End With
 
-        With g_MemberProp(3)
+        With g_MemberProp(TaoMember.KABE)
             .Name = "外壁"
             .KeyName = "WALL"
             .DrawTool = TaoMemberType.LINE
@@ -272,7 +272,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "始点H(m)", "終点H(m)", "柱頭X移動量(m)　XY同時設定不可", "柱頭Y移動量(m)　XY同時設定不可"}
         End With
 
-        With g_MemberProp(5)
+        With g_MemberProp(TaoMember.INWALL)
             .Name = "内壁"
             .KeyName = "INWALL"
             .DrawTool = TaoMemberType.LINE
@@ -288,7 +288,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "始点H(m)", "終点H(m)"}
         End With
 
-        With g_MemberProp(4)
+        With g_MemberProp(TaoMember.TESURI)
             .Name = "手摺"
             .KeyName = "BWALL"
             .DrawTool = TaoMemberType.LINE
@@ -304,7 +304,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "全高(m)", "階基準レベルからの下端寸法(m)　正値入力"}
         End With
 
-        With g_MemberProp(28)
+        With g_MemberProp(TaoMember.YUKA)
             .Name = "床"
             .KeyName = "FLOR"
             .DrawTool = TaoMemberType.LINERECT
@@ -321,7 +321,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "追加仕様選択"}
         End With
 
-        With g_MemberProp(37)
+        With g_MemberProp(TaoMember.YUKA3)
             .Name = "多角形床"
             .KeyName = "YUKA3"
             .DrawTool = TaoMemberType.POLY
@@ -338,7 +338,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "追加仕様選択"}
         End With
 
-        With g_MemberProp(29)
+        With g_MemberProp(TaoMember.BALC)
             .Name = "バルコニー"
             .KeyName = "BALC"
             .DrawTool = TaoMemberType.LINERECT
@@ -355,7 +355,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "追加仕様選択"}
         End With
 
-        With g_MemberProp(38)
+        With g_MemberProp(TaoMember.BALC3)
             .Name = "多角形バルコニー"
             .KeyName = "BALC3"
             .DrawTool = TaoMemberType.POLY
@@ -372,7 +372,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "追加仕様選択"}
         End With
 
-        With g_MemberProp(30)
+        With g_MemberProp(TaoMember.YANE)
             .Name = "屋根"
             .KeyName = "ROOF"
             .DrawTool = TaoMemberType.LINERECT
@@ -396,7 +396,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeInteger, VType.vTypeInteger}
         End With
 
-        With g_MemberProp(39)
+        With g_MemberProp(TaoMember.YANE3)
             .Name = "多角形屋根"
             .KeyName = "YANE3"
             .DrawTool = TaoMemberType.POLY
@@ -416,7 +416,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeInteger, VType.vTypeInteger}
         End With
 
-        With g_MemberProp(10)
+        With g_MemberProp(TaoMember.PLOAD)
             .Name = "集中荷重"
             .KeyName = "PLOAD"
             .DrawTool = TaoMemberType.POINT
@@ -430,7 +430,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択"}
         End With
 
-        With g_MemberProp(6)
+        With g_MemberProp(TaoMember.TUMAKABE)
             .Name = "補助壁"
             .KeyName = "TUMAKABE"
             .DrawTool = TaoMemberType.LINE
@@ -448,7 +448,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "階基準レベルからの始点上ﾚﾍﾞﾙ(m)", "階基準レベルからの終点上ﾚﾍﾞﾙ(m)", "階基準レベルからの始点下ﾚﾍﾞﾙ(m)", "階基準レベルからの終点下ﾚﾍﾞﾙ(m)"}
         End With
 
-        With g_MemberProp(11)
+        With g_MemberProp(TaoMember.WLOAD)
             .Name = "分布荷重"
             .KeyName = "WLOAD"
             .DrawTool = TaoMemberType.LINE
@@ -464,7 +464,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択", "左荷重倍率", "右荷重倍率"}
         End With
 
-        With g_MemberProp(14)
+        With g_MemberProp(TaoMember.YANEMEN)
             .Name = "屋根面"
             .KeyName = "YANEMEN"
             .DrawTool = TaoMemberType.POLY
@@ -486,7 +486,7 @@ Partial Public Module taowood4
             .help = New String() {"ﾔﾈ面方向リスト選択", "勾配(寸)", "階基準レベルからの軒先レベル", "軒先厚み(m)　全周軒先(切り妻ケラバ含む)に考慮", "寄棟=1　切妻=2　片流=3　フラット=4", "グループ番号(1以上昇順)"}
         End With
 
-        With g_MemberProp(16)
+        With g_MemberProp(TaoMember.TEMPLINE)
             .Name = "仮線"
             .KeyName = "TEMPLINE"
             .DrawTool = TaoMemberType.LINE
@@ -502,7 +502,7 @@ Partial Public Module taowood4
             .help = New String() {"仮線=0 出窓=1", "下端レベル(m)", "高さ(m)"}
         End With
 
-        With g_MemberProp(15)
+        With g_MemberProp(TaoMember.TEMPPOINT)
             .Name = "仮点"
             .KeyName = "TEMPPOINT"
             .DrawTool = TaoMemberType.POINT
@@ -515,7 +515,7 @@ Partial Public Module taowood4
             .help = {}
         End With
 
-        With g_MemberProp(27)
+        With g_MemberProp(TaoMember.MEMLOAD)
             .Name = "追加荷重"
             .KeyName = "MEMLOAD"
             .DrawTool = TaoMemberType.RECT
@@ -532,7 +532,7 @@ Partial Public Module taowood4
         End With
 
         ' ゾーニング names one field in PropName but assigns no help, editabled or value.
-        With g_MemberProp(17)
+        With g_MemberProp(TaoMember.ZONING)
             .Name = "ゾーニング"
             .KeyName = "ZONING"
             .DrawTool = TaoMemberType.RECT
@@ -542,7 +542,7 @@ Partial Public Module taowood4
             .loadname = "ｿﾞｰﾆﾝｸﾞ"
         End With
 
-        With g_MemberProp(26)
+        With g_MemberProp(TaoMember.GOUSEI)
             .Name = "剛性"
             .KeyName = "YUKAGOUSEI"
             .DrawTool = TaoMemberType.RECT
@@ -558,7 +558,7 @@ Partial Public Module taowood4
             .help = New String() {"仕様リスト選択による自動設定", "床,屋根剛性仕様リスト選択", "火打剛性仕様リスト選択"}
         End With
 
-        With g_MemberProp(35)
+        With g_MemberProp(TaoMember.GOUSEI3)
             .Name = "多角形床剛性"
             .KeyName = "GOUSEI3"
             .DrawTool = TaoMemberType.POLY
@@ -590,7 +590,7 @@ Partial Public Module taowood4
             .loadname = "ｶｲﾀﾞﾝ"
         End With
 
-        With g_MemberProp(40)
+        With g_MemberProp(TaoMember.KAIDAN3)
             .Name = "多角形吹抜・階段"
             .KeyName = "KAIDAN3"
             .DrawTool = TaoMemberType.POLY
@@ -600,7 +600,7 @@ Partial Public Module taowood4
             .loadname = "*ｶｲﾀﾞﾝ"
         End With
 
-        With g_MemberProp(18)
+        With g_MemberProp(TaoMember.MOYA)
             .Name = "母屋"
             .KeyName = "MOYA"
             .DrawTool = TaoMemberType.LINE
@@ -610,7 +610,7 @@ Partial Public Module taowood4
             .loadname = "ﾓﾔ"
         End With
 
-        With g_MemberProp(19)
+        With g_MemberProp(TaoMember.TUKA)
             .Name = "束"
             .KeyName = "TUKA"
             .DrawTool = TaoMemberType.POINT
@@ -620,7 +620,7 @@ Partial Public Module taowood4
             .loadname = "ﾂｶ"
         End With
 
-        With g_MemberProp(21)
+        With g_MemberProp(TaoMember.RCHARI)
             .Name = "混構造梁"
             .KeyName = "RCHARI"
             .DrawTool = TaoMemberType.LINE
@@ -636,7 +636,7 @@ Partial Public Module taowood4
             .value = New VType() {VType.vTypeInteger, VType.vTypeInteger}
         End With
 
-        With g_MemberProp(22)
+        With g_MemberProp(TaoMember.RCHASIRA)
             .Name = "混構造柱"
             .KeyName = "RCHASIRA"
             .DrawTool = TaoMemberType.POINT

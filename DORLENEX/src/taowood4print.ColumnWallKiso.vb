@@ -20,7 +20,7 @@ Partial Module taowood4print
         Dim index As Integer
         ' Rows start at the first floor that has columns, so a lower floor has no row and prints
         ' nothing.
-        index = kaino - g_MemberProp(2).FirstKai
+        index = kaino - g_MemberProp(TaoMember.HASIRA).FirstKai
         If index < 0 Then Exit Sub
 
         Dim pos1 As PointF
@@ -79,8 +79,8 @@ Partial Module taowood4print
         Dim pos2y As Single
         Dim n As Integer
         Dim or1 As Integer
-        ' kaino must be at or above g_MemberProp(2).FirstKai to give a valid row index.
-        Dim kaiindex As Integer = kaino - g_MemberProp(2).FirstKai
+        ' kaino must be at or above g_MemberProp(TaoMember.HASIRA).FirstKai to give a valid row index.
+        Dim kaiindex As Integer = kaino - g_MemberProp(TaoMember.HASIRA).FirstKai
         Dim rb As Single = 1.0F
 
         PenWidthPush(0.2F)
@@ -121,7 +121,7 @@ Partial Module taowood4print
     Private Sub GirdOut(kaino As Integer, disx As Single, disy As Single, Optional noout As Boolean = False)
 
         Dim index As Integer
-        index = kaino - g_MemberProp(7).FirstKai
+        index = kaino - g_MemberProp(TaoMember.HARI).FirstKai
         Dim pos1 As PointF
         Dim pos2 As PointF
         Dim pos3 As PointF
