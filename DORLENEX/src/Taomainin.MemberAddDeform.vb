@@ -282,7 +282,7 @@ Partial Public Class Taomainin
         ' Types from YANEMENUE to YANEMENMIGI are stored under the type nine higher. LapMemberAdd
         ' applies the same shift.
         If member >= TaoMember.YANEMENUE AndAlso member <= TaoMember.YANEMENMIGI Then
-            member = member + 9
+            member = member + _PLUS3
         End If
         memberprop = m_propfrm.MemberProp
         ' This changes m_inposf itself, so the overlap check and the stored polygon both use the
@@ -408,7 +408,7 @@ Partial Public Class Taomainin
         poly = ArrayList2PointF(arr, 0)
         mem = g_curmember
         If mem >= TaoMember.YANEMENUE AndAlso mem <= TaoMember.YANEMENMIGI Then
-            mem = mem + 9
+            mem = mem + _PLUS3
         End If
         Dim savestring As String
         savestring = PolyMemberAdd(mem, poly)

@@ -384,7 +384,7 @@ Partial Module taodatacheck
                 membername = g_MemberProp(member).Name
                 loadnum = g_appdata.g_balcload.Count
                 lmem = LoadMemberData(member)
-                pmem = PolyMemberData(member + 9)
+                pmem = PolyMemberData(member + _PLUS3)
                 rmem = RectMemberData(TaoMember.EBALC)
                 ppmem = PolyMemberData(TaoMember.EBALC3)
                 memfkai = g_MemberProp(member).FirstKai
@@ -402,7 +402,7 @@ Partial Module taodatacheck
                 membername = g_MemberProp(member).Name
                 loadnum = g_appdata.g_yukaload.Count
                 lmem = LoadMemberData(member)
-                pmem = PolyMemberData(member + 9)
+                pmem = PolyMemberData(member + _PLUS3)
                 rmem = RectMemberData(TaoMember.EYUKA)
                 ppmem = PolyMemberData(TaoMember.EYUKA3)
                 memfkai = g_MemberProp(member).FirstKai
@@ -593,11 +593,11 @@ Partial Module taodatacheck
         Select Case member
             Case TaoMember.EYUKA, TaoMember.EBALC, TaoMember.EYANE
                 weight = RectMemberDeadLoad(kaino, member)
-                polymember = member + 9
+                polymember = member + _PLUS3
                 weight += PolyMemberDeadLoad(kaino, polymember)
             Case TaoMember.YUKA, TaoMember.BALC, TaoMember.YANE
                 weight = LoadMemberDeadLoad(kaino, member)
-                polymember = member + 9
+                polymember = member + _PLUS3
                 weight += PolyMemberDeadLoad(kaino, polymember)
             Case TaoMember.KABE, TaoMember.TESURI, TaoMember.INWALL, TaoMember.TUMAKABE, TaoMember.WLOAD
                 weight = LineMemberDeadLoad(kaino, member)

@@ -761,7 +761,7 @@ Module taodrawdata
         Dim lpn As Pen
 
         ' Outlined in red when mem itself, or the member nine values above it, is current.
-        If mem = g_curmember OrElse g_curmember - 9 = mem Then
+        If mem = g_curmember OrElse g_curmember - _PLUS3 = mem Then
             lpn = g_redpen
         Else
             lpn = g_lightgraypen
@@ -790,7 +790,7 @@ Module taodrawdata
         Dim brs As Brush = MemberBrs(brushno)
         Dim lpn As Pen
 
-        If mem = g_curmember OrElse g_curmember - 9 = mem Then
+        If mem = g_curmember OrElse g_curmember - _PLUS3 = mem Then
             lpn = g_redpen
         Else
             lpn = g_lightgraypen
@@ -896,7 +896,7 @@ Module taodrawdata
 
         Using lpn
             ' Numbering is on when mem is current or is nine values above the current member.
-            PolyMemberDraw(grfx, member, kaiindex, Nothing, lpn, mem = g_curmember OrElse mem = g_curmember + 9, mem)
+            PolyMemberDraw(grfx, member, kaiindex, Nothing, lpn, mem = g_curmember OrElse mem = g_curmember + _PLUS3, mem)
         End Using
 
     End Sub
@@ -3416,7 +3416,7 @@ Module taodrawdata
             Case TaoMemberType.LINERECT
                 index = MarkSearchLine(member, pos)
                 If index < 0 Then
-                    Dim mem1 As TaoMember = member + 9
+                    Dim mem1 As TaoMember = member + _PLUS3
                     index = MarkSearchPoly(pos, mem1)
                     If index >= 0 Then member = mem1
                 End If
@@ -3426,7 +3426,7 @@ Module taodrawdata
             Case TaoMemberType.POLY
                 index = MarkSearchPoly(pos, member)
                 If index = -1 Then
-                    Dim mem2 As TaoMember = member - 9
+                    Dim mem2 As TaoMember = member - _PLUS3
                     If g_MemberProp(mem2).DrawTool = TaoMemberType.RECT Then
                         index = MarkSearchRect(pos, mem2)
                     ElseIf g_MemberProp(mem2).DrawTool = TaoMemberType.LINERECT Then
@@ -3438,7 +3438,7 @@ Module taodrawdata
             Case TaoMemberType.RECT
                 index = MarkSearchRect(pos, member)
                 If index < 0 Then
-                    Dim mem1 As TaoMember = member + 9
+                    Dim mem1 As TaoMember = member + _PLUS3
                     index = MarkSearchPoly(pos, mem1)
                     If index >= 0 Then member = mem1
                 End If

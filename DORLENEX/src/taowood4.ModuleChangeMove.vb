@@ -30,10 +30,10 @@ Partial Public Module taowood4
     Friend Function PareMember(ByRef member As TaoMember) As TaoMember
 
         If Plus3Member(member) Then
-            PareMember = member + 9
+            PareMember = member + _PLUS3
         ElseIf member >= TaoMember.EYUKA3 _
             And member < _MEMMAX Then
-            PareMember = member - 9
+            PareMember = member - _PLUS3
 
         Else
             PareMember = member
