@@ -419,28 +419,28 @@ As Boolean
         Dim y1h As Integer = SingleCompare(Y1, Y2)
         If x1h = 0 Then
             If y1h = 0 Then
-                Houkou = 9
+                Houkou = HOUKOU_POINT
             ElseIf y1h < 0 Then
-                Houkou = 1
+                Houkou = HOUKOU_UP
             Else
-                Houkou = 5
+                Houkou = HOUKOU_DN
             End If
         ElseIf y1h = 0 Then
             If x1h < 0 Then
-                Houkou = 2
+                Houkou = HOUKOU_RIGHT
             Else
-                Houkou = 6
+                Houkou = HOUKOU_LEFT
             End If
         ElseIf x1h < 0 Then
             If y1h < 0 Then
-                Houkou = 3
+                Houkou = HOUKOU_UPRIGHT
             Else
-                Houkou = 4
+                Houkou = HOUKOU_DNRIGHT
             End If
         ElseIf y1h < 0 Then
-            Houkou = 8
+            Houkou = HOUKOU_UPLEFT
         Else
-            Houkou = 7
+            Houkou = HOUKOU_DNLEFT
         End If
 
     End Function
