@@ -475,11 +475,11 @@ Partial Public Class Clscalc
         Dim moyahoukou As Integer
         ' Only directions 3 and 4 are mapped, so any other direction leaves moyahoukou at 0.
         Select Case linehoukou
-            Case 3
-                moyahoukou = 2
+            Case TaoHoukou.HoukouUPRIGHT
+                moyahoukou = TaoHouko.AW
 
-            Case 4
-                moyahoukou = 1
+            Case TaoHoukou.HoukouDNRight
+                moyahoukou = TaoHouko.AN
 
         End Select
         Dim sm() As SuportMember = MemberSearch.RectMoyaSearch(p1, p2, kaino + 1, moyahoukou)
@@ -503,14 +503,14 @@ Partial Public Class Clscalc
         xq.addno = memberunit
         ' For direction 3, h2 is the Y extent of the load rectangle; otherwise it is the X
         ' extent. h1 is set to the same value.
-        If linehoukou = 3 Then
+        If linehoukou = TaoHoukou.HoukouUPRIGHT Then
             xq.h2 = mm.Pos2.Y - mm.Pos1.Y
         Else
             xq.h2 = mm.Pos2.X - mm.Pos1.X
         End If
         xq.h1 = xq.h2
 
-        If linehoukou = 3 Then
+        If linehoukou = TaoHoukou.HoukouUPRIGHT Then
             linehoukou = 2
         Else
             linehoukou = 1
@@ -644,14 +644,14 @@ Partial Public Class Clscalc
         xq.saikilr = 0
         xq.addno = addno
 
-        If linehoukou = 3 Then
+        If linehoukou = TaoHoukou.HoukouUPRIGHT Then
             xq.h2 = mem.Pos2.Y - mem.Pos1.Y
         Else
             xq.h2 = mem.Pos2.X - mem.Pos1.X
         End If
         xq.h1 = xq.h2
 
-        If linehoukou = 3 Then
+        If linehoukou = TaoHoukou.HoukouUPRIGHT Then
             linehoukou = 2
         Else
             linehoukou = 1

@@ -286,12 +286,12 @@ Partial Public Class Clsyanemen
             ' At or below m_outpointn(0) the line must also keep the eave's direction (no
             ' YoselineHoukouSwap); above it only Houkou 9 is rejected.
             If outindex <= m_outpointn(0) Then
-                If nowhoukou <> 9 AndAlso YoselineHoukouSwap(kijnhou, nowhoukou) = False Then
+                If nowhoukou <> TaoHoukou.HoukouPoint AndAlso YoselineHoukouSwap(kijnhou, nowhoukou) = False Then
                     m_kariline.Add(kline)
                     Return 1
                 End If
             Else
-                If nowhoukou <> 9 Then
+                If nowhoukou <> TaoHoukou.HoukouPoint Then
                     m_kariline.Add(kline)
                     Return 1
                 End If

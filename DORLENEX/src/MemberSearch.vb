@@ -367,7 +367,7 @@ Module MemberSearch
             ffinp = g_yane(kaiindex, i).Pos2
             '向きのチェック
             fhoukou = Houkou(finp, ffinp)
-            If fhoukou = 3 Then
+            If fhoukou = TaoHoukou.HoukouUPRIGHT Then
                 fhoukou = TaoHouko.AW
             Else
                 fhoukou = TaoHouko.AN

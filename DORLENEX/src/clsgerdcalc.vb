@@ -997,7 +997,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
     Private Sub NedaLoss(ByVal gpos1 As PointF, ByVal gpos2 As PointF, ByVal yukakaiindex As Integer, ByRef gspan As GerdSpan)
         Dim spanp1 As PointF = gspan.pos1, spanp2 As PointF = gspan.pos2
         Dim gerdhoukou As Integer = CInt(Houkou(gpos1, gpos2))
-        If gerdhoukou <> 1 AndAlso gerdhoukou <> 2 Then Exit Sub
+        If gerdhoukou <> TaoHoukou.HoukouUP AndAlso gerdhoukou <> TaoHoukou.HoukouRight Then Exit Sub
         Dim compres1 As Integer
         Dim compres2 As Integer
         For ic As Integer = 0 To g_yuka.GetLength(1) - 1
@@ -1007,7 +1007,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
             Dim hou As Integer = HoukouChange(ppos1, ppos2, True)
             KabeLineCross(yukakaiindex + 1, ppos1, ppos2, True)
             Dim netrue As Boolean
-            If gerdhoukou = 1 Then
+            If gerdhoukou = TaoHoukou.HoukouUP Then
                 If hou = -3 Then
                     netrue = True
                 Else
@@ -1025,7 +1025,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
                 Dim ans1 As PointF
                 Dim ans2 As PointF
                 If LineCliping(ppos1, ppos2, spanp1, spanp2, ans1, ans2) Then
-                    If gerdhoukou = 1 Then
+                    If gerdhoukou = TaoHoukou.HoukouUP Then
                         compres1 = SingleCompare(ans1.X, ppos1.X)
                         compres2 = SingleCompare(ans1.X, ppos2.X)
                     Else
@@ -1054,7 +1054,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
             Dim hou As Integer = HoukouChange(ppos1, ppos2, True)
             KabeLineCross(yukakaiindex + 1, ppos1, ppos2, True)
             Dim netrue As Boolean
-            If gerdhoukou = 1 Then
+            If gerdhoukou = TaoHoukou.HoukouUP Then
                 If hou = -3 Then
                     netrue = True
                 Else
@@ -1072,7 +1072,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
                 Dim ans1 As PointF
                 Dim ans2 As PointF
                 If LineCliping(ppos1, ppos2, spanp1, spanp2, ans1, ans2) Then
-                    If gerdhoukou = 1 Then
+                    If gerdhoukou = TaoHoukou.HoukouUP Then
                         compres1 = SingleCompare(ans1.X, ppos1.X)
                         compres2 = SingleCompare(ans1.X, ppos2.X)
                     Else
@@ -1457,7 +1457,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
 
         Dim gspan As GerdSpan
         Dim houkou1 As Integer = CInt(Houkou(p1, p2))
-        If p1.X = 0 OrElse p2.X = 0 Then houkou1 = 9
+        If p1.X = 0 OrElse p2.X = 0 Then houkou1 = TaoHoukou.HoukouPoint
         For c1 As Integer = 0 To m_calcdata.GetLength(1) - 1
 
 
@@ -1471,7 +1471,7 @@ Partial Public Class clsgerdcalc : Implements IDisposable
             For c2 As Integer = 0 To sn - 1
                 gspan = CType(sparr(c2), GerdSpan)
                 Dim houkou2 As Integer = CInt(Houkou(gspan.pos1, gspan.pos2))
-                If houkou1 <> 9 Then
+                If houkou1 <> TaoHoukou.HoukouPoint Then
                     If LineOverLapTrue(gspan.pos1, gspan.pos2, p1, p2) Then
 
                         spanindex = c2

@@ -402,13 +402,13 @@ Public Class Clswind
     Private Function Houkou2News(ByVal h As Integer) As taowind.WindNews
         Dim news As taowind.WindNews
         Select Case h
-            Case 1, 3, 8
+            Case TaoHoukou.HoukouUP, TaoHoukou.HoukouUPRIGHT, TaoHoukou.HoukouUPLeft
                 news = taowind.WindNews.東面
-            Case 4, 5, 7
+            Case TaoHoukou.HoukouDNRight, TaoHoukou.HoukouDN, TaoHoukou.HoukouDNLeft
                 news = taowind.WindNews.西面
-            Case 2
+            Case TaoHoukou.HoukouRight
                 news = taowind.WindNews.南面
-            Case 6
+            Case TaoHoukou.HoukouLeft
                 news = taowind.WindNews.北面
         End Select
 

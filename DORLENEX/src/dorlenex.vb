@@ -568,7 +568,7 @@ Partial Public Module taowood4
         ' Pos1 and Pos2 are opposite corners. The two branches list the other corners in opposite
         ' order, so the ring's winding depends on direction. For example, with houkou 3,
         ' (0,0)-(4,3) gives (0,0),(4,0),(4,3),(0,3),(0,0).
-        If houkouNo = 3 Then
+        If houkouNo = TaoHoukou.HoukouUPRIGHT Then
             pts(0) = mem.Pos1
             pts(1) = New PointF(mem.Pos2.X, mem.Pos1.Y)
             pts(2) = mem.Pos2
@@ -618,7 +618,7 @@ Partial Public Module taowood4
             forcekai = g_MemberProp(mtypet).FirstKai
             Select Case mtypet
                 Case TaoMember.HARI
-                    If houkouNo = 3 Then
+                    If houkouNo = TaoHoukou.HoukouUPRIGHT Then
                         rP1 = g_gerd(kaino - forcekai, p1r).Pos1.Y
                         ' Shifts member across by the load's own extent so the second search finds
                         ' the support on the far edge. For example, Pos1.Y 100 and Pos2.Y 400
@@ -652,7 +652,7 @@ Partial Public Module taowood4
             forcekai = g_MemberProp(mtypet).FirstKai
             Select Case mtypet
                 Case TaoMember.HARI
-                    If houkouNo = 3 Then
+                    If houkouNo = TaoHoukou.HoukouUPRIGHT Then
                         rP2 = g_gerd(kaino - forcekai, p1r).Pos1.Y
                     Else
                         rP2 = g_gerd(kaino - forcekai, p1r).Pos1.X
@@ -687,7 +687,7 @@ Partial Public Module taowood4
                     ' coordinate. With offset False the points are left as they are and only the
                     ' test result is returned.
                     If offset Then
-                        If houkouNo = 3 Then
+                        If houkouNo = TaoHoukou.HoukouUPRIGHT Then
                             levelsa = rpos.Y - pos1.Y
                             pos1.Y += levelsa
                             pos2.Y += levelsa
@@ -751,8 +751,8 @@ Partial Public Module taowood4
                 Select Case houkouNo
                     ' In direction 2 or 6, members are skipped when their own direction is not 2
                     ' and their ends share an X.
-                    Case 2, 6
-                        If memhoukou <> 2 AndAlso pos1.X = pos2.X Then Continue For
+                    Case TaoHoukou.HoukouRight, TaoHoukou.HoukouLeft
+                        If memhoukou <> LoadMemberDirection.Y AndAlso pos1.X = pos2.X Then Continue For
                         lapret = PolyLineCliping(polyarea, pos1, pos2, kankeipos1, kankeipos2, clupline)
                         If lapret > 0 Then
                             ' One entry is added per clipped segment, so a member cut into several
@@ -768,8 +768,8 @@ Partial Public Module taowood4
                         End If
                     ' In direction 1 or 5, members are skipped when their own direction is not 1
                     ' and their ends share a Y.
-                    Case 1, 5
-                        If memhoukou <> 1 AndAlso pos1.Y = pos2.Y Then Continue For
+                    Case TaoHoukou.HoukouUP, TaoHoukou.HoukouDN
+                        If memhoukou <> LoadMemberDirection.X AndAlso pos1.Y = pos2.Y Then Continue For
                         lapret = PolyLineCliping(polyarea, pos1, pos2, kankeipos1, kankeipos2, clupline)
                         If lapret > 0 Then
                             For k As Integer = 0 To clupline.Length - 1

@@ -537,22 +537,22 @@ Partial Public Module taowood4
         Dim houb As Integer
         Dim p1 As PointF = loadmem.Pos1
         Dim p2 As PointF = loadmem.Pos2
-        If hou = 4 Then
+        If hou = TaoHoukou.HoukouDNRight Then
             HoukouChange(p1, p2, True)
         End If
         houb = CInt(Houkou(supmem.Pos1, supmem.Pos2))
         Dim posb As PointF
         Dim pose As PointF
         Select Case hou
-            Case 3
-                If houb = 2 OrElse houb = 6 Then
+            Case TaoHoukou.HoukouUPRIGHT
+                If houb = TaoHoukou.HoukouRight OrElse houb = TaoHoukou.HoukouLeft Then
                     If LineCliping(p1, p2, supmem.Pos1, supmem.Pos2, posb, pose) = True Then
                         bo = True
                     End If
                 End If
 
-            Case 4
-                If houb = 1 OrElse houb = 5 Then
+            Case TaoHoukou.HoukouDNRight
+                If houb = TaoHoukou.HoukouUP OrElse houb = TaoHoukou.HoukouDN Then
                     If LineCliping(p1, p2, supmem.Pos1, supmem.Pos2, posb, pose) = True Then
                         bo = True
                     End If

@@ -210,9 +210,9 @@ Partial Public Module taowood4
         For iti As Integer = 0 To g_colm.GetLength(1) - 1
             cekpos = g_colm(kaiindex, iti).Pos
             If cekpos.X = 0 Then Exit For
-            If lineHoukou = 1 Then
+            If lineHoukou = TaoHoukou.HoukouUP Then
                 cekpos.X += g_colm(kaiindex, iti).C
-            ElseIf lineHoukou = 2 Then
+            ElseIf lineHoukou = TaoHoukou.HoukouRight Then
                 cekpos.Y += g_colm(kaiindex, iti).D
             End If
             cekpnt = LineAndPoint(pos1, pos2, cekpos)
