@@ -780,7 +780,8 @@ Public Class Frmpos
         Dim data As String = pl.SaveData
         Dim redohist As String = m_selecmem & "/" & g_curkai & "/" & data
         taoundoredo.UndoRedoAdd(("def:" & undohist & vbCrLf & redohist))
-        Call OneMemberDraw(m_selcmemindex)
+        ' A paired polygon's list row is not its member index: the row is passed, as a copy.
+        Call OneMemberDraw((m_view1selectindex))
     End Sub
 
     Private Sub TaoListView2_taoItemsSelectedIndexCollection(sender As Object, indexs As ListView.SelectedIndexCollection) Handles TaoListView2.taoItemsSelectedIndexCollection

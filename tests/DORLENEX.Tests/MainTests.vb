@@ -129,6 +129,42 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' Coordinate table on the sample house's 1F seismic floor with two polygons added after its
+    ''' one rectangle: the second polygon (row 2) has a vertex moved twice through the vertex
+    ''' list's edit; both edits stay on it and the first polygon is left as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub SamplePolygonFloorVertexEditedTwiceStaysOnIt()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf1.PerformClick()
+        frm.memeyuka.PerformClick()
+        Dim k As Integer = 1 - taowood4.g_MemberProp(taowood4.TaoMember.EYUKA3).FirstKai
+        For Each x In {0.5!, 11.0!}
+            Dim pl As New taowood4.TaoPolyLoad With {.Z = New Single(4) {}}
+            pl.pos = {New PointF(x, 0.5!), New PointF(x + 1, 0.5!), New PointF(x + 1, 1.5!), New PointF(x, 1.5!), New PointF(x, 0.5!)}
+            pl.Area = Global.zenteNix.taogrfx.PolyArea(pl.pos, pl.Gx, pl.Gy)
+            taowood4.TaoPolyMemberAdd(taowood4.TaoMember.EYUKA3, 1, pl)
+        Next
+        Dim first As String = taowood4.PolyMemberData(taowood4.TaoMember.EYUKA3)(k, 0).SaveData
+        frm.mnuDrawOffSet.PerformClick()
+        Dim pos As Frmpos = taoundoredo.m_posform
+        Dim lv As ListView = GetType(TaoListView).GetProperty("ListView1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(pos.TaoListView1)
+        lv.Items(2).Selected = True
+        Dim b As Rectangle = lv.Items(2).Bounds
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 1, b.X + 2, b.Y + 2, 0)})
+        For Each y In {"1.6", "1.7"}
+            pos.TaoListView2.DataEdit("12," & y & ",0", 2)
+            GetType(TaoListView).GetMethod("RaiseEditClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pos.TaoListView2, Nothing)
+        Next
+        Dim p = taowood4.PolyMemberData(taowood4.TaoMember.EYUKA3)
+        Assert.Equal(first, p(k, 0).SaveData)
+        Assert.Equal(1.7!, p(k, 1).pos(2).Y)
+        pos.Close()
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' Two 2F columns deleted in one step, as the property list's delete does (indexes from the
     ''' back), then 元に戻す and やり直し: each item of the undo record carries its member and floor.
     ''' </summary>
