@@ -44,6 +44,18 @@ Public Class TaoListViewTests
     End Sub
 
     <Fact>
+    Public Sub ColumnEditWithoutUndoListKeepsRowNumbersAndRaisesItsRecord()
+        Dim tv As New TaoListView
+        tv.TaoDataSet({"No.", "名前", "値"}, {"l", "t", "s"}, {4, 10, 6}, {"A,3", "B,1", "C,2"})
+        Dim raised As String = Nothing
+        AddHandler tv.UndoRedoData, Sub(s, e) raised = e
+        tv.ColumnDataEdit(2, "0")
+        Assert.Equal({"A,0", "B,0", "C,0"}, tv.GetItemDataes())
+        Assert.Equal("  2", tv.taoItems(1).Text)
+        Assert.Contains("tvclminit", raised)
+    End Sub
+
+    <Fact>
     Public Sub DeletedRowComesBackOnUndo()
         Dim tv As TaoListView = NewList()
         tv.taoItems(0).Selected = True
