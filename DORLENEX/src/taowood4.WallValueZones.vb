@@ -839,7 +839,7 @@ Partial Public Module taowood4
         gm = ColmMemberData(member)
         kaim = kaino - g_MemberProp(member).FirstKai
         ' A negative floor index returns -1 before the array is touched.
-        If kaim > gm.GetLength(0) OrElse kaim < 0 Then Return -1
+        If kaim >= gm.GetLength(0) OrElse kaim < 0 Then Return -1
         For k As Integer = 0 To gm.GetLength(1) - 1
             If gm(kaim, k).Pos.X = 0 Then
                 If exitfor Then

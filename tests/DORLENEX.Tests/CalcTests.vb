@@ -291,6 +291,17 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' column search (SearchColmTypeMember) one floor above the column array's top row, as the
+    ''' roof loads ask for the struts of the floor above: nothing is found there, -1
+    ''' </summary>
+    <Fact>
+    Public Sub ColumnSearchAboveTheTopRowFindsNone()
+        OpenSample()
+        Dim kaino As Integer = taowood4.g_MemberProp(taowood4.TaoMember.HASIRA).FirstKai + taowood4.g_colm.GetLength(0)
+        Assert.Equal(-1, taowood4.SearchColmTypeMember(kaino, taowood4.TaoMember.HASIRA, taowood4.g_colm(0, 0).Pos))
+    End Sub
+
+    ''' <summary>
     ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.1 on
     ''' wall line X = 2.73 (X1) from Y = 2.73 to 4.55, parallel to the floor joists: a simple span L = 1.82 m
     ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
