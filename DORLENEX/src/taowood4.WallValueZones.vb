@@ -548,8 +548,8 @@ Partial Public Module taowood4
                 m = 100
                 For ind As Integer = 0 To g_zoning.GetLength(1) - 1
                     If g_zoning(0, ind).Pos1.X = 0 Then Exit For
-                    a = Zone And CInt(Math.Pow(2, ind - 1))
-                    If a = ind Then
+                    a = Zone And CInt(Math.Pow(2, ind))
+                    If a <> 0 Then
                         v = ZoneIndexKaiLevel(ind, LevelIndex)
                         If m > v Then m = v
                     End If
@@ -604,8 +604,8 @@ Partial Public Module taowood4
                 m = -10
                 For ind As Integer = 0 To g_zoning.GetLength(1) - 1
                     If g_zoning(0, ind).Pos1.X = 0 Then Exit For
-                    a = Zone And CInt(Math.Pow(2, ind - 1))
-                    If a = ind Then
+                    a = Zone And CInt(Math.Pow(2, ind))
+                    If a <> 0 Then
                         v = ZoneIndexKaiLevel(ind, LevelIndex)
                         If m < v Then m = v
                     End If

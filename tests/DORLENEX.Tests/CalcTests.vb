@@ -302,6 +302,26 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' split levels (ZoneLowLevel, ZoneHiLevel): a mask of zones 1 and 3 (2 + 8), levels 0.3 and
+    ''' 0.5 (zone 2, not in the mask, -0.2): the lowest is 0.3, the highest 0.5
+    ''' </summary>
+    <Fact>
+    Public Sub LowAndHighLevelOfTwoZones()
+        Dim skip As Integer = taowood4.g_skipflor
+        taowood4.g_skipflor = 2
+        taowood4.g_zoning = New taowood4.TaoRectMember(0, 3) {}
+        Dim levels As Single() = {0, 0.3!, -0.2!, 0.5!}
+        For i As Integer = 0 To 3
+            taowood4.g_zoning(0, i).Pos1 = New PointF(1, 1)
+            taowood4.g_zoning(0, i).A = levels(i)
+        Next
+        Dim low As Single = taowood4.ZoneLowLevel(2 + 8, 0)
+        Dim high As Single = taowood4.ZoneHiLevel(2 + 8, 0)
+        taowood4.g_skipflor = skip
+        Assert.Equal({0.3!, 0.5!}, {low, high})
+    End Sub
+
+    ''' <summary>
     ''' Beam section calculation (clsgerdcalc, as Calc → 部材計算 → 梁 opens frmgerd), 2F beam No.1 on
     ''' wall line X = 2.73 (X1) from Y = 2.73 to 4.55, parallel to the floor joists: a simple span L = 1.82 m
     ''' under the wall, w = 1200 N/㎡ × 2.8 m = 3360 N/m (long term G+P1). M = w·L²/8 = 139120 N·cm,
