@@ -3217,10 +3217,10 @@ Module taodrawdata
         Dim leng As Integer
 
         Dim mx1, mx2, my1, my2 As Single
-        ' px is the lower of two neighbouring member coordinates, so px + 1 must also exist. Past
-        ' the last coordinate, the upper neighbour is taken as one grid step further, g_module /
+        ' px is the lower of two neighbouring member coordinates, so px + 1 must also exist. On or
+        ' past the last coordinate, the upper neighbour is taken as one grid step further, g_module /
         ' g_gridnx.
-        If px >= 0 Then
+        If px >= 0 AndAlso px < pox.Length - 1 Then
             mx1 = g_posxarray(kai).Item(px)
             mx2 = g_posxarray(kai).Item(px + 1)
         Else
@@ -3229,7 +3229,7 @@ Module taodrawdata
             mx2 = mx1 + g_module / g_gridnx
         End If
 
-        If py >= 0 Then
+        If py >= 0 AndAlso py < poy.Length - 1 Then
             my1 = g_posyarray(kai).Item(py)
             my2 = g_posyarray(kai).Item(py + 1)
         Else

@@ -349,7 +349,7 @@ Partial Public Module taowood4
                         '次に存在する
                         Return m
                     End If
-                    l = m
+                    l = m + 1
                 Case Else
                     u = m
             End Select

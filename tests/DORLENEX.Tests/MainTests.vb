@@ -129,6 +129,29 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' a click (PosRound) on the sample house's 1F at its far corner, the last member coordinate
+    ''' of each axis, zoomed in once and panned three steps: the pixel there reads X = 10.0103, on
+    ''' the last X (10.01) within its tolerance; it snaps to that corner (run on its own thread,
+    ''' so a search that never ends fails the test)
+    ''' </summary>
+    <Fact>
+    Public Sub ClickOnTheFarCornerSnapsThere()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        Assert.Equal(1, taowood4.g_curkai)
+        frm.iconenlarge.PerformClick()                 ' scale 80
+        For i As Integer = 1 To 3 : frm.mnuleftmove.PerformClick() : Next   ' left edge at 8.19
+        Dim corner As New PointF(taowood4.g_posxarray(1).Last, taowood4.g_posyarray(1).Last)
+        Dim p As Point = taodrawdata.ClientValue(corner, 3)
+        Dim snapped As PointF
+        Dim job = Threading.Tasks.Task.Run(Sub() taodrawdata.PosRound(p, snapped))
+        Dim ended As Boolean = job.Wait(5000)
+        frm.mnunormal.PerformClick()                   ' the view as other cases expect it
+        Assert.True(ended, "PosRound did not end")
+        Assert.Equal(corner, snapped)
+    End Sub
+
+    ''' <summary>
     ''' Two 2F columns deleted in one step, as the property list's delete does (indexes from the
     ''' back), then 元に戻す and やり直し: each item of the undo record carries its member and floor.
     ''' </summary>
