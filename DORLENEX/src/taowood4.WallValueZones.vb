@@ -548,8 +548,8 @@ Partial Public Module taowood4
                 m = 100
                 For ind As Integer = 0 To g_zoning.GetLength(1) - 1
                     If g_zoning(0, ind).Pos1.X = 0 Then Exit For
-                    a = Zone And CInt(Math.Pow(2, ind - 1))
-                    If a = ind Then
+                    a = Zone And CInt(Math.Pow(2, ind))
+                    If a <> 0 Then
                         v = ZoneIndexKaiLevel(ind, LevelIndex)
                         If m > v Then m = v
                     End If
@@ -604,8 +604,8 @@ Partial Public Module taowood4
                 m = -10
                 For ind As Integer = 0 To g_zoning.GetLength(1) - 1
                     If g_zoning(0, ind).Pos1.X = 0 Then Exit For
-                    a = Zone And CInt(Math.Pow(2, ind - 1))
-                    If a = ind Then
+                    a = Zone And CInt(Math.Pow(2, ind))
+                    If a <> 0 Then
                         v = ZoneIndexKaiLevel(ind, LevelIndex)
                         If m < v Then m = v
                     End If
@@ -839,7 +839,7 @@ Partial Public Module taowood4
         gm = ColmMemberData(member)
         kaim = kaino - g_MemberProp(member).FirstKai
         ' A negative floor index returns -1 before the array is touched.
-        If kaim > gm.GetLength(0) OrElse kaim < 0 Then Return -1
+        If kaim >= gm.GetLength(0) OrElse kaim < 0 Then Return -1
         For k As Integer = 0 To gm.GetLength(1) - 1
             If gm(kaim, k).Pos.X = 0 Then
                 If exitfor Then
