@@ -1721,7 +1721,7 @@ Public Class clstaocmq
         ' 0, deltaca = 11·w·b^4/120.
         sitaca = -w * b * (3 * b ^ 2 + 8 * b * c + 6 * c ^ 2) / 24
         sitacb = -w * b * (4 * b ^ 2 + 4 * b * c + 3 * c ^ 2) / 12
-        deltaca = w * b * (11 * b ^ 3 + 40 * b * c + 50 * b * c ^ 2 + 20 * c ^ 3) / 120
+        deltaca = w * b * (11 * b ^ 3 + 40 * b ^ 2 * c + 50 * b * c ^ 2 + 20 * c ^ 3) / 120
         deltacb = w * b * (2 * b ^ 3 + 4 * b ^ 2 * c + 5 * b * c ^ 2 + 2 * c ^ 3) / 12
         For i = 0 To n
             vs(i).shear = CantyRight0ViewShear(w, a, b, c, pos(i))

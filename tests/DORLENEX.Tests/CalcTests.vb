@@ -323,6 +323,18 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Cantilever used by the girder deflection run (clstaocmq.CantyBeamCalc, free end at x = 0, fixed at x = 3,
+    ''' EI = 1): a triangle falling from w = 1 at the free end to zero at x = 2, 1 m short of the fixed end. With a
+    ''' unit load at the free end, δ = ∫0..2 (x³/2 - x⁴/12) dx + ∫2..3 (x - 2/3)·x dx = 1.4667 + 4.6667 = 6.1333.
+    ''' </summary>
+    <Fact>
+    Public Sub CantileverDeflectionUnderTriangleShortOfTheFixedEnd()
+        Dim w() As clstaocmq.DistributedLoadPara = {New clstaocmq.DistributedLoadPara With {.w1 = 1, .w2 = 0, .a = 0, .b = 2}}
+        Dim bd As clstaocmq.BeamData = New clstaocmq().CantyBeamCalc(3, w, {}, clstaocmq.BeamSupport.Beam_FreeFix)
+        Assert.InRange(bd.beamstress.deltamax, 6.13, 6.14)
+    End Sub
+
+    ''' <summary>
     ''' Rafters (Calc → 垂木, frmtaruki, Clstaruki): the menu's check wants a roof on every storey from 2F
     ''' (the entrance canopy and the main roof); the standard rafter すぎ 45 × 90 @ 0.455 over L = 0.91 m
     ''' under the slate roof, long term: w = 900 × 0.455 = 409.5 N/m, M = w·L²/8 = 42.39 N·m,
