@@ -108,14 +108,14 @@ Public Class twwallload : Implements IDisposable
             With Data(i)
                 If .Name = DataList(0).Trim Then
                     '壁の名前が同じ
-                    If .Frame = zenteNix.taovalue.taoCInt(DataList(2)) Then
+                    If .Frame = zenteNix.taovalue.taoCInt(DataList(1)) Then
                         '架構用荷重も同じ
-                        If .Jisin = zenteNix.taovalue.taoCInt(DataList(3)) Then
+                        If .Jisin = zenteNix.taovalue.taoCInt(DataList(2)) Then
                             Return False
-                        ElseIf DataList(3) = "" Then
+                        ElseIf DataList(2) = "" Then
                             Return False
                         End If
-                    ElseIf DataList(2) = "" Then
+                    ElseIf DataList(1) = "" Then
                         Return False
                     End If
                 ElseIf DataList(0) = "" Then

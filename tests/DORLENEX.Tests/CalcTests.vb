@@ -366,4 +366,17 @@ Public Class CalcTests
         Assert.Equal(2, New Clscalc().DodaiJyusyuGroup(name))
         Assert.Equal("べいつが", name)
     End Sub
+
+    ''' <summary>
+    ''' Finish load list (twwallload, lines "name,frame load,quake load,note,kind" read from the house file or the
+    ''' finish form): the same line again is refused, a line of the same name with other loads is taken.
+    ''' </summary>
+    <Fact>
+    Public Sub WallLoadListRefusesTheSameLineAndTakesOtherLoads()
+        Dim list As New twwallload
+        Assert.True(list.Add("外壁,600,400,,1"))
+        Assert.False(list.Add("外壁,600,400,,1"))
+        Assert.True(list.Add("外壁,700,600,,1"))
+        Assert.Equal(2, list.Count)
+    End Sub
 End Class
