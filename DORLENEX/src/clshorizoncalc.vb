@@ -1132,11 +1132,11 @@ Public Class clshorizoncalc
         depth1 = tdepth1
         depth2 = tdepth2
         Dim retvalue() As Single
-        ' The order of the returned pair differs by direction. For X the pos2-side capacity comes
-        ' first, for Y the pos1-side capacity. KukanQa hands this array to AnsKukanQa unchanged,
-        ' so qa1/qa2 in DetailData follow this order.
+        ' Both directions return the pos1-side capacity first, as KukanDepth returns the depths.
+        ' KukanQa hands this array to AnsKukanQa unchanged, so qa1/qa2 in DetailData follow this
+        ' order.
         If xy = XYHoukou.XHoukou Then
-            retvalue = New Single() {qa2, qa1}
+            retvalue = New Single() {qa1, qa2}
         Else
             retvalue = New Single() {qa1, qa2}
         End If

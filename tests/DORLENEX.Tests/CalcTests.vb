@@ -209,6 +209,30 @@ Public Class CalcTests
         Assert.Matches("2F\s+40\.524\s+\d+\s+南面ΣA = 20\.262", text)
     End Sub
 
+    ''' <summary>
+    ''' Horizontal diaphragm, detail method (Calc → 水平構面の検討, clshorizoncalc), 2F X direction, one span Y1–Y7:
+    ''' the floor is 1.96 kN/m up to Y = 5.46 and 3.92 beyond, so the Y1 end has Qa = 1.96 × 7.28 = 14.269 and the
+    ''' Y7 end 3.92 × 7.28 = 28.538; each end's Qe is checked against its own Qa.
+    ''' </summary>
+    <Fact>
+    Public Sub DiaphragmShearOfEachEndAgainstItsOwnCapacity()
+        OpenSample()
+        MakeRoofPlanes()
+        taowood4.g_appdata.g_clshorizon.Add({"床合板24,1,1.96,", "床合板24川,1,3.92,"})
+        Dim upper As taowood4.TaoRectMember = taowood4.g_gousei(0, 0)
+        upper.Pos1.Y = 5.46F : upper.A = 3.92F : upper.B = 2
+        taowood4.g_gousei(0, 0).Pos2.Y = 5.46F
+        taowood4.TaoRectMemberAdd(taowood4.TaoMember.GOUSEI, 2, upper)
+        taoerrcheck.g_clserr = New clstaoError
+        taowood4.g_appdata.g_calchorizon = 0
+        Dim text As String = PrintText(taowood4print.Printtype.Horizon, "水平構面の検討")
+        text = text.Substring(text.IndexOf("2階　水平構面区分番号図　X方向"))
+        Assert.Matches("Qa +\|14\.269 +28\.538\|", text)
+        Dim qe As Match = Regex.Match(text, "Qe +\|([\d.]+) +-([\d.]+)\|")
+        Assert.Contains("Qe/Qa |" & (CDbl(qe.Groups(1).Value) / 14.269).ToString("0.00") & "(OK)    " &
+                        (CDbl(qe.Groups(2).Value) / 28.538).ToString("0.00") & "(OK)|", text)
+    End Sub
+
     ''' <summary>error path: a floor without bearing walls is reported and lists no wall line</summary>
     <Fact>
     Public Sub FloorWithoutBearingWallIsReported()
