@@ -209,6 +209,30 @@ Public Class CalcTests
         Assert.Matches("2F\s+40\.524\s+\d+\s+南面ΣA = 20\.262", text)
     End Sub
 
+    ''' <summary>
+    ''' Horizontal diaphragm, detail method (Calc → 水平構面の検討, clshorizoncalc), 2F X direction, one span Y1–Y7:
+    ''' the floor is 1.96 kN/m up to Y = 5.46 and 3.92 beyond, so the Y1 end has Qa = 1.96 × 7.28 = 14.269 and the
+    ''' Y7 end 3.92 × 7.28 = 28.538; each end's Qe is checked against its own Qa.
+    ''' </summary>
+    <Fact>
+    Public Sub DiaphragmShearOfEachEndAgainstItsOwnCapacity()
+        OpenSample()
+        MakeRoofPlanes()
+        taowood4.g_appdata.g_clshorizon.Add({"床合板24,1,1.96,", "床合板24川,1,3.92,"})
+        Dim upper As taowood4.TaoRectMember = taowood4.g_gousei(0, 0)
+        upper.Pos1.Y = 5.46F : upper.A = 3.92F : upper.B = 2
+        taowood4.g_gousei(0, 0).Pos2.Y = 5.46F
+        taowood4.TaoRectMemberAdd(taowood4.TaoMember.GOUSEI, 2, upper)
+        taoerrcheck.g_clserr = New clstaoError
+        taowood4.g_appdata.g_calchorizon = 0
+        Dim text As String = PrintText(taowood4print.Printtype.Horizon, "水平構面の検討")
+        text = text.Substring(text.IndexOf("2階　水平構面区分番号図　X方向"))
+        Assert.Matches("Qa +\|14\.269 +28\.538\|", text)
+        Dim qe As Match = Regex.Match(text, "Qe +\|([\d.]+) +-([\d.]+)\|")
+        Assert.Contains("Qe/Qa |" & (CDbl(qe.Groups(1).Value) / 14.269).ToString("0.00") & "(OK)    " &
+                        (CDbl(qe.Groups(2).Value) / 28.538).ToString("0.00") & "(OK)|", text)
+    End Sub
+
     ''' <summary>error path: a floor without bearing walls is reported and lists no wall line</summary>
     <Fact>
     Public Sub FloorWithoutBearingWallIsReported()
@@ -354,6 +378,18 @@ Public Class CalcTests
     End Sub
 
     ''' <summary>
+    ''' Cantilever used by the girder deflection run (clstaocmq.CantyBeamCalc, free end at x = 0, fixed at x = 3,
+    ''' EI = 1): a triangle falling from w = 1 at the free end to zero at x = 2, 1 m short of the fixed end. With a
+    ''' unit load at the free end, δ = ∫0..2 (x³/2 - x⁴/12) dx + ∫2..3 (x - 2/3)·x dx = 1.4667 + 4.6667 = 6.1333.
+    ''' </summary>
+    <Fact>
+    Public Sub CantileverDeflectionUnderTriangleShortOfTheFixedEnd()
+        Dim w() As clstaocmq.DistributedLoadPara = {New clstaocmq.DistributedLoadPara With {.w1 = 1, .w2 = 0, .a = 0, .b = 2}}
+        Dim bd As clstaocmq.BeamData = New clstaocmq().CantyBeamCalc(3, w, {}, clstaocmq.BeamSupport.Beam_FreeFix)
+        Assert.InRange(bd.beamstress.deltamax, 6.13, 6.14)
+    End Sub
+
+    ''' <summary>
     ''' Rafters (Calc → 垂木, frmtaruki, Clstaruki): the menu's check wants a roof on every storey from 2F
     ''' (the entrance canopy and the main roof); the standard rafter すぎ 45 × 90 @ 0.455 over L = 0.91 m
     ''' under the slate roof, long term: w = 900 × 0.455 = 409.5 N/m, M = w·L²/8 = 42.39 N·m,
@@ -384,5 +420,18 @@ Public Class CalcTests
         Dim name As String = "べいつが"
         Assert.Equal(2, New Clscalc().DodaiJyusyuGroup(name))
         Assert.Equal("べいつが", name)
+    End Sub
+
+    ''' <summary>
+    ''' Finish load list (twwallload, lines "name,frame load,quake load,note,kind" read from the house file or the
+    ''' finish form): the same line again is refused, a line of the same name with other loads is taken.
+    ''' </summary>
+    <Fact>
+    Public Sub WallLoadListRefusesTheSameLineAndTakesOtherLoads()
+        Dim list As New twwallload
+        Assert.True(list.Add("外壁,600,400,,1"))
+        Assert.False(list.Add("外壁,600,400,,1"))
+        Assert.True(list.Add("外壁,700,600,,1"))
+        Assert.Equal(2, list.Count)
     End Sub
 End Class
