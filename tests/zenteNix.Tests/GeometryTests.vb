@@ -84,4 +84,26 @@ Public Class GeometryTests
             Assert.NotNull(f.Icon)
         End Using
     End Sub
+
+    ' ボタン名は7つまで: 6番目は Retry、7番目は Ignore を返す（タイマーで最後のボタンを押す）
+    <Fact>
+    Public Sub MessageBoxSixAndSevenButtons()
+        Dim last As String = ""
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each f As frmtaomsgbox In System.Windows.Forms.Application.OpenForms.OfType(Of frmtaomsgbox).ToArray
+                                   Dim b() As System.Windows.Forms.Control = f.Controls.Find(last, True)
+                                   If b.Length > 0 Then CType(b(0), System.Windows.Forms.Button).PerformClick() Else f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            last = "Button7"
+            Assert.Equal(System.Windows.Forms.DialogResult.Ignore, taomsg.InformationMsgShow("m", "c", {"1", "2", "3", "4", "5", "6", "7"}))
+            last = "Button6"
+            Assert.Equal(System.Windows.Forms.DialogResult.Retry, taomsg.InformationMsgShow("m", "c", {"1", "2", "3", "4", "5", "6"}, Nothing))
+        Finally
+            t.Stop()
+        End Try
+    End Sub
 End Class

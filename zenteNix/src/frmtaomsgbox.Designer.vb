@@ -29,6 +29,8 @@ Partial Class frmtaomsgbox
         Me.Button1 = New System.Windows.Forms.Button()
         Me.Button2 = New System.Windows.Forms.Button()
         Me.Button3 = New System.Windows.Forms.Button()
+        Me.Button6 = New System.Windows.Forms.Button()
+        Me.Button7 = New System.Windows.Forms.Button()
         Me.panelmsg = New System.Windows.Forms.Panel()
         Me.lblmsg = New System.Windows.Forms.Label()
         Me.PictureBox1 = New System.Windows.Forms.PictureBox()
@@ -49,6 +51,8 @@ Partial Class frmtaomsgbox
         Me.panelbutton.Controls.Add(Me.Button1)
         Me.panelbutton.Controls.Add(Me.Button2)
         Me.panelbutton.Controls.Add(Me.Button3)
+        Me.panelbutton.Controls.Add(Me.Button6)
+        Me.panelbutton.Controls.Add(Me.Button7)
         Me.panelbutton.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.panelbutton.Location = New System.Drawing.Point(0, 168)
         Me.panelbutton.Name = "panelbutton"
@@ -99,6 +103,24 @@ Partial Class frmtaomsgbox
         Me.Button3.TabIndex = 2
         Me.Button3.Text = "Button3"
         Me.Button3.UseVisualStyleBackColor = True
+        '
+        'Button6
+        '
+        Me.Button6.Location = New System.Drawing.Point(23, 15)
+        Me.Button6.Name = "Button6"
+        Me.Button6.Size = New System.Drawing.Size(138, 25)
+        Me.Button6.TabIndex = 5
+        Me.Button6.Text = "Button6"
+        Me.Button6.UseVisualStyleBackColor = True
+        '
+        'Button7
+        '
+        Me.Button7.Location = New System.Drawing.Point(184, 15)
+        Me.Button7.Name = "Button7"
+        Me.Button7.Size = New System.Drawing.Size(138, 25)
+        Me.Button7.TabIndex = 6
+        Me.Button7.Text = "Button7"
+        Me.Button7.UseVisualStyleBackColor = True
         '
         'panelmsg
         '
@@ -198,6 +220,8 @@ Partial Class frmtaomsgbox
     Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Button2 As System.Windows.Forms.Button
     Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents Button6 As System.Windows.Forms.Button
+    Friend WithEvents Button7 As System.Windows.Forms.Button
     Friend WithEvents panelmsg As System.Windows.Forms.Panel
     Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Friend WithEvents lblmsg As System.Windows.Forms.Label

@@ -11,6 +11,8 @@ Public Class frmtaomsgbox
         Button3.Visible = False
         Button4.Visible = False
         Button5.Visible = False
+        Button6.Visible = False
+        Button7.Visible = False
         TopMost = True
     End Sub
     Friend Function InformationMsgShow(ByVal msg As String, ByVal caption As String, ByVal buttontext() As String, ByVal owner As Form) As DialogResult
@@ -181,7 +183,7 @@ Public Class frmtaomsgbox
     End Function
     Private Function Button5PanelSize(ByVal buttontext() As String, ByVal panelwidth As Integer) As Size
         Dim buttoncount As Integer = buttontext.Length
-        Dim dropButton() As Button = {Button1, Button2, Button3, Button4, Button5}
+        Dim dropButton() As Button = {Button1, Button2, Button3, Button4, Button5, Button6, Button7}
         Dim MaxButtonwidth As Integer = 0
 
         Dim BtnSize As Size
@@ -404,6 +406,14 @@ Public Class frmtaomsgbox
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         m_clickbtnno = 5
+        Me.Close()
+    End Sub
+    Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
+        m_clickbtnno = 6
+        Me.Close()
+    End Sub
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
+        m_clickbtnno = 7
         Me.Close()
     End Sub
 
