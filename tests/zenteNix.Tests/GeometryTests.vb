@@ -77,6 +77,14 @@ Public Class GeometryTests
         Assert.Equal(18.0F, sum, 3)
     End Sub
 
+    ' 10x10 の正方形から右半分を引くと左半分 5x10 が残る
+    <Fact>
+    Public Sub PolyRest_SquareMinusRightHalf()
+        Dim sq() As PointF = {P(10, 10), P(20, 10), P(20, 20), P(10, 20), P(10, 10)}
+        Dim half() As PointF = {P(15, 10), P(20, 10), P(20, 20), P(15, 20), P(15, 10)}
+        Assert.Equal(50.0F, PolyArea(PolyRest(sq, half)), 3)
+    End Sub
+
     ' メッセージボックスのフォームはリソース（画像・アイコン）を読み込んで作られる
     <Fact>
     Public Sub MessageBoxFormLoadsResources()

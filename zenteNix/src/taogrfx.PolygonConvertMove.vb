@@ -400,6 +400,7 @@ Partial Public Module taogrfx
         Dim newpoly As New ArrayList
         laststart = OverLapLineDel(p1, 0)
         If laststart > 2 Then
+            Lines2Poly(p1, newpoly, True)
             splitarr = newpoly(0)
             Return splitarr.ToArray(GetType(PointF))
         Else
