@@ -77,6 +77,14 @@ Public Class GeometryTests
         Assert.Equal(18.0F, sum, 3)
     End Sub
 
+    ' 楕円と直線: 円 r=5 に (3,4) で接する 3x+4y=25
+    <Fact>
+    Public Sub LineEllipseCross_TangentAndCentreOffset()
+        Dim cp() As PointF = Nothing
+        Assert.Equal(1, LineEllipseCrossPoint(P(3, 4), P(7, 1), P(0, 0), 5, 5, cp))
+        Assert.Equal(P(3, 4), cp(0))
+    End Sub
+
     ' 10x10 の正方形から右半分を引くと左半分 5x10 が残る
     <Fact>
     Public Sub PolyRest_SquareMinusRightHalf()

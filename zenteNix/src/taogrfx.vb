@@ -189,7 +189,7 @@ Partial Public Module taogrfx
             Case -1 : Return 0
             Case 0
                 ReDim CrossPos(0)
-                CrossPos(0).X = CenterPos.X - bb / (2 * aa * cc)
+                CrossPos(0).X = CenterPos.X - bb / (2 * aa)
                 CrossPos(0).Y = CenterPos.Y + y1 + K1 * (CrossPos(0).X - x1)
                 k = 1
             Case 1
