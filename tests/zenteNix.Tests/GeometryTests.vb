@@ -77,12 +77,17 @@ Public Class GeometryTests
         Assert.Equal(18.0F, sum, 3)
     End Sub
 
-    ' 楕円と直線: 円 r=5 に (3,4) で接する 3x+4y=25
+    ' 楕円と直線: 円 r=5 に (3,4) で接する 3x+4y=25、中心を y に 10 ずらすと接点も (3,14)
     <Fact>
     Public Sub LineEllipseCross_TangentAndCentreOffset()
         Dim cp() As PointF = Nothing
         Assert.Equal(1, LineEllipseCrossPoint(P(3, 4), P(7, 1), P(0, 0), 5, 5, cp))
         Assert.Equal(P(3, 4), cp(0))
+        Assert.Equal(1, LineEllipseCrossPoint(P(3, 14), P(7, 11), P(0, 10), 5, 5, cp))
+        Assert.Equal(P(3, 14), cp(0))
+        ' y = x + 5 は中心 (0,10) の円と (5,10)・(0,5) で交わる
+        Assert.Equal(2, LineEllipseCrossPoint(P(0, 5), P(10, 15), P(0, 10), 5, 5, cp))
+        Assert.Equal({P(5, 10), P(0, 5)}, cp)
     End Sub
 
     ' 10x10 の正方形から右半分を引くと左半分 5x10 が残る

@@ -190,7 +190,7 @@ Partial Public Module taogrfx
             Case 0
                 ReDim CrossPos(0)
                 CrossPos(0).X = CenterPos.X - bb / (2 * aa)
-                CrossPos(0).Y = CenterPos.Y + y1 + K1 * (CrossPos(0).X - x1)
+                CrossPos(0).Y = y1 + K1 * (CrossPos(0).X - x1)
                 k = 1
             Case 1
                 ReDim CrossPos(1)
@@ -199,9 +199,9 @@ Partial Public Module taogrfx
                 ' aa is always positive here, so (-bb + tt) / 2aa is the larger root and
                 ' CrossPos(0) gets the larger x.
                 CrossPos(0).X = CenterPos.X + (-bb + tt) / (2.0 * aa)
-                CrossPos(0).Y = K1 * CrossPos(0).X + M
+                CrossPos(0).Y = y1 + K1 * (CrossPos(0).X - x1)
                 CrossPos(1).X = CenterPos.X - (bb + tt) / (2.0 * aa)
-                CrossPos(1).Y = K1 * CrossPos(1).X + M
+                CrossPos(1).Y = y1 + K1 * (CrossPos(1).X - x1)
                 If M = 0 Then
                     CrossPos(0).Y = CenterPos.Y
                     CrossPos(1).Y = CenterPos.Y
