@@ -90,6 +90,15 @@ Public Class GeometryTests
         Assert.Equal({P(5, 10), P(0, 5)}, cp)
     End Sub
 
+    ' 中心を通る斜めの線: (0,0)-(3,4) は r=5 の円と (3,4)・(-3,-4) で交わる
+    <Fact>
+    Public Sub LineEllipseCross_LineThroughCentre()
+        Dim cp() As PointF = Nothing
+        Assert.Equal(2, LineEllipseCrossPoint(P(0, 0), P(3, 4), P(0, 0), 5, 5, cp))
+        Assert.Equal(4.0F, cp(0).Y, 3)
+        Assert.Equal(-4.0F, cp(1).Y, 3)
+    End Sub
+
     ' 10x10 の正方形から右半分を引くと左半分 5x10 が残る
     <Fact>
     Public Sub PolyRest_SquareMinusRightHalf()

@@ -203,8 +203,8 @@ Partial Public Module taogrfx
                 CrossPos(1).X = CenterPos.X - (bb + tt) / (2.0 * aa)
                 CrossPos(1).Y = y1 + K1 * (CrossPos(1).X - x1)
                 If M = 0 Then
-                    CrossPos(0).Y = CenterPos.Y
-                    CrossPos(1).Y = CenterPos.Y
+                    CrossPos(0).Y = CenterPos.Y + K1 * (CrossPos(0).X - CenterPos.X)
+                    CrossPos(1).Y = CenterPos.Y + K1 * (CrossPos(1).X - CenterPos.X)
                 End If
                 k = 2
         End Select
