@@ -299,11 +299,16 @@ Public Module taomsg
         lbl.AutoSize = True
         lbl.Text = msg
         lbl.Location = pos
+        ' The label goes on the active form, at pos in its client coordinates.
+        Dim owner As Form = Form.ActiveForm
+        If owner IsNot Nothing Then owner.Controls.Add(lbl)
         lbl.BringToFront()
         ' 2秒待つ
         ZenteNix.BeepSound(1)
         lbl.Refresh()
         System.Threading.Thread.Sleep(2000)
+        If owner IsNot Nothing Then owner.Controls.Remove(lbl)
+        lbl.Dispose()
 
     End Sub
     ''' <summary>
