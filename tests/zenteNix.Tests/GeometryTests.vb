@@ -136,4 +136,10 @@ Public Class GeometryTests
             t.Stop()
         End Try
     End Sub
+
+    ' 区切りも空白もない長い文字列はそのまま返る
+    <Fact>
+    Public Sub TextFormatting_NoSeparatorNoSpace()
+        Assert.Equal("abcdefghij", taostring.TextFormatting("abcdefghij", 4, ",", 0))
+    End Sub
 End Class

@@ -217,8 +217,8 @@ Public Module taostring
         Dim k As Integer
         k = LenB(t1)
         If t1.IndexOf(sep) < 0 Then
-            If k > chrn Then
-                ' When there is no sep, a space is tried as the separator instead.
+            If k > chrn AndAlso t1.IndexOf(" ") >= 0 Then
+                ' When there is no sep but a space, the space is tried as the separator instead.
                 t1 = TextFormatting(txt, chrn, " ", topspn)
             End If
             result = t1
