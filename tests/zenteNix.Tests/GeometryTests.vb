@@ -142,4 +142,10 @@ Public Class GeometryTests
     Public Sub TextFormatting_NoSeparatorNoSpace()
         Assert.Equal("abcdefghij", taostring.TextFormatting("abcdefghij", 4, ",", 0))
     End Sub
+
+    ' 1文字の区切り "+" : 最後の "+" の前が長すぎると、その前の "+" で折り返す
+    <Fact>
+    Public Sub TextFormatting_OneCharCutSep()
+        Assert.Equal("aaaa" & vbCrLf & "+bbbb+cc=5", taostring.TextFormatting("aaaa+bbbb+cc=5", "=", 6, "+", 0, False))
+    End Sub
 End Class

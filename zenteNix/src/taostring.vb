@@ -198,7 +198,7 @@ Public Module taostring
                 n0 = t1.Length
             Else
                 ' The piece is too long, so the next search starts left of this cutsep.
-                n0 = n
+                n0 = n - 1
             End If
         Loop
     End Function
