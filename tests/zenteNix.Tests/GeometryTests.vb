@@ -77,11 +77,75 @@ Public Class GeometryTests
         Assert.Equal(18.0F, sum, 3)
     End Sub
 
+    ' 楕円と直線: 円 r=5 に (3,4) で接する 3x+4y=25、中心を y に 10 ずらすと接点も (3,14)
+    <Fact>
+    Public Sub LineEllipseCross_TangentAndCentreOffset()
+        Dim cp() As PointF = Nothing
+        Assert.Equal(1, LineEllipseCrossPoint(P(3, 4), P(7, 1), P(0, 0), 5, 5, cp))
+        Assert.Equal(P(3, 4), cp(0))
+        Assert.Equal(1, LineEllipseCrossPoint(P(3, 14), P(7, 11), P(0, 10), 5, 5, cp))
+        Assert.Equal(P(3, 14), cp(0))
+        ' y = x + 5 は中心 (0,10) の円と (5,10)・(0,5) で交わる
+        Assert.Equal(2, LineEllipseCrossPoint(P(0, 5), P(10, 15), P(0, 10), 5, 5, cp))
+        Assert.Equal({P(5, 10), P(0, 5)}, cp)
+    End Sub
+
+    ' 中心を通る斜めの線: (0,0)-(3,4) は r=5 の円と (3,4)・(-3,-4) で交わる
+    <Fact>
+    Public Sub LineEllipseCross_LineThroughCentre()
+        Dim cp() As PointF = Nothing
+        Assert.Equal(2, LineEllipseCrossPoint(P(0, 0), P(3, 4), P(0, 0), 5, 5, cp))
+        Assert.Equal(4.0F, cp(0).Y, 3)
+        Assert.Equal(-4.0F, cp(1).Y, 3)
+    End Sub
+
+    ' 10x10 の正方形から右半分を引くと左半分 5x10 が残る
+    <Fact>
+    Public Sub PolyRest_SquareMinusRightHalf()
+        Dim sq() As PointF = {P(10, 10), P(20, 10), P(20, 20), P(10, 20), P(10, 10)}
+        Dim half() As PointF = {P(15, 10), P(20, 10), P(20, 20), P(15, 20), P(15, 10)}
+        Assert.Equal(50.0F, PolyArea(PolyRest(sq, half)), 3)
+    End Sub
+
     ' メッセージボックスのフォームはリソース（画像・アイコン）を読み込んで作られる
     <Fact>
     Public Sub MessageBoxFormLoadsResources()
         Using f As New frmtaomsgbox
             Assert.NotNull(f.Icon)
         End Using
+    End Sub
+
+    ' ボタン名は7つまで: 6番目は Retry、7番目は Ignore を返す（タイマーで最後のボタンを押す）
+    <Fact>
+    Public Sub MessageBoxSixAndSevenButtons()
+        Dim last As String = ""
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               For Each f As frmtaomsgbox In System.Windows.Forms.Application.OpenForms.OfType(Of frmtaomsgbox).ToArray
+                                   Dim b() As System.Windows.Forms.Control = f.Controls.Find(last, True)
+                                   If b.Length > 0 Then CType(b(0), System.Windows.Forms.Button).PerformClick() Else f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            last = "Button7"
+            Assert.Equal(System.Windows.Forms.DialogResult.Ignore, taomsg.InformationMsgShow("m", "c", {"1", "2", "3", "4", "5", "6", "7"}))
+            last = "Button6"
+            Assert.Equal(System.Windows.Forms.DialogResult.Retry, taomsg.InformationMsgShow("m", "c", {"1", "2", "3", "4", "5", "6"}, Nothing))
+        Finally
+            t.Stop()
+        End Try
+    End Sub
+
+    ' 区切りも空白もない長い文字列はそのまま返る
+    <Fact>
+    Public Sub TextFormatting_NoSeparatorNoSpace()
+        Assert.Equal("abcdefghij", taostring.TextFormatting("abcdefghij", 4, ",", 0))
+    End Sub
+
+    ' 1文字の区切り "+" : 最後の "+" の前が長すぎると、その前の "+" で折り返す
+    <Fact>
+    Public Sub TextFormatting_OneCharCutSep()
+        Assert.Equal("aaaa" & vbCrLf & "+bbbb+cc=5", taostring.TextFormatting("aaaa+bbbb+cc=5", "=", 6, "+", 0, False))
     End Sub
 End Class
