@@ -537,7 +537,7 @@ Public Module taowind
         If group.Length <= 1 Then Exit Sub
         Dim idx As Integer
         For idx = 0 To group.Length - 1
-            GroupLevelCheck(kaiindex, idx)
+            GroupLevelCheck(kaiindex, group(idx))
         Next
 
     End Sub
@@ -561,8 +561,6 @@ Public Module taowind
                     yzz = inden + g_yanemen(kaiindex, index).Z(idx)
                     GroupLevelCheck(g_yanemen.GetLength(1) - 1, kaiindex, group, ypos, yzz)
                 Next
-            Else
-                Exit Sub
             End If
         Next
     End Sub

@@ -118,6 +118,43 @@ Public Class RoofTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' the group level check (風圧力 and 立面図 run it first) on the sample's 3F hip roof in two
+    ''' groups, the seismic roof given a group-2 piece beside it: the south face and the east hip in
+    ''' group 2, the north face and the west hip in group 1, each hip's heights raised 0.1. Each hip's
+    ''' corners shared with the face before it come back to that face's heights (eave 0, ridge 1.274)
+    ''' in both groups.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupLevelCheckLevelsEachGroupWhenTheFirstFaceIsOfAnother()
+        Dim y = TwoRoofGroupsOn3F()
+        For i As Integer = 0 To 3
+            y(1, i).F = If(i < 2, 2, 1)
+        Next
+        y(1, 1).Z = y(1, 1).Z.Select(Function(z) z + 0.1!).ToArray
+        y(1, 3).Z = y(1, 3).Z.Select(Function(z) z + 0.1!).ToArray
+        DORLENEX.taowind.GroupLevelCheck()
+        Assert.Equal({0, 1.274}, {Height(y(1, 1), 10.465!, 2.275!), Height(y(1, 1), 7.28!, 5.46!)})
+        Assert.Equal({0, 1.274}, {Height(y(1, 3), 2.275!, 8.645!), Height(y(1, 3), 5.46!, 5.46!)})
+    End Sub
+
+    ''' <summary>the sample's 3F roof planes (屋根面作成, group 1), and a group-2 piece of seismic roof beside the 3F one</summary>
+    Private Shared Function TwoRoofGroupsOn3F() As DORLENEX.taowood4.TaoPolyLoad(,)
+        CalcTests.OpenSample()
+        CalcTests.MakeRoofPlanes()
+        Dim piece As DORLENEX.taowood4.TaoRectMember = DORLENEX.taowood4.g_eyane(1, 0)
+        piece.Pos1.X += 10
+        piece.Pos2.X += 10
+        piece.C = 2
+        DORLENEX.taowood4.TaoRectMemberAdd(DORLENEX.taowood4.TaoMember.EYANE, 3, piece)
+        Return DORLENEX.taowood4.g_yanemen
+    End Function
+
+    ''' <summary>a roof plane's height Z at its corner (x, y)</summary>
+    Private Shared Function Height(face As DORLENEX.taowood4.TaoPolyLoad, x As Single, y As Single) As Double
+        Return Math.Round(face.Z(Array.FindIndex(face.pos, Function(p) Math.Abs(p.X - x) + Math.Abs(p.Y - y) < 0.001)), 3)
+    End Function
+
     ''' <summary>軸間 on X1–X2 and Y1–Y2 of the sample (1.82 each), then the saved form (XMODULE/YMODULE) read back: the same axes</summary>
     <Fact>
     Public Sub WidenedSpansReadBackFromTheirSavedForm()
