@@ -542,8 +542,8 @@ Public Module taowind
 
     End Sub
     ''' <summary>
-    ''' Copies the level (C + Z) of each vertex of a matching plane to every plane of the same group
-    ''' that shares that vertex.
+    ''' Copies the height Z of each vertex of a matching plane (Z already holds the eave level C) to
+    ''' every plane of the same group that shares that vertex.
     ''' </summary>
     Private Sub GroupLevelCheck(ByVal kaiindex As Integer, ByVal groupno As Integer)
         Dim group As Integer
@@ -558,15 +558,15 @@ Public Module taowind
                 inden = g_yanemen(kaiindex, index).C
                 For idx = 0 To g_yanemen(kaiindex, index).pos.Length - 1
                     ypos = g_yanemen(kaiindex, index).pos(idx)
-                    yzz = inden + g_yanemen(kaiindex, index).Z(idx)
+                    yzz = g_yanemen(kaiindex, index).Z(idx)
                     GroupLevelCheck(g_yanemen.GetLength(1) - 1, kaiindex, group, ypos, yzz)
                 Next
             End If
         Next
     End Sub
     ''' <summary>
-    ''' Only vertices at exactly the same position (distance 0) are matched. Example: level1 3000, C
-    ''' 2800, Z 150 gives levelsa 50, so Z becomes 200 and C + Z = 3000. This writes into g_yanemen
+    ''' Only vertices at exactly the same position (distance 0) are matched. Example: level1 3000 and
+    ''' Z 2950 give levelsa 50, so Z becomes 3000, whatever the plane's C. This writes into g_yanemen
     ''' directly.
     ''' </summary>
     Private Sub GroupLevelCheck(ByVal n As Integer, ByVal kaiindex As Integer, ByVal group As Integer, ByVal pos1 As PointF, ByVal level1 As Single)
@@ -583,7 +583,7 @@ Public Module taowind
                 thislev = g_yanemen(kaiindex, index2).Z
                 For idx = 0 To thispos.Length - 1
                     If PointPointLength(pos1, thispos(idx)) = 0 Then
-                        levelsa = level1 - (thislev(idx) + thisin)
+                        levelsa = level1 - thislev(idx)
                         If levelsa <> 0 Then
                             g_yanemen(kaiindex, index2).Z(idx) += levelsa
                         End If

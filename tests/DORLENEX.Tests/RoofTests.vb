@@ -138,6 +138,20 @@ Public Class RoofTests
         Assert.Equal({0, 1.274}, {Height(y(1, 3), 2.275!, 8.645!), Height(y(1, 3), 5.46!, 5.46!)})
     End Sub
 
+    ''' <summary>
+    ''' the same check with one face of a group on another eave level: the sample's 3F east hip
+    ''' raised 0.1 as 屋根面レベル moves a face (its eave level C and every height Z up 0.1, Z holding
+    ''' C). Its corners shared with the south face come back to that face's heights, eave 0 and ridge
+    ''' 1.274, not 0.1 below them.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupLevelCheckMatchesHeightsOfFacesOnOtherEaveLevels()
+        Dim y = TwoRoofGroupsOn3F()
+        DORLENEX.taowood4.YanemenLevelChange(1, 1, 0.1!)
+        DORLENEX.taowind.GroupLevelCheck()
+        Assert.Equal({0, 1.274}, {Height(y(1, 1), 10.465!, 2.275!), Height(y(1, 1), 7.28!, 5.46!)})
+    End Sub
+
     ''' <summary>the sample's 3F roof planes (屋根面作成, group 1), and a group-2 piece of seismic roof beside the 3F one</summary>
     Private Shared Function TwoRoofGroupsOn3F() As DORLENEX.taowood4.TaoPolyLoad(,)
         CalcTests.OpenSample()
