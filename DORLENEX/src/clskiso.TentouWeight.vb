@@ -762,10 +762,11 @@ Partial Public Class clskiso
                 ty = TableLineCheck(ty, tabletop, clmw, dpit, tn)
 
                 ' A zero from TableLineCheck is treated as a fresh page, so the header is repeated
-                ' before the next row.
+                ' before the next row, which then sits below it as the first row does on the first page.
                 If ty = 0.0F Then
                     'タイトル行
-                    ty = TableTitleOut(ty, tabletitle, clmw, "FG", clmh)
+                    tabletop = ty
+                    ty = TableTitleOut(ty, tabletitle, clmw, "FG", clmh) + clmh
                 End If
             End If
 
@@ -834,7 +835,7 @@ Partial Public Class clskiso
         Next
 
 
-        If y > g_print.tao_PrintableHeight Then
+        If y >= g_print.tao_PrintableHeight Then
             y = g_print.tao_PrintableHeight
             x = g_print.tao_PrintableWidth
             g_print.TAO_Line(0.0F, y, x, y, taoPenMode.taoPset, taoLineStyle.taoStDot)

@@ -166,6 +166,26 @@ Public Class KisoTests
     End Sub
 
     ''' <summary>
+    ''' 基礎の重量と重心 of the sample with 40 more footing beams (0.91 m each, on X4 to X5 at Y 3.0,
+    ''' 3.1, ...): the weight table of 44 rows runs past the foot of the first page, and goes on
+    ''' on the next page under its header printed again.
+    ''' </summary>
+    <Fact>
+    Public Sub FoundationWeightTableLongerThanAPageGoesOnOnTheNextPage()
+        Using frm As frmkiso = OpenKiso(1)
+            For k As Integer = 0 To 39
+                Dim y As Single = 3.0F + k * 0.1F
+                taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(4.55F, y), New PointF(5.46F, y), {150, 400}))
+            Next
+            frm.KisoCalc()
+            Assert.Equal(44, taowood4.g_appdata.g_clskiso.NunoDataCount)
+            frm.cmdKisoWeight.PerformClick()
+            Dim pages = taowood4print.g_print.Pages
+            Assert.Equal(2, pages.Where(Function(p) p.Contains("重量 W")).Count)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The foundation prints wrap a column-load formula at " + " (taostring.StringCut) to the
     ''' line length: a formula of three or more lines keeps every term, in order.
     ''' </summary>
