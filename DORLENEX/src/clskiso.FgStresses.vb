@@ -118,6 +118,8 @@ Partial Public Class clskiso
         barindex = CInt(flist.Item(0))
         If barindex >= 0 Then
             barshear = m_shearbar(barindex).Name
+        Else
+            barshear = ""
         End If
 
         ' barname(0) is the bar for momint, barname(1) the bar for mointot, and barname(2) the
@@ -167,13 +169,13 @@ Partial Public Class clskiso
         tau = q / (gb * daa)
         ans += "　 τ = " & q.ToString & " / ( " & gb.ToString
         ans += " * " & daa.ToString("0.00") & " ) = " & tau.ToString("0.00")
-        ' Only a strict pass sets barindex, to 0; otherwise the ByRef value from the caller is
-        ' left as it was.
+        ' A strict pass sets barindex to 0, and a failure to -1 (no shear bar).
         If tau < fs Then
             ans += " < " & fs.ToString("0.00") & " N/cm^2　OK　"
             barindex = 0
         Else
             ans += " > " & fs.ToString("0.00") & " N/cm^2"
+            barindex = -1
         End If
 
         Return ans

@@ -166,6 +166,22 @@ Public Class KisoTests
     End Sub
 
     ''' <summary>
+    ''' Footing beam FG1 of the sample (150 x 760, 曲げせい 760, its moments) with a long-term shear of
+    ''' 60 kN: τ = 60000 / (15 × 60.38) = 66.26 > 60 N/cm², so no stirrup is named on that line nor
+    ''' in the beam's あばら筋, though the short-term shear (18.289 kN) passes with D10@300.
+    ''' </summary>
+    <Fact>
+    Public Sub FailedLongTermShearNamesNoStirrup()
+        CalcTests.OpenSample()
+        Dim bars() As String = Nothing
+        Dim ans As String = taowood4.g_appdata.g_clskiso.FgVtCalc({150, 760, 760, 3.387, 3.387, 11.562, 11.562, 60, 18.289}, bars)
+        Dim lines() As String = Split(ans, vbCrLf)
+        Assert.EndsWith(" > 60.00 N/cm^2　", lines(Array.FindIndex(lines, Function(t) t.StartsWith("長期せん断力")) + 2))
+        Assert.EndsWith("OK　　D10@300", lines(Array.FindIndex(lines, Function(t) t.StartsWith("短期せん断力")) + 2))
+        Assert.Equal("", bars(2))
+    End Sub
+
+    ''' <summary>
     ''' 基礎の重量と重心 of the sample with 40 more footing beams (0.91 m each, on X4 to X5 at Y 3.0,
     ''' 3.1, ...): the weight table of 44 rows runs past the foot of the first page, and goes on
     ''' on the next page under its header printed again.
