@@ -96,7 +96,11 @@ Partial Public Class clskiso : Implements System.IDisposable
                 End If
             End If
         Next
+        Dim found() As PointF = CType(cross.Clone(), PointF())
         PointFSort(cross)                                               '交点座標の並べ替え
+        ' glist follows its crossing point to the sorted place (equal points take the same key).
+        Dim sorted() As PointF = cross
+        Array.Sort(Array.ConvertAll(found, Function(p) Array.IndexOf(sorted, p)), glist)
         'スパンを求める
         ReDim slist(spanpos - 2)
         For l As Integer = 0 To spanpos - 2

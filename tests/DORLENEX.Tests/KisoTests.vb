@@ -182,6 +182,24 @@ Public Class KisoTests
     End Sub
 
     ''' <summary>
+    ''' Crossing beams of the beam on Y1 (2.73 → 10.01) after a footing beam is added on X = 6.37
+    ''' (Y1 to Y7, stored after the four perimeter beams): the crossings come sorted along Y1, each
+    ''' with its own beam (0 at X 2.73, 4 at X 6.37, 1 at X 10.01), spans 3.64 and 3.64.
+    ''' </summary>
+    <Fact>
+    Public Sub CrossingBeamsListedInTheirOrderAlongTheBeam()
+        CalcTests.OpenSample()
+        taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(6.37F, 2.73F), New PointF(6.37F, 8.19F), {150, 400}))
+        Dim glist() As Integer = Nothing
+        Dim cross() As PointF = Nothing
+        Dim span() As Single = taowood4.g_appdata.g_clskiso.NejiriSpan(2, glist, cross)
+        Assert.Equal({New PointF(2.73F, 2.73F), New PointF(6.37F, 2.73F), New PointF(10.01F, 2.73F)}, cross)
+        Assert.Equal({0, 4, 1}, glist)
+        Assert.Equal(3.64F, span(0), 3)
+        Assert.Equal(3.64F, span(1), 3)
+    End Sub
+
+    ''' <summary>
     ''' 基礎の重量と重心 of the sample with 40 more footing beams (0.91 m each, on X4 to X5 at Y 3.0,
     ''' 3.1, ...): the weight table of 44 rows runs past the foot of the first page, and goes on
     ''' on the next page under its header printed again.
