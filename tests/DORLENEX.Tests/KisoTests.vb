@@ -166,6 +166,60 @@ Public Class KisoTests
     End Sub
 
     ''' <summary>
+    ''' Footing beam FG1 of the sample (150 x 760, 曲げせい 760, its moments) with a long-term shear of
+    ''' 60 kN: τ = 60000 / (15 × 60.38) = 66.26 > 60 N/cm², so no stirrup is named on that line nor
+    ''' in the beam's あばら筋, though the short-term shear (18.289 kN) passes with D10@300.
+    ''' </summary>
+    <Fact>
+    Public Sub FailedLongTermShearNamesNoStirrup()
+        CalcTests.OpenSample()
+        Dim bars() As String = Nothing
+        Dim ans As String = taowood4.g_appdata.g_clskiso.FgVtCalc({150, 760, 760, 3.387, 3.387, 11.562, 11.562, 60, 18.289}, bars)
+        Dim lines() As String = Split(ans, vbCrLf)
+        Assert.EndsWith(" > 60.00 N/cm^2　", lines(Array.FindIndex(lines, Function(t) t.StartsWith("長期せん断力")) + 2))
+        Assert.EndsWith("OK　　D10@300", lines(Array.FindIndex(lines, Function(t) t.StartsWith("短期せん断力")) + 2))
+        Assert.Equal("", bars(2))
+    End Sub
+
+    ''' <summary>
+    ''' Crossing beams of the beam on Y1 (2.73 → 10.01) after a footing beam is added on X = 6.37
+    ''' (Y1 to Y7, stored after the four perimeter beams): the crossings come sorted along Y1, each
+    ''' with its own beam (0 at X 2.73, 4 at X 6.37, 1 at X 10.01), spans 3.64 and 3.64.
+    ''' </summary>
+    <Fact>
+    Public Sub CrossingBeamsListedInTheirOrderAlongTheBeam()
+        CalcTests.OpenSample()
+        taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(6.37F, 2.73F), New PointF(6.37F, 8.19F), {150, 400}))
+        Dim glist() As Integer = Nothing
+        Dim cross() As PointF = Nothing
+        Dim span() As Single = taowood4.g_appdata.g_clskiso.NejiriSpan(2, glist, cross)
+        Assert.Equal({New PointF(2.73F, 2.73F), New PointF(6.37F, 2.73F), New PointF(10.01F, 2.73F)}, cross)
+        Assert.Equal({0, 4, 1}, glist)
+        Assert.Equal(3.64F, span(0), 3)
+        Assert.Equal(3.64F, span(1), 3)
+    End Sub
+
+    ''' <summary>
+    ''' 基礎の重量と重心 of the sample with 40 more footing beams (0.91 m each, on X4 to X5 at Y 3.0,
+    ''' 3.1, ...): the weight table of 44 rows runs past the foot of the first page, and goes on
+    ''' on the next page under its header printed again.
+    ''' </summary>
+    <Fact>
+    Public Sub FoundationWeightTableLongerThanAPageGoesOnOnTheNextPage()
+        Using frm As frmkiso = OpenKiso(1)
+            For k As Integer = 0 To 39
+                Dim y As Single = 3.0F + k * 0.1F
+                taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(4.55F, y), New PointF(5.46F, y), {150, 400}))
+            Next
+            frm.KisoCalc()
+            Assert.Equal(44, taowood4.g_appdata.g_clskiso.NunoDataCount)
+            frm.cmdKisoWeight.PerformClick()
+            Dim pages = taowood4print.g_print.Pages
+            Assert.Equal(2, pages.Where(Function(p) p.Contains("重量 W")).Count)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The foundation prints wrap a column-load formula at " + " (taostring.StringCut) to the
     ''' line length: a formula of three or more lines keeps every term, in order.
     ''' </summary>
