@@ -1135,11 +1135,7 @@ Public Class clshorizoncalc
         ' Both directions return the pos1-side capacity first, as KukanDepth returns the depths.
         ' KukanQa hands this array to AnsKukanQa unchanged, so qa1/qa2 in DetailData follow this
         ' order.
-        If xy = XYHoukou.XHoukou Then
-            retvalue = New Single() {qa1, qa2}
-        Else
-            retvalue = New Single() {qa1, qa2}
-        End If
+        retvalue = New Single() {qa1, qa2}
         Return retvalue
 
     End Function

@@ -547,7 +547,6 @@ Public Module taowind
     ''' </summary>
     Private Sub GroupLevelCheck(ByVal kaiindex As Integer, ByVal groupno As Integer)
         Dim group As Integer
-        Dim inden As Single
         Dim index As Integer
         Dim ypos As PointF
         Dim yzz As Single
@@ -555,7 +554,6 @@ Public Module taowind
             If g_yanemen(kaiindex, index).Area = 0 Then Exit For
             group = CInt(g_yanemen(kaiindex, index).F)
             If group = groupno Then
-                inden = g_yanemen(kaiindex, index).C
                 For idx = 0 To g_yanemen(kaiindex, index).pos.Length - 1
                     ypos = g_yanemen(kaiindex, index).pos(idx)
                     yzz = g_yanemen(kaiindex, index).Z(idx)
@@ -570,7 +568,6 @@ Public Module taowind
     ''' directly.
     ''' </summary>
     Private Sub GroupLevelCheck(ByVal n As Integer, ByVal kaiindex As Integer, ByVal group As Integer, ByVal pos1 As PointF, ByVal level1 As Single)
-        Dim thisin As Single
         Dim thispos() As PointF
         Dim thislev() As Single
         Dim index2 As Integer
@@ -578,7 +575,6 @@ Public Module taowind
         For index2 = 0 To n
             If g_yanemen(kaiindex, index2).Area = 0 Then Exit Sub
             If g_yanemen(kaiindex, index2).F = group Then
-                thisin = g_yanemen(kaiindex, index2).C
                 thispos = g_yanemen(kaiindex, index2).pos
                 thislev = g_yanemen(kaiindex, index2).Z
                 For idx = 0 To thispos.Length - 1
