@@ -195,15 +195,15 @@ Public Module taowind
         Next
     End Sub
     ''' <summary>
-    ''' Counts floors 2..top that hold any EYANE or EYANE3 piece and compares that with the
-    ''' non-empty outlines of the last build. It is true only when each such floor produced an
-    ''' outline.
+    ''' Counts floors 2 up to the roof above the top storey that hold any EYANE or EYANE3 piece
+    ''' and compares that with the non-empty outlines of the last build. It is true only when each
+    ''' such floor produced an outline.
     ''' </summary>
     Friend ReadOnly Property YaneOutLineEnabled() As Boolean
         Get
             Dim checkcount As Integer = 0
             Dim kai As Integer
-            For kai = 2 To g_totalkaisuu
+            For kai = 2 To g_totalkaisuu + 1
                 If TaoMemberKaiCount(TaoMember.EYANE, kai) > 0 Then
                     checkcount += 1
                 Else

@@ -152,6 +152,17 @@ Public Class RoofTests
         Assert.Equal({0, 1.274}, {Height(y(1, 1), 10.465!, 2.275!), Height(y(1, 1), 7.28!, 5.46!)})
     End Sub
 
+    ''' <summary>
+    ''' the seismic roof outlines of the sample (2 storeys, seismic roof on 2F and on 3F above the top
+    ''' storey): both floors hold seismic roof and both give an outline, so the check is true
+    ''' </summary>
+    <Fact>
+    Public Sub RoofOutlineCheckCountsTheRoofAboveTheTopStorey()
+        CalcTests.OpenSample()
+        DORLENEX.taowind.MakeYaneOutLine()
+        Assert.True(DORLENEX.taowind.YaneOutLineEnabled)
+    End Sub
+
     ''' <summary>the sample's 3F roof planes (屋根面作成, group 1), and a group-2 piece of seismic roof beside the 3F one</summary>
     Private Shared Function TwoRoofGroupsOn3F() As DORLENEX.taowood4.TaoPolyLoad(,)
         CalcTests.OpenSample()
