@@ -148,4 +148,15 @@ Public Class GeometryTests
     Public Sub TextFormatting_OneCharCutSep()
         Assert.Equal("aaaa" & vbCrLf & "+bbbb+cc=5", taostring.TextFormatting("aaaa+bbbb+cc=5", "=", 6, "+", 0, False))
     End Sub
+
+    ' 23 点のうち最後の点（添字 22）だけが領域内: ビット値 2^22 の 1000 倍が返る
+    <Fact>
+    Public Sub AreaPoint_LateIndexInside()
+        Dim po(22) As PointF
+        For i As Integer = 0 To 21
+            po(i) = P(50, 50)
+        Next
+        po(22) = P(5, 5)
+        Assert.Equal(4194304000L, AreaPoint(P(0, 0), P(10, 10), po, True))
+    End Sub
 End Class

@@ -12,7 +12,7 @@ Partial Public Module taogrfx
     '    '{1-1-1}------------------------------------
 
     Public Function AreaPoint(ByVal Pos1 As PointF, ByVal Pos2 As PointF,
-                              ByVal Po As PointF(), ByVal OnLine As Boolean) As Integer
+                              ByVal Po As PointF(), ByVal OnLine As Boolean) As Long
         '  返り値  -1         すべてが領域の中にいる
         '           0         すべてが領域の外にいる
         '         それ以外    領域内の点のビット値を1000倍した値
@@ -31,10 +31,9 @@ Partial Public Module taogrfx
         Dim i As Integer
         ' Each inside point sets bit i, and the mask is returned times 1000 unless every point is
         ' inside. For three points with indices 0 and 2 inside, the mask is 1 + 4 = 5, returned as
-        ' 5000. None inside gives 0. An empty array counts as all inside and returns -1. The
-        ' product is guaranteed to fit in Integer only while no index above 20 is inside, since
-        ' 2,097,151 x 1000 is just under Integer.MaxValue.
-        Dim in_pointer As Integer = 0
+        ' 5000. None inside gives 0. An empty array counts as all inside and returns -1. The mask
+        ' and the product are Long, so they fit while no index above 52 is inside.
+        Dim in_pointer As Long = 0
         Dim in_count As Integer = 0
         For i = 0 To Po.Length - 1
             'i 番目の点が領域のどこにあるかを計測する
