@@ -159,4 +159,17 @@ Public Class GeometryTests
         po(22) = P(5, 5)
         Assert.Equal(4194304000L, AreaPoint(P(0, 0), P(10, 10), po, True))
     End Sub
+
+    ' 区切り "+" がない長い左辺はそのまま、最初の項が行より長いときはその項の後で折り返す
+    <Fact>
+    Public Sub TextFormatting_NoCutSepLeftOfBreak()
+        Assert.Equal("aaaaaaaaaa=5", taostring.TextFormatting("aaaaaaaaaa=5", "=", 6, "+", 0, False))
+        Assert.Equal("aaaaaaaa" & vbCrLf & "+bb=5", taostring.TextFormatting("aaaaaaaa+bb=5", "=", 6, "+", 0, False))
+    End Sub
+
+    ' 途中の項 "+bbbbbbbbbb" が行より長い: その項だけで1行になり、次の "+" で折り返す
+    <Fact>
+    Public Sub TextFormatting_MiddleTermLongerThanLine()
+        Assert.Equal("aa" & vbCrLf & "+bbbbbbbbbb" & vbCrLf & "+cc=5", taostring.TextFormatting("aa+bbbbbbbbbb+cc=5", "=", 6, "+", 0, False))
+    End Sub
 End Class

@@ -172,11 +172,16 @@ Public Module taostring
         t1 = lstr
         Do
             ' Searches backwards from n0 for cutsep. The break keeps cutsep at the start of the
-            ' next line.
+            ' next line. When no cutsep lies after the start and left of n0, the first term is
+            ' longer than a line: it takes the line whole and the break is at the next cutsep, or,
+            ' with none after it, the rest of t1 (padded as a last line is) and rstr end the text.
             n = t1.LastIndexOf(cutsep, n0)
+            If n <= 0 Then n = t1.IndexOf(cutsep, 1)
+            If n < 0 Then Return result & If(lastajdust, LeftAdjust(t1, chrn), t1) & rstr
             lstr = t1.Substring(0, n)
-            ' The limit for a line is chrn plus the byte length of the part from sep onward.
-            If lstr.Length < chrn + n1 Then
+            ' The limit for a line is chrn plus the byte length of the part from sep onward. A
+            ' break found right of n0 is the one after an over-long first term and is taken.
+            If lstr.Length < chrn + n1 OrElse n > n0 Then
                 result &= lstr
                 Dim rstr2 As String = t1.Substring(n)
                 ' If the remainder plus the indent fits, it becomes the last line and rstr follows
