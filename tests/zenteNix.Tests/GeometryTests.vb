@@ -172,4 +172,10 @@ Public Class GeometryTests
     Public Sub TextFormatting_MiddleTermLongerThanLine()
         Assert.Equal("aa" & vbCrLf & "+bbbbbbbbbb" & vbCrLf & "+cc=5", taostring.TextFormatting("aa+bbbbbbbbbb+cc=5", "=", 6, "+", 0, False))
     End Sub
+
+    ' 左部分が chrn バイトを超える: chrn バイトで切り、残りは次の行へ（文字は落ちない）
+    <Fact>
+    Public Sub TextFormattingWidth_CutKeepsNextChar()
+        Assert.Equal("abcde" & vbCrLf & "fgh,1", taostring.TextFormatting("abcdefgh,1", 5, ",", 0))
+    End Sub
 End Class

@@ -241,7 +241,7 @@ Public Module taostring
             ' Here chrn is used as a character count for Substring, while k is in bytes.
             rstr = lstr.Substring(0, chrn)
             rstr &= vbCrLf
-            lstr = lstr.Substring(chrn + 1)
+            lstr = lstr.Substring(chrn)
             k = LenB(pstr & lstr)
             ' The wrapped tail is kept only when, together with the indent, it is shorter than
             ' chrn bytes.
