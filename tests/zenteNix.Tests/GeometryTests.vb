@@ -178,4 +178,10 @@ Public Class GeometryTests
     Public Sub TextFormattingWidth_CutKeepsNextChar()
         Assert.Equal("abcde" & vbCrLf & "fgh,1", taostring.TextFormatting("abcdefgh,1", 5, ",", 0))
     End Sub
+
+    ' 全角の左部分: 文字数は chrn 未満でもバイト数は超える、chrn バイトで切る
+    <Fact>
+    Public Sub TextFormattingWidth_FullWidthCutByBytes()
+        Assert.Equal("あい" & vbCrLf & "う,1", taostring.TextFormatting("あいう,1", 4, ",", 0))
+    End Sub
 End Class

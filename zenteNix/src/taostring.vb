@@ -238,10 +238,9 @@ Public Module taostring
         If k < chrn Then
             lstr = LeftAdjust(lstr, chrn)
         ElseIf k > chrn Then
-            ' Here chrn is used as a character count for Substring, while k is in bytes.
-            rstr = lstr.Substring(0, chrn)
+            ' The first line takes at most chrn bytes, as k counts them, and lstr keeps the rest.
+            rstr = StringLenBCut(lstr, chrn)
             rstr &= vbCrLf
-            lstr = lstr.Substring(chrn)
             k = LenB(pstr & lstr)
             ' The wrapped tail is kept only when, together with the indent, it is shorter than
             ' chrn bytes.
