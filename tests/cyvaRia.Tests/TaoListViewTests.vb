@@ -81,4 +81,24 @@ Public Class TaoListViewTests
         Assert.Equal({"A,3", "B,1", "C,2"}, tv.GetItemDataes())
     End Sub
 
+    <Fact>
+    Public Sub InsertEditSortWithoutUndoListRaiseTheirRecords()
+        Dim tv As New TaoListView
+        tv.TaoDataSet({"No.", "名前", "値"}, {"l", "t", "s"}, {4, 10, 6}, {"A,3", "B,1", "C,2"})
+        Dim raised As String = Nothing
+        AddHandler tv.UndoRedoData, Sub(s, e) raised = e
+        tv.DataInsert("D,4", 1)
+        Assert.StartsWith("tvinsert", raised)
+        Assert.Contains("D,4", raised)
+        tv.DataEdit("B,9", 2)
+        Assert.StartsWith("tvedit", raised)
+        Assert.Contains("B,1", raised)
+        tv.SubItemDataEdit({0}, {2}, {"7"})
+        Assert.StartsWith("tvsubedit", raised)
+        Assert.Contains("A,3", raised)
+        tv.ListViewSort(2, ListViewItemComparer.ComparerMode.Single, SortOrder.Descending)
+        Assert.StartsWith("tvsort", raised)
+        Assert.Contains("A,7", raised)
+    End Sub
+
 End Class
