@@ -148,4 +148,40 @@ Public Class GeometryTests
     Public Sub TextFormatting_OneCharCutSep()
         Assert.Equal("aaaa" & vbCrLf & "+bbbb+cc=5", taostring.TextFormatting("aaaa+bbbb+cc=5", "=", 6, "+", 0, False))
     End Sub
+
+    ' 23 点のうち最後の点（添字 22）だけが領域内: ビット値 2^22 の 1000 倍が返る
+    <Fact>
+    Public Sub AreaPoint_LateIndexInside()
+        Dim po(22) As PointF
+        For i As Integer = 0 To 21
+            po(i) = P(50, 50)
+        Next
+        po(22) = P(5, 5)
+        Assert.Equal(4194304000L, AreaPoint(P(0, 0), P(10, 10), po, True))
+    End Sub
+
+    ' 区切り "+" がない長い左辺はそのまま、最初の項が行より長いときはその項の後で折り返す
+    <Fact>
+    Public Sub TextFormatting_NoCutSepLeftOfBreak()
+        Assert.Equal("aaaaaaaaaa=5", taostring.TextFormatting("aaaaaaaaaa=5", "=", 6, "+", 0, False))
+        Assert.Equal("aaaaaaaa" & vbCrLf & "+bb=5", taostring.TextFormatting("aaaaaaaa+bb=5", "=", 6, "+", 0, False))
+    End Sub
+
+    ' 途中の項 "+bbbbbbbbbb" が行より長い: その項だけで1行になり、次の "+" で折り返す
+    <Fact>
+    Public Sub TextFormatting_MiddleTermLongerThanLine()
+        Assert.Equal("aa" & vbCrLf & "+bbbbbbbbbb" & vbCrLf & "+cc=5", taostring.TextFormatting("aa+bbbbbbbbbb+cc=5", "=", 6, "+", 0, False))
+    End Sub
+
+    ' 左部分が chrn バイトを超える: chrn バイトで切り、残りは次の行へ（文字は落ちない）
+    <Fact>
+    Public Sub TextFormattingWidth_CutKeepsNextChar()
+        Assert.Equal("abcde" & vbCrLf & "fgh,1", taostring.TextFormatting("abcdefgh,1", 5, ",", 0))
+    End Sub
+
+    ' 全角の左部分: 文字数は chrn 未満でもバイト数は超える、chrn バイトで切る
+    <Fact>
+    Public Sub TextFormattingWidth_FullWidthCutByBytes()
+        Assert.Equal("あい" & vbCrLf & "う,1", taostring.TextFormatting("あいう,1", 4, ",", 0))
+    End Sub
 End Class
