@@ -234,10 +234,10 @@ Public Class twwallload : Implements IDisposable
             ' A number above Count comes back negated, for example 7 with Count 5 gives -7.
             If siyouno > Count Then
                 Return -siyouno
-            ElseIf siyouno < 0 Then
+            ElseIf siyouno < 1 Then
                 Return 0
             End If
-            If FrameLoad(siyouno - 1) > 0 And JisinLoad(siyouno - 1) > 0 Then
+            If FrameLoad(siyouno) > 0 And JisinLoad(siyouno) > 0 Then
                 Return siyouno
             End If
             Return 0

@@ -434,4 +434,17 @@ Public Class CalcTests
         Assert.True(list.Add("外壁,700,600,,1"))
         Assert.Equal(2, list.Count)
     End Sub
+
+    ''' <summary>
+    ''' Wall finishes (仕上げ仕様, twwallload) as the plan and outline code asks for them (DamyData, KABE): the sample's
+    ''' number 1 (外壁 1200/1200) has its loads and comes back as 1; a second entry without loads, a dummy wall, comes
+    ''' back as 0.
+    ''' </summary>
+    <Fact>
+    Public Sub WallFinishNumberIsCheckedOnItsOwnLoads()
+        OpenSample()
+        Assert.True(taowood4.g_appdata.g_wallload.Add("仮想壁,0,0,,0"))
+        Assert.Equal(1, taowood4.DamyData(taowood4.TaoMember.KABE, 1))
+        Assert.Equal(0, taowood4.DamyData(taowood4.TaoMember.KABE, 2))
+    End Sub
 End Class
