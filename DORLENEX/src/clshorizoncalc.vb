@@ -2239,14 +2239,12 @@ Public Class clshorizoncalc
         Dim pj As Single
         Dim retstr As String
         span = ddata.span
-        ' pj is a load per unit length, used only for the cantilever cases. Wind takes windwei /
-        ' span. Quake takes jisinwei multiplied by gouseiarea / span.
+        ' pj is a load per unit length, used only for the cantilever cases: the span's whole
+        ' load, windwei or jisinwei, divided by the span.
         If spantype < 0 Then
             If loadtype = 0 Then
                 pj = ddata.jisinwei
-                Dim spn As Single = ddata.gouseiarea
-                spn /= span
-                pj *= spn
+                pj /= span
             Else
                 pj = ddata.windwei
                 pj /= span

@@ -447,4 +447,49 @@ Public Class CalcTests
         Assert.Equal(1, taowood4.DamyData(taowood4.TaoMember.KABE, 1))
         Assert.Equal(0, taowood4.DamyData(taowood4.TaoMember.KABE, 2))
     End Sub
+
+    ''' <summary>
+    ''' the sample with its 2F floor and the floor's diaphragm carried 0.91 past Y1 (a left cantilever span below
+    ''' Y1), 1F bearing walls 0.91 long added on the lines ys, and the detail report (Calc → 水平構面の検討 → 詳細計算)
+    ''' of 2F, X direction
+    ''' </summary>
+    Private Shared Function OverhangDiaphragmReport(ys As Single()) As String
+        OpenSample()
+        MakeRoofPlanes()
+        taowood4.g_eyuka(1, 0).Pos1.Y = 1.82F
+        taowood4.g_gousei(0, 0).Pos1.Y = 1.82F
+        Dim n As Integer = taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1)
+        taowooddata.TaoMemberPreserveDim(taowood4.TaoMember.EWALL, n + ys.Length)
+        For i As Integer = 0 To ys.Length - 1
+            Dim w As taowood4.TaoLoadMember = taowood4.g_ewall(0, 4)
+            w.Pos1 = New PointF(4.55F, ys(i))
+            w.Pos2 = New PointF(5.46F, ys(i))
+            taowood4.g_ewall(0, n + i) = w
+        Next
+        taoerrcheck.g_clserr = New clstaoError
+        taowood4.g_appdata.g_calchorizon = 0
+        Dim text As String = PrintText(taowood4print.Printtype.Horizon, "水平構面の検討")
+        text = text.Substring(text.IndexOf("2階　水平構面区分番号図　X方向"))
+        Return text.Substring(0, text.IndexOf("2階　水平構面区分番号図　Y方向"))
+    End Function
+
+    ''' <summary>the numbers of one row (label as printed, before the first "|") of a detail table</summary>
+    Private Shared Function RowValues(table As String, label As String) As Double()
+        Dim row As String = table.Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries).First(Function(l) l.StartsWith(label.PadRight(6) & "|"))
+        Return row.Substring(6).Split({"|"c, " "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(v) CDbl(v)).ToArray
+    End Function
+
+    ''' <summary>
+    ''' Horizontal diaphragm, detail method: the left cantilever span carries its whole quake load We as w = We / L,
+    ''' so its moment at the supported end is Me = -We·L/2, as the printed Me2 = Me1 + (Qe1 + Qe2)·L/2 gives with
+    ''' Qe1 = 0 and Qe2 = -We (and as the rough Moe' = We·L/2 has it).
+    ''' </summary>
+    <Fact>
+    Public Sub DiaphragmQuakeMomentOfLeftCantilever()
+        Dim text As String = OverhangDiaphragmReport({})
+        Dim span As Double = CDbl(Regex.Match(text, "L +\| +\(([\d.]+)\) +\|").Groups(1).Value)
+        Dim we As Double = RowValues(text, "We")(0)
+        Assert.Equal(-we, RowValues(text, "Qe")(1), 3)
+        Assert.Equal((-we * span / 2).ToString("0.000"), RowValues(text, "Me")(1).ToString("0.000"))
+    End Sub
 End Class
