@@ -2956,8 +2956,8 @@ Public Class clshorizoncalc
     End Structure
     ''' <summary>
     ''' The correction shear is the end moment M0 spread over the supported length. L sums spans
-    ''' si..ei and drops span 0 when slot 0 has no quake load. It also drops span ei when the
-    ''' closing slot ei+1 has none, and M0 then comes from span ei-1. Example: spans 1.0
+    ''' si..ei and, when si is 0, drops span 0 if slot 0 has no quake load. It also drops span ei
+    ''' when the closing slot ei+1 has none, and M0 then comes from span ei-1. Example: spans 1.0
     ''' (cantilever), 3.0 and 4.0 with an end M2 of 14.0 give L = 7.0 and a correction of 2.0 per
     ''' unit length.
     ''' </summary>
@@ -2973,7 +2973,7 @@ Public Class clshorizoncalc
                 For s As Integer = si To ei
                     L += m_Xdetail(kaiindex, s).span
                 Next
-                If m_Xdetail(kaiindex, 0).jisinP1 = 0 Then
+                If si = 0 AndAlso m_Xdetail(kaiindex, 0).jisinP1 = 0 Then
                     L -= m_Xdetail(kaiindex, 0).span
                 End If
                 If m_Xdetail(kaiindex, ei + 1).jisinP1 = 0 Then
@@ -2991,7 +2991,7 @@ Public Class clshorizoncalc
                 For s As Integer = si To ei
                     L += m_Ydetail(kaiindex, s).span
                 Next
-                If m_Ydetail(kaiindex, 0).jisinP1 = 0 Then
+                If si = 0 AndAlso m_Ydetail(kaiindex, 0).jisinP1 = 0 Then
                     L -= m_Ydetail(kaiindex, 0).span
                 End If
                 If m_Ydetail(kaiindex, ei + 1).jisinP1 = 0 Then

@@ -492,4 +492,26 @@ Public Class CalcTests
         Assert.Equal(-we, RowValues(text, "Qe")(1), 3)
         Assert.Equal((-we * span / 2).ToString("0.000"), RowValues(text, "Me")(1).ToString("0.000"))
     End Sub
+
+    ''' <summary>
+    ''' Horizontal diaphragm, detail method, seven spans (the left cantilever and six of 0.91 between 1F bearing
+    ''' walls): the second page's correction shear spreads the end moment M0 over that page's two supported spans,
+    ''' Qe' = Qe - M0 / ΣL with ΣL = 1.82, so that Me' comes to 0 at the right end.
+    ''' </summary>
+    <Fact>
+    Public Sub DiaphragmCorrectionShearOnSecondPageAfterLeftCantilever()
+        Dim text As String = OverhangDiaphragmReport({3.64F, 4.55F, 5.46F, 6.37F, 7.28F})
+        Dim tables As String() = Regex.Split(text, "(?m)^軸 ")
+        Assert.Equal(3, tables.Length)
+        Dim page2 As String = tables(2)
+        Dim spans As Double() = RowValues(page2, "L")
+        Dim m0 As Double = RowValues(page2, "Me").Last
+        Dim qe As Double() = RowValues(page2, "Qe")
+        Dim qe2 As Double() = RowValues(page2, "Qe'")
+        Assert.Equal(2, spans.Length)
+        For i As Integer = 0 To 3
+            Assert.Equal(qe(i) - m0 / spans.Sum, qe2(i), 2)
+        Next
+        Assert.Equal(0, RowValues(page2, "Me'").Last, 3)
+    End Sub
 End Class
