@@ -750,6 +750,9 @@ Public Class clstaocmq
             rsita = ploads(i).p   '荷重の大きさ
             l = ploads(i).a
             ra = PloadRa(rsita, span, l)
+            If SingleCompare(pos, l) = 1 Then
+                ra -= rsita
+            End If
             posvalue += ra
         Next
         Dim mloads() As MomentLoadPara = bd.mload

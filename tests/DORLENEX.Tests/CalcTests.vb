@@ -514,4 +514,18 @@ Public Class CalcTests
         Next
         Assert.Equal(0, RowValues(page2, "Me'").Last, 3)
     End Sub
+
+    ''' <summary>
+    ''' Simple beam (clstaocmq.SimpleBeamCalc, as the beam check runs it), span 10, w = 1 over the whole span and
+    ''' P = 4 at x = 2: Ra = 5 + 4 × 8 / 10 = 8.2, the shear 8.2 - x left of the load and 4.2 - x right of it, zero
+    ''' at x = 4.2 between the grid points 4 and 5: Mmax = 8.2 × 4.2 - 4.2² / 2 - 4 × 2.2 = 16.82.
+    ''' </summary>
+    <Fact>
+    Public Sub SimpleBeamMaximumMomentRightOfPointLoad()
+        Dim w() As clstaocmq.DistributedLoadPara = {New clstaocmq.DistributedLoadPara With {.w1 = 1, .w2 = 1, .a = 0, .b = 10}}
+        Dim p() As clstaocmq.PointLoadPara = {New clstaocmq.PointLoadPara With {.p = 4, .a = 2}}
+        Dim bd As clstaocmq.BeamData = New clstaocmq().SimpleBeamCalc(10, w, p)
+        Assert.InRange(bd.beamstress.shearzeropos, 4.1, 4.3)
+        Assert.InRange(bd.beamstress.momentmax, 16.8, 16.83)
+    End Sub
 End Class
