@@ -760,7 +760,7 @@ Public Class clstaocmq
         For i = 0 To devidenum
             'モーメント荷重
             rsita = mloads(i).m 'モーメント
-            ra = rsita / span
+            ra = -rsita / span
             posvalue += ra
         Next
 
@@ -845,9 +845,9 @@ Public Class clstaocmq
             rsita = mloads(i).m 'モーメント
             l = mloads(i).a     '位置
             '左支点と荷重位置  荷重位置と右支点
-            ra = rsita * pos / span
+            ra = -rsita * pos / span
             If SingleCompare(pos, l) = 1 Then
-                ra -= rsita
+                ra += rsita
             End If
             posvalue += ra
         Next

@@ -528,4 +528,23 @@ Public Class CalcTests
         Assert.InRange(bd.beamstress.shearzeropos, 4.1, 4.3)
         Assert.InRange(bd.beamstress.momentmax, 16.8, 16.83)
     End Sub
+
+    ''' <summary>
+    ''' Simple beam, span 10, w = 1 over the whole span and a moment load m = 5 at x = 8, which the grid values give
+    ''' as -m·x/10 left of it (10.0 at x = 4 and at x = 5): the shear 4.5 - x is zero at x = 4.5 and Mmax =
+    ''' 4.5 × 4.5 - 4.5² / 2 = 10.125.
+    ''' </summary>
+    <Fact>
+    Public Sub SimpleBeamMaximumMomentWithMomentLoad()
+        Dim bd As clstaocmq.BeamData
+        bd.Dimention()
+        bd.span = 10
+        bd.wload = {New clstaocmq.DistributedLoadPara With {.w1 = 1, .w2 = 1, .a = 0, .b = 10}}
+        bd.mload = {New clstaocmq.MomentLoadPara With {.m = 5, .a = 8}}
+        Dim cmq As New clstaocmq
+        cmq.SimpleBeamCalc(bd)
+        Assert.Equal(10.0, bd.beamstress.view(Array.IndexOf(bd.viewpos, 4.0F)).moment, 3)
+        Assert.InRange(bd.beamstress.shearzeropos, 4.4, 4.6)
+        Assert.InRange(bd.beamstress.momentmax, 10.12, 10.13)
+    End Sub
 End Class
