@@ -434,4 +434,117 @@ Public Class CalcTests
         Assert.True(list.Add("外壁,700,600,,1"))
         Assert.Equal(2, list.Count)
     End Sub
+
+    ''' <summary>
+    ''' Wall finishes (仕上げ仕様, twwallload) as the plan and outline code asks for them (DamyData, KABE): the sample's
+    ''' number 1 (外壁 1200/1200) has its loads and comes back as 1; a second entry without loads, a dummy wall, comes
+    ''' back as 0.
+    ''' </summary>
+    <Fact>
+    Public Sub WallFinishNumberIsCheckedOnItsOwnLoads()
+        OpenSample()
+        Assert.True(taowood4.g_appdata.g_wallload.Add("仮想壁,0,0,,0"))
+        Assert.Equal(1, taowood4.DamyData(taowood4.TaoMember.KABE, 1))
+        Assert.Equal(0, taowood4.DamyData(taowood4.TaoMember.KABE, 2))
+    End Sub
+
+    ''' <summary>
+    ''' the sample with its 2F floor and the floor's diaphragm carried 0.91 past Y1 (a left cantilever span below
+    ''' Y1), 1F bearing walls 0.91 long added on the lines ys, and the detail report (Calc → 水平構面の検討 → 詳細計算)
+    ''' of 2F, X direction
+    ''' </summary>
+    Private Shared Function OverhangDiaphragmReport(ys As Single()) As String
+        OpenSample()
+        MakeRoofPlanes()
+        taowood4.g_eyuka(1, 0).Pos1.Y = 1.82F
+        taowood4.g_gousei(0, 0).Pos1.Y = 1.82F
+        Dim n As Integer = taowood4.TaoMemberKaiCount(taowood4.TaoMember.EWALL, 1)
+        taowooddata.TaoMemberPreserveDim(taowood4.TaoMember.EWALL, n + ys.Length)
+        For i As Integer = 0 To ys.Length - 1
+            Dim w As taowood4.TaoLoadMember = taowood4.g_ewall(0, 4)
+            w.Pos1 = New PointF(4.55F, ys(i))
+            w.Pos2 = New PointF(5.46F, ys(i))
+            taowood4.g_ewall(0, n + i) = w
+        Next
+        taoerrcheck.g_clserr = New clstaoError
+        taowood4.g_appdata.g_calchorizon = 0
+        Dim text As String = PrintText(taowood4print.Printtype.Horizon, "水平構面の検討")
+        text = text.Substring(text.IndexOf("2階　水平構面区分番号図　X方向"))
+        Return text.Substring(0, text.IndexOf("2階　水平構面区分番号図　Y方向"))
+    End Function
+
+    ''' <summary>the numbers of one row (label as printed, before the first "|") of a detail table</summary>
+    Private Shared Function RowValues(table As String, label As String) As Double()
+        Dim row As String = table.Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries).First(Function(l) l.StartsWith(label.PadRight(6) & "|"))
+        Return row.Substring(6).Split({"|"c, " "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(v) CDbl(v)).ToArray
+    End Function
+
+    ''' <summary>
+    ''' Horizontal diaphragm, detail method: the left cantilever span carries its whole quake load We as w = We / L,
+    ''' so its moment at the supported end is Me = -We·L/2, as the printed Me2 = Me1 + (Qe1 + Qe2)·L/2 gives with
+    ''' Qe1 = 0 and Qe2 = -We (and as the rough Moe' = We·L/2 has it).
+    ''' </summary>
+    <Fact>
+    Public Sub DiaphragmQuakeMomentOfLeftCantilever()
+        Dim text As String = OverhangDiaphragmReport({})
+        Dim span As Double = CDbl(Regex.Match(text, "L +\| +\(([\d.]+)\) +\|").Groups(1).Value)
+        Dim we As Double = RowValues(text, "We")(0)
+        Assert.Equal(-we, RowValues(text, "Qe")(1), 3)
+        Assert.Equal((-we * span / 2).ToString("0.000"), RowValues(text, "Me")(1).ToString("0.000"))
+    End Sub
+
+    ''' <summary>
+    ''' Horizontal diaphragm, detail method, seven spans (the left cantilever and six of 0.91 between 1F bearing
+    ''' walls): the second page's correction shear spreads the end moment M0 over that page's two supported spans,
+    ''' Qe' = Qe - M0 / ΣL with ΣL = 1.82, so that Me' comes to 0 at the right end.
+    ''' </summary>
+    <Fact>
+    Public Sub DiaphragmCorrectionShearOnSecondPageAfterLeftCantilever()
+        Dim text As String = OverhangDiaphragmReport({3.64F, 4.55F, 5.46F, 6.37F, 7.28F})
+        Dim tables As String() = Regex.Split(text, "(?m)^軸 ")
+        Assert.Equal(3, tables.Length)
+        Dim page2 As String = tables(2)
+        Dim spans As Double() = RowValues(page2, "L")
+        Dim m0 As Double = RowValues(page2, "Me").Last
+        Dim qe As Double() = RowValues(page2, "Qe")
+        Dim qe2 As Double() = RowValues(page2, "Qe'")
+        Assert.Equal(2, spans.Length)
+        For i As Integer = 0 To 3
+            Assert.Equal(qe(i) - m0 / spans.Sum, qe2(i), 2)
+        Next
+        Assert.Equal(0, RowValues(page2, "Me'").Last, 3)
+    End Sub
+
+    ''' <summary>
+    ''' Simple beam (clstaocmq.SimpleBeamCalc, as the beam check runs it), span 10, w = 1 over the whole span and
+    ''' P = 4 at x = 2: Ra = 5 + 4 × 8 / 10 = 8.2, the shear 8.2 - x left of the load and 4.2 - x right of it, zero
+    ''' at x = 4.2 between the grid points 4 and 5: Mmax = 8.2 × 4.2 - 4.2² / 2 - 4 × 2.2 = 16.82.
+    ''' </summary>
+    <Fact>
+    Public Sub SimpleBeamMaximumMomentRightOfPointLoad()
+        Dim w() As clstaocmq.DistributedLoadPara = {New clstaocmq.DistributedLoadPara With {.w1 = 1, .w2 = 1, .a = 0, .b = 10}}
+        Dim p() As clstaocmq.PointLoadPara = {New clstaocmq.PointLoadPara With {.p = 4, .a = 2}}
+        Dim bd As clstaocmq.BeamData = New clstaocmq().SimpleBeamCalc(10, w, p)
+        Assert.InRange(bd.beamstress.shearzeropos, 4.1, 4.3)
+        Assert.InRange(bd.beamstress.momentmax, 16.8, 16.83)
+    End Sub
+
+    ''' <summary>
+    ''' Simple beam, span 10, w = 1 over the whole span and a moment load m = 5 at x = 8, which the grid values give
+    ''' as -m·x/10 left of it (10.0 at x = 4 and at x = 5): the shear 4.5 - x is zero at x = 4.5 and Mmax =
+    ''' 4.5 × 4.5 - 4.5² / 2 = 10.125.
+    ''' </summary>
+    <Fact>
+    Public Sub SimpleBeamMaximumMomentWithMomentLoad()
+        Dim bd As clstaocmq.BeamData
+        bd.Dimention()
+        bd.span = 10
+        bd.wload = {New clstaocmq.DistributedLoadPara With {.w1 = 1, .w2 = 1, .a = 0, .b = 10}}
+        bd.mload = {New clstaocmq.MomentLoadPara With {.m = 5, .a = 8}}
+        Dim cmq As New clstaocmq
+        cmq.SimpleBeamCalc(bd)
+        Assert.Equal(10.0, bd.beamstress.view(Array.IndexOf(bd.viewpos, 4.0F)).moment, 3)
+        Assert.InRange(bd.beamstress.shearzeropos, 4.4, 4.6)
+        Assert.InRange(bd.beamstress.momentmax, 10.12, 10.13)
+    End Sub
 End Class
