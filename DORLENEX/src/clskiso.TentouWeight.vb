@@ -621,6 +621,7 @@ Partial Public Class clskiso
 
                     y = g_print.tao_CurrentY
                     y = KisoTableDataOut(y, content, ansstring, tabletitle, ans, Clmpoint, "")
+                    g_print.tao_CurrentY = y
 
                 Else
 

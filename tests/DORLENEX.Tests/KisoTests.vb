@@ -252,4 +252,36 @@ Public Class KisoTests
         Assert.Equal({"SD295A,295", "SD345,345"}, frmkiso.KisoMaterialEdit("鉄筋の種類", {"SD295A,295"}, Nothing))
     End Sub
 
+    ''' <summary>
+    ''' 布基礎の重量と重心 with the secondary moment option on: the table of moments about the figure
+    ''' centre is the last thing on its page, and the print cursor is left on its bottom rule (the
+    ''' lowest ink of the page, drawn at 10 px/mm), not above it where the next output would overlap it.
+    ''' </summary>
+    <Fact>
+    Public Sub StripSecondaryMomentTableMovesThePrintCursorBelowIt()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim p As TAO_PRINT.TAOPrint = taowood4print.g_print
+            kiso.g_secondarymo = 1
+            p.TAO_StartDoc("", "")
+            kiso.FundationWeightCalc(0)
+            Dim y As Single = p.tao_CurrentY
+            p.TAO_EndPage()
+            Dim render = CType(GetType(TAO_PRINT.TAOPrint).GetMethod("PageRenderer", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, Nothing), Action(Of Graphics, Integer))
+            Using bmp As New Bitmap(2100, 2970)
+                bmp.SetResolution(254, 254)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    render(g, p.Pages.Count - 1)
+                End Using
+                ' Printable area: 20 mm from the left, 17 mm from the top, p.tao_PrintableHeight high.
+                Dim row As Integer = CInt((17 + p.tao_PrintableHeight) * 10)
+                Do Until Enumerable.Range(200, 1800).Any(Function(x) bmp.GetPixel(x, row).R < 160)
+                    row -= 1
+                Loop
+                Assert.InRange(row / 10.0F - 17, y - 0.3F, y + 0.3F)
+            End Using
+        End Using
+    End Sub
+
 End Class
