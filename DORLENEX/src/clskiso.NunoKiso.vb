@@ -403,7 +403,7 @@ NEXTSTEP:
     Friend Function NunoAtBar(ByVal index As Integer) As String
         Dim nuno As NunoKiso = m_nunodata(index)
         If nuno.based = 0 Then nuno.based = g_nunod
-        Dim hensin As Single = nuno.hensin
+        Dim hensin As Single = Math.Abs(nuno.hensin)                    '偏心量（符号は偏心の向き）
         Dim width As Single = nuno.width
         '----偏心個所の時  (10p179 F5)
         Dim L As Single
@@ -431,15 +431,15 @@ NEXTSTEP:
         Dim fnResult As String
         Dim nuno As NunoKiso = m_nunodata(index)
         If nuno.based = 0 Then nuno.based = g_nunod
-        Dim hensin As Single = nuno.hensin
+        Dim hensin As Single = Math.Abs(nuno.hensin)                    '偏心量（符号は偏心の向き）
         Dim kisow As Single = nuno.width
         If width > 0 Then
             kisow = width
             nuno.width = kisow
         End If
         Dim L As Single
-        ' A concentric footing cantilevers half the projection. A positive eccentricity uses the
-        ' full projection (width - T) / 10 instead.
+        ' A concentric footing cantilevers half the projection. An eccentricity to either side uses
+        ' the full projection (width - T) / 10 instead.
         L = (kisow - g_nunot) / 20
         If hensin > 0 Then
             L = (kisow - g_nunot) / 10

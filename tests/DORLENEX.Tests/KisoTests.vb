@@ -284,4 +284,26 @@ Public Class KisoTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A strip row saved eccentric (偏心量 read back from the house file) cantilevers the full
+    ''' projection to whichever side it is eccentric: 175 and -175 give the same base bar formula,
+    ''' L = (500 - 150) / 10 = 35.0 cm.
+    ''' </summary>
+    <Fact>
+    Public Sub NegativeEccentricityCantileversTheFullProjection()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(8) = "175"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Dim ans As String = kiso.NunoAtCalc(0)
+            Assert.Contains("L = 35.00 cm", ans)
+            f(8) = "-175"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Assert.Equal(ans, kiso.NunoAtCalc(0))
+        End Using
+    End Sub
+
 End Class
