@@ -75,6 +75,7 @@ Partial Public Class clskiso : Implements System.IDisposable
         pos2 = g_gerd(0, index).Pos2
         maxgindex = g_gerd.GetLength(1)
         ReDim cross(-1)
+        ReDim glist(-1)
         spanpos = 0
         For j As Integer = 0 To maxgindex - 1
             pos3 = g_gerd(0, j).Pos1
@@ -101,8 +102,8 @@ Partial Public Class clskiso : Implements System.IDisposable
         ' glist follows its crossing point to the sorted place (equal points take the same key).
         Dim sorted() As PointF = cross
         Array.Sort(Array.ConvertAll(found, Function(p) Array.IndexOf(sorted, p)), glist)
-        'スパンを求める
-        ReDim slist(spanpos - 2)
+        'スパンを求める（交点が2つ未満の時はスパンなし）
+        ReDim slist(Math.Max(spanpos - 2, -1))
         For l As Integer = 0 To spanpos - 2
             slist(l) = PointPointLength(cross(l), cross(l + 1))
         Next
@@ -496,6 +497,8 @@ NEXTSTEP:
             ReDim glist(-1)
             ReDim cross(-1)
             span = NejiriSpan(index, glist, cross)
+            ' With fewer than two crossing beams ending on it there is no span between supports.
+            If span.Length = 0 Then Return ""
 
             maxlength = MaxSpan(span, spanindex)                        '最大のスパンのインデックスを求める
             spanstr = SpanName(cross, spanindex)
@@ -710,6 +713,7 @@ NEXTSTEP:
             Dim index As Integer = hensinlist(i)                            'この基礎を使う梁のスパンの算定
             str1 = str1 & HensinKukanName(index) & vbCrLf
             span = NejiriSpan(index, glist, cross)
+            If span.Length = 0 Then Continue For                            '支点間のスパンなし
             Dim nuno As NunoKiso = m_nunodata(index)
             Dim fe As Single = nuno.stress                                  '接地圧
             Dim bw As Single = nuno.width / 1000                            '底版巾

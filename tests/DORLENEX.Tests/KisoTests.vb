@@ -306,4 +306,45 @@ Public Class KisoTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An eccentric footing beam that no other beam ends on: FG5 added on X = 6.37 from Y1 to Y7 ends on
+    ''' the middles of FG3 and FG4, so it has no crossing beam and no span between supports. Its torsion
+    ''' and crossing beam prints run (FG1, eccentric too, keeps its two crossing beams FG3 and FG4,
+    ''' which are not listed again under FG5); so do they when one beam, from the middle of FG1,
+    ''' ends on FG5.
+    ''' </summary>
+    <Fact>
+    Public Sub EccentricBeamWithNoBeamEndingOnItPrints()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(6.37F, 2.73F), New PointF(6.37F, 8.19F), {150, 400}))
+            frm.KisoCalc()
+            Dim rows As New List(Of String)
+            For Each i As Integer In {0, 4}
+                Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(i), ",")
+                f(8) = "175"
+                rows.Add(Join(f, ","))
+            Next
+            kiso.CustomNuno = rows.ToArray
+            frm.KisoCalc()
+            Dim glist() As Integer = Nothing
+            Dim cross() As PointF = Nothing
+            Assert.Empty(kiso.NejiriSpan(4, glist, cross))
+            Assert.Empty(glist)
+            Assert.Equal("", kiso.NejiriMoment(4))
+            Assert.Contains("最大スパン", kiso.HensinKisoOut())
+            Dim s As String = kiso.CrossFgCalc()
+            Dim k As Integer = s.IndexOf("FG5")
+            Assert.Equal(2, Split(s.Substring(0, k), "直交梁").Length - 1)
+            Assert.DoesNotContain("直交梁", s.Substring(k))
+
+            taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(2.73F, 5.46F), New PointF(6.37F, 5.46F), {150, 400}))
+            Assert.Empty(kiso.NejiriSpan(4, glist, cross))
+            Assert.Equal({5}, glist)
+            Assert.Equal("", kiso.NejiriMoment(4))
+            s = kiso.CrossFgCalc()
+            Assert.DoesNotContain("直交梁", s.Substring(s.IndexOf("FG5")))
+        End Using
+    End Sub
+
 End Class
