@@ -475,7 +475,7 @@ Partial Public Class clskiso
 
 
             For i As Integer = 0 To ln.Length - 1
-                b = NunoWidth(i) / 1000.0F
+                b = ln(i) / 1000.0F
                 s = s & "ベース巾　　 B = " & b.ToString(sw) & vbCrLf
                 s = s & "ベース重量　 B = " & b.ToString(sw) & " * " & mu.ToString(sw) & " * "
                 wb = To45Adust(b * mu * 24.0F, 2)

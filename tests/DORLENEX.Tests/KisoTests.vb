@@ -347,4 +347,25 @@ Public Class KisoTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 基礎自重を精算する with one strip row saved 600 wide (the others 500): the self weight is worked
+    ''' for each base width in the table, 0.50 and then 0.60 (base 0.60 × 0.18 × 24 = 2.59 kN/m).
+    ''' </summary>
+    <Fact>
+    Public Sub DetailedSelfWeightIsWorkedForEachBaseWidth()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(6) = "600"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            kiso.g_kisoweicheck = 1
+            Dim ws As String = ""
+            kiso.NunoKisoWeight(ws)
+            Dim lines() As String = Split(ws, vbCrLf)
+            Assert.Equal({"ベース巾　　 B = 0.50", "ベース巾　　 B = 0.60"}, lines.Where(Function(t) t.StartsWith("ベース巾")).ToArray)
+            Assert.Contains("ベース重量　 B = 0.60 * 0.18 * 24 = 2.59 kN/m", lines)
+        End Using
+    End Sub
+
 End Class
