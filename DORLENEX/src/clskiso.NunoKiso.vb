@@ -415,7 +415,7 @@ NEXTSTEP:
         ' fe / 100 turns kN/m² on a 1 m strip into kN per cm of cantilever, so M is in kN·cm/m.
         ' For example, 33.72 and 15 cm give about 37.9.
         Dim momo As Single = fe / 100 * L * L / 2
-        Dim dt As Single = (g_nunod - m_dt2) / 10
+        Dim dt As Single = (nuno.based - m_dt2) / 10
         ' Dividing by 10 turns N/mm² into kN/cm², so at comes out in cm². The 7/8 is the lever-arm
         ' factor j/d.
         Dim fc As Single = BarAllowFc(g_barindex - 1, StressTime.longtime) / 10
@@ -447,7 +447,7 @@ NEXTSTEP:
         End If
         Dim fe As Single = nuno.stress
         Dim momo As Single = fe / 100 * L * L / 2
-        Dim dt As Single = (g_nunod - m_dt2) / 10
+        Dim dt As Single = (nuno.based - m_dt2) / 10
         Dim fc As Single = BarAllowFc(g_barindex - 1, StressTime.longtime) / 10
         Dim at As Single = momo / (dt * fc * 7 / 8)
         Dim atbar As String = BaseBarString(at)
@@ -463,7 +463,7 @@ NEXTSTEP:
         End If
         siki = siki & "　底版の最大モーメント M = " & fe.ToString("0.00")
         siki = siki & " * " & L.ToString("0.0") & "^2 / 2 = " & momo.ToString("0.00") & " kN・cm/m" & vbCrLf
-        siki = siki & "　dt = (" & g_nunod.ToString & " - " & m_dt2.ToString & ") / 10 = " & dt.ToString("0.0") & " cm" & vbCrLf
+        siki = siki & "　dt = (" & nuno.based.ToString & " - " & m_dt2.ToString & ") / 10 = " & dt.ToString("0.0") & " cm" & vbCrLf
         fnResult = siki & String.Format(fnResult, momo.ToString("0.00"), dt.ToString("0.0"), fc.ToString("0.0"), at.ToString("0.00"), atbar)
         Return fnResult
     End Function

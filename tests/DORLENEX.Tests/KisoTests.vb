@@ -368,4 +368,20 @@ Public Class KisoTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A strip row saved with its own base thickness (底版厚 150, read back from the house file) has its
+    ''' base bars worked on that thickness: dt = (150 - 70) / 10 = 8.0 cm, not the common 180's 11.0 cm.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedBaseThicknessIsUsedForTheBaseBars()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(7) = "150"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Assert.Contains("　dt = (150 - 70) / 10 = 8.0 cm", kiso.NunoAtCalc(0))
+        End Using
+    End Sub
+
 End Class
