@@ -75,6 +75,7 @@ Partial Public Class clskiso : Implements System.IDisposable
         pos2 = g_gerd(0, index).Pos2
         maxgindex = g_gerd.GetLength(1)
         ReDim cross(-1)
+        ReDim glist(-1)
         spanpos = 0
         For j As Integer = 0 To maxgindex - 1
             pos3 = g_gerd(0, j).Pos1
@@ -101,8 +102,8 @@ Partial Public Class clskiso : Implements System.IDisposable
         ' glist follows its crossing point to the sorted place (equal points take the same key).
         Dim sorted() As PointF = cross
         Array.Sort(Array.ConvertAll(found, Function(p) Array.IndexOf(sorted, p)), glist)
-        'スパンを求める
-        ReDim slist(spanpos - 2)
+        'スパンを求める（交点が2つ未満の時はスパンなし）
+        ReDim slist(Math.Max(spanpos - 2, -1))
         For l As Integer = 0 To spanpos - 2
             slist(l) = PointPointLength(cross(l), cross(l + 1))
         Next
@@ -403,7 +404,7 @@ NEXTSTEP:
     Friend Function NunoAtBar(ByVal index As Integer) As String
         Dim nuno As NunoKiso = m_nunodata(index)
         If nuno.based = 0 Then nuno.based = g_nunod
-        Dim hensin As Single = nuno.hensin
+        Dim hensin As Single = Math.Abs(nuno.hensin)                    '偏心量（符号は偏心の向き）
         Dim width As Single = nuno.width
         '----偏心個所の時  (10p179 F5)
         Dim L As Single
@@ -414,7 +415,7 @@ NEXTSTEP:
         ' fe / 100 turns kN/m² on a 1 m strip into kN per cm of cantilever, so M is in kN·cm/m.
         ' For example, 33.72 and 15 cm give about 37.9.
         Dim momo As Single = fe / 100 * L * L / 2
-        Dim dt As Single = (g_nunod - m_dt2) / 10
+        Dim dt As Single = (nuno.based - m_dt2) / 10
         ' Dividing by 10 turns N/mm² into kN/cm², so at comes out in cm². The 7/8 is the lever-arm
         ' factor j/d.
         Dim fc As Single = BarAllowFc(g_barindex - 1, StressTime.longtime) / 10
@@ -431,22 +432,22 @@ NEXTSTEP:
         Dim fnResult As String
         Dim nuno As NunoKiso = m_nunodata(index)
         If nuno.based = 0 Then nuno.based = g_nunod
-        Dim hensin As Single = nuno.hensin
+        Dim hensin As Single = Math.Abs(nuno.hensin)                    '偏心量（符号は偏心の向き）
         Dim kisow As Single = nuno.width
         If width > 0 Then
             kisow = width
             nuno.width = kisow
         End If
         Dim L As Single
-        ' A concentric footing cantilevers half the projection. A positive eccentricity uses the
-        ' full projection (width - T) / 10 instead.
+        ' A concentric footing cantilevers half the projection. An eccentricity to either side uses
+        ' the full projection (width - T) / 10 instead.
         L = (kisow - g_nunot) / 20
         If hensin > 0 Then
             L = (kisow - g_nunot) / 10
         End If
         Dim fe As Single = nuno.stress
         Dim momo As Single = fe / 100 * L * L / 2
-        Dim dt As Single = (g_nunod - m_dt2) / 10
+        Dim dt As Single = (nuno.based - m_dt2) / 10
         Dim fc As Single = BarAllowFc(g_barindex - 1, StressTime.longtime) / 10
         Dim at As Single = momo / (dt * fc * 7 / 8)
         Dim atbar As String = BaseBarString(at)
@@ -462,7 +463,7 @@ NEXTSTEP:
         End If
         siki = siki & "　底版の最大モーメント M = " & fe.ToString("0.00")
         siki = siki & " * " & L.ToString("0.0") & "^2 / 2 = " & momo.ToString("0.00") & " kN・cm/m" & vbCrLf
-        siki = siki & "　dt = (" & g_nunod.ToString & " - " & m_dt2.ToString & ") / 10 = " & dt.ToString("0.0") & " cm" & vbCrLf
+        siki = siki & "　dt = (" & nuno.based.ToString & " - " & m_dt2.ToString & ") / 10 = " & dt.ToString("0.0") & " cm" & vbCrLf
         fnResult = siki & String.Format(fnResult, momo.ToString("0.00"), dt.ToString("0.0"), fc.ToString("0.0"), at.ToString("0.00"), atbar)
         Return fnResult
     End Function
@@ -496,6 +497,8 @@ NEXTSTEP:
             ReDim glist(-1)
             ReDim cross(-1)
             span = NejiriSpan(index, glist, cross)
+            ' With fewer than two crossing beams ending on it there is no span between supports.
+            If span.Length = 0 Then Return ""
 
             maxlength = MaxSpan(span, spanindex)                        '最大のスパンのインデックスを求める
             spanstr = SpanName(cross, spanindex)
@@ -710,6 +713,7 @@ NEXTSTEP:
             Dim index As Integer = hensinlist(i)                            'この基礎を使う梁のスパンの算定
             str1 = str1 & HensinKukanName(index) & vbCrLf
             span = NejiriSpan(index, glist, cross)
+            If span.Length = 0 Then Continue For                            '支点間のスパンなし
             Dim nuno As NunoKiso = m_nunodata(index)
             Dim fe As Single = nuno.stress                                  '接地圧
             Dim bw As Single = nuno.width / 1000                            '底版巾

@@ -252,4 +252,136 @@ Public Class KisoTests
         Assert.Equal({"SD295A,295", "SD345,345"}, frmkiso.KisoMaterialEdit("鉄筋の種類", {"SD295A,295"}, Nothing))
     End Sub
 
+    ''' <summary>
+    ''' 布基礎の重量と重心 with the secondary moment option on: the table of moments about the figure
+    ''' centre is the last thing on its page, and the print cursor is left on its bottom rule (the
+    ''' lowest ink of the page, drawn at 10 px/mm), not above it where the next output would overlap it.
+    ''' </summary>
+    <Fact>
+    Public Sub StripSecondaryMomentTableMovesThePrintCursorBelowIt()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim p As TAO_PRINT.TAOPrint = taowood4print.g_print
+            kiso.g_secondarymo = 1
+            p.TAO_StartDoc("", "")
+            kiso.FundationWeightCalc(0)
+            Dim y As Single = p.tao_CurrentY
+            p.TAO_EndPage()
+            Dim render = CType(GetType(TAO_PRINT.TAOPrint).GetMethod("PageRenderer", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(p, Nothing), Action(Of Graphics, Integer))
+            Using bmp As New Bitmap(2100, 2970)
+                bmp.SetResolution(254, 254)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(Color.White)
+                    render(g, p.Pages.Count - 1)
+                End Using
+                ' Printable area: 20 mm from the left, 17 mm from the top, p.tao_PrintableHeight high.
+                Dim row As Integer = CInt((17 + p.tao_PrintableHeight) * 10)
+                Do Until Enumerable.Range(200, 1800).Any(Function(x) bmp.GetPixel(x, row).R < 160)
+                    row -= 1
+                Loop
+                Assert.InRange(row / 10.0F - 17, y - 0.3F, y + 0.3F)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A strip row saved eccentric (偏心量 read back from the house file) cantilevers the full
+    ''' projection to whichever side it is eccentric: 175 and -175 give the same base bar formula,
+    ''' L = (500 - 150) / 10 = 35.0 cm.
+    ''' </summary>
+    <Fact>
+    Public Sub NegativeEccentricityCantileversTheFullProjection()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(8) = "175"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Dim ans As String = kiso.NunoAtCalc(0)
+            Assert.Contains("L = 35.00 cm", ans)
+            f(8) = "-175"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Assert.Equal(ans, kiso.NunoAtCalc(0))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' An eccentric footing beam that no other beam ends on: FG5 added on X = 6.37 from Y1 to Y7 ends on
+    ''' the middles of FG3 and FG4, so it has no crossing beam and no span between supports. Its torsion
+    ''' and crossing beam prints run (FG1, eccentric too, keeps its two crossing beams FG3 and FG4,
+    ''' which are not listed again under FG5); so do they when one beam, from the middle of FG1,
+    ''' ends on FG5.
+    ''' </summary>
+    <Fact>
+    Public Sub EccentricBeamWithNoBeamEndingOnItPrints()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(6.37F, 2.73F), New PointF(6.37F, 8.19F), {150, 400}))
+            frm.KisoCalc()
+            Dim rows As New List(Of String)
+            For Each i As Integer In {0, 4}
+                Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(i), ",")
+                f(8) = "175"
+                rows.Add(Join(f, ","))
+            Next
+            kiso.CustomNuno = rows.ToArray
+            frm.KisoCalc()
+            Dim glist() As Integer = Nothing
+            Dim cross() As PointF = Nothing
+            Assert.Empty(kiso.NejiriSpan(4, glist, cross))
+            Assert.Empty(glist)
+            Assert.Equal("", kiso.NejiriMoment(4))
+            Assert.Contains("最大スパン", kiso.HensinKisoOut())
+            Dim s As String = kiso.CrossFgCalc()
+            Dim k As Integer = s.IndexOf("FG5")
+            Assert.Equal(2, Split(s.Substring(0, k), "直交梁").Length - 1)
+            Assert.DoesNotContain("直交梁", s.Substring(k))
+
+            taowood4.TaoLoadMemberAdd(taowood4.TaoMember.FG, 1, taowood4.MaketaoLoadMember(New PointF(2.73F, 5.46F), New PointF(6.37F, 5.46F), {150, 400}))
+            Assert.Empty(kiso.NejiriSpan(4, glist, cross))
+            Assert.Equal({5}, glist)
+            Assert.Equal("", kiso.NejiriMoment(4))
+            s = kiso.CrossFgCalc()
+            Assert.DoesNotContain("直交梁", s.Substring(s.IndexOf("FG5")))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 基礎自重を精算する with one strip row saved 600 wide (the others 500): the self weight is worked
+    ''' for each base width in the table, 0.50 and then 0.60 (base 0.60 × 0.18 × 24 = 2.59 kN/m).
+    ''' </summary>
+    <Fact>
+    Public Sub DetailedSelfWeightIsWorkedForEachBaseWidth()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(6) = "600"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            kiso.g_kisoweicheck = 1
+            Dim ws As String = ""
+            kiso.NunoKisoWeight(ws)
+            Dim lines() As String = Split(ws, vbCrLf)
+            Assert.Equal({"ベース巾　　 B = 0.50", "ベース巾　　 B = 0.60"}, lines.Where(Function(t) t.StartsWith("ベース巾")).ToArray)
+            Assert.Contains("ベース重量　 B = 0.60 * 0.18 * 24 = 2.59 kN/m", lines)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A strip row saved with its own base thickness (底版厚 150, read back from the house file) has its
+    ''' base bars worked on that thickness: dt = (150 - 70) / 10 = 8.0 cm, not the common 180's 11.0 cm.
+    ''' </summary>
+    <Fact>
+    Public Sub SavedBaseThicknessIsUsedForTheBaseBars()
+        Using frm As frmkiso = OpenKiso(1)
+            Dim kiso As clskiso = taowood4.g_appdata.g_clskiso
+            Dim f() As String = Split(frm.TaoListViewNuno.GetOneLineData(0), ",")
+            f(7) = "150"
+            kiso.CustomNuno = {Join(f, ",")}
+            frm.KisoCalc()
+            Assert.Contains("　dt = (150 - 70) / 10 = 8.0 cm", kiso.NunoAtCalc(0))
+        End Using
+    End Sub
+
 End Class
