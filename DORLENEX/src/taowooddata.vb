@@ -268,7 +268,7 @@ Module taowooddata
 
         End If
         Dim Ext As String = System.IO.Path.GetExtension(FileName)
-        If ".twh".IndexOf(Ext) = -1 Then
+        If LCase(Ext) <> ".twh" AndAlso LCase(Ext) <> ".zah" Then
             If LCase(Ext) <> ".twi" Then
                 Return APPTYPE.APPNON
             End If

@@ -102,6 +102,19 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ProjectWithUpperCaseExtensionAndZaiProjectAreKnown()
+        Dim dir As String = TempDir()
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        Dim upper As String = Path.Combine(dir, "HOUSE.TWH")
+        File.Copy(CalcTests.SampleHouse(), upper)
+        Assert.Equal(taowood4.APPTYPE.APPJW, taowooddata.ProjFileAppTag(upper))
+        Dim zai As String = Path.Combine(dir, "house.zah")
+        File.WriteAllText(zai, "[Project]" & vbCrLf & "TAOWOOD4=TWZAIRAI" & vbCrLf & "MEMO=t" & vbCrLf & "[Gene]" & vbCrLf,
+                          Text.Encoding.GetEncoding(932))
+        Assert.Equal(taowood4.APPTYPE.APPZAI, taowooddata.ProjFileAppTag(zai))
+    End Sub
+
+    <Fact>
     Public Sub IniValueWrittenIsReadBackAndOtherLinesStay()
         Dim dir As String = TempDir()
         Dim ini As String = Path.Combine(dir, "a.ini")
