@@ -959,7 +959,7 @@ Public Class Frmpos
     Private Sub RectTypeEdit(ByVal kaiindex As Integer)
         Dim m As New TaoRectMember
         Dim data As String
-        RectMemberData(g_curmember, kaiindex, m_selcmemindex, m)
+        RectMemberData(m_selecmem, kaiindex, m_selcmemindex, m)
         data = m.SaveData
         Dim undohist As String = m_selecmem & "/" & g_curkai & "/" & data
 
@@ -988,7 +988,7 @@ Public Class Frmpos
     Private Sub LineRectEdit(ByVal kaiindex As Integer)
         Dim m As New TaoLoadMember
         Dim data As String
-        LoadMemberData(g_curmember, kaiindex, m_selcmemindex, m)
+        LoadMemberData(m_selecmem, kaiindex, m_selcmemindex, m)
         data = m.SaveData
         Dim undohist As String = m_selecmem & "/" & g_curkai & "/" & data
 

@@ -165,6 +165,40 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' Coordinate table on the sample house's 1F seismic floor in polygon input, where the current
+    ''' member is the polygon twin: the floor's rectangle (row 0) moved with [変更] keeps its spec
+    ''' number, and 元に戻す brings it back as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleFloorRectangleEditedInPolygonInputKeepsItsData()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf1.PerformClick()
+        frm.memeyuka.PerformClick()
+        frm.iconpoly.PerformClick()
+        Assert.Equal(taowood4.TaoMember.EYUKA3, taowood4.g_curmember)
+        Dim k As Integer = 1 - taowood4.g_MemberProp(taowood4.TaoMember.EYUKA).FirstKai
+        Dim rect As taowood4.TaoRectMember = taowood4.RectMemberData(taowood4.TaoMember.EYUKA)(k, 0)
+        Dim before As String = rect.SaveData
+        frm.mnuDrawOffSet.PerformClick()
+        Dim pos As Frmpos = taoundoredo.m_posform
+        Dim lv As ListView = GetType(TaoListView).GetProperty("ListView1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(pos.TaoListView1)
+        lv.Items(0).Selected = True
+        Dim b As Rectangle = lv.Items(0).Bounds
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 1, b.X + 2, b.Y + 2, 0)})
+        pos.txtabsx2.Text = "10.92"
+        GetType(TaoListView).GetMethod("RaiseEditClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pos.TaoListView1, Nothing)
+        Dim edited As taowood4.TaoRectMember = taowood4.RectMemberData(taowood4.TaoMember.EYUKA)(k, 0)
+        Assert.Equal(10.92!, edited.Pos2.X)
+        Assert.Equal(rect.A, edited.A)
+        frm.undo.PerformClick()
+        Assert.Equal(before, taowood4.RectMemberData(taowood4.TaoMember.EYUKA)(k, 0).SaveData)
+        pos.Close()
+        frm.iconrect.PerformClick()
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' a click (PosRound) on the sample house's 1F at its far corner, the last member coordinate
     ''' of each axis, zoomed in once and panned three steps: the pixel there reads X = 10.0103, on
     ''' the last X (10.01) within its tolerance; it snaps to that corner (run on its own thread,
