@@ -81,6 +81,9 @@ Public Class Frmpos
 
     Private Function LineData() As String()
         Dim retdate() As String = New String() {}
+        If m_kaiindex < 0 Then
+            Return retdate
+        End If
         Dim length As Single
 
         Dim maxindex As Integer

@@ -199,6 +199,51 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' Coordinate table open on the sample house's 2F handrails (2F is their first floor), then the
+    ''' view goes down to 1F (the two-storey house falls back to the seismic roof, also from 2F) and
+    ''' an axis span is set there through a right click on the X scale: the table refreshes, with no
+    ''' handrail rows on 1F.
+    ''' </summary>
+    <Fact>
+    Public Sub HandrailTableKeptOpenDownTo1FRefreshesAfterASpanChange()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf2.PerformClick()
+        frm.memtesuri.PerformClick()
+        Click(frm, 2.73!, 8.19!)
+        Click(frm, 4.55!, 8.19!)
+        Assert.Equal(1, taowood4.TaoMemberKaiCount(taowood4.TaoMember.TESURI, 2))
+        frm.mnuDrawOffSet.PerformClick()
+        Dim pos As Frmpos = taoundoredo.m_posform
+        frm.iconf1.PerformClick()
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If TypeOf f Is frmjiku Then
+                                   CType(f, frmjiku).txtJikuSpan.Text = "1.82"
+                                   CType(f, frmjiku).cmdOK.PerformClick()
+                               ElseIf f IsNot Nothing Then
+                                   shown &= f.GetType.Name & " " & AllText(f) : f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        Dim x As Integer = taodrawdata.ClientValue(New PointF(5.0!, 0!), 3).X
+        Dim a As New MouseEventArgs(MouseButtons.Right, 1, x, frm.PicDraw.Height - 15, 0)
+        Try
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.PicDraw, {a})
+        Finally
+            t.Stop()
+        End Try
+        Assert.True(shown = "", shown)
+        Assert.True(frm.undo.Enabled)
+        Assert.Empty(pos.TaoListView1.GetItemDataes)
+        frm.iconf2.PerformClick()
+        pos.Close()
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' a click (PosRound) on the sample house's 1F at its far corner, the last member coordinate
     ''' of each axis, zoomed in once and panned three steps: the pixel there reads X = 10.0103, on
     ''' the last X (10.01) within its tolerance; it snaps to that corner (run on its own thread,
