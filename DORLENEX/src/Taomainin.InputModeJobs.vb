@@ -511,6 +511,8 @@ Partial Public Class Taomainin
         If e.X > 0 AndAlso e.X < 30 AndAlso e.Y < PicDraw.Height - 30 Then
             Dim srcPosf As PointF = ScaleValue(pntPos, 4)
             Dim jikuNo As Integer = JikuNoY(srcPosf.Y)
+            ' The last axis has no span after it, so it shows no label.
+            If jikuNo = UBound(g_ymodule) Then jikuNo = -1
             If jikuNo >= JikuModuleNoStep Then
                 Dim jikuSpan As Single = JikuSpanY(jikuNo)
                 Dim mes As String = JikuNameY(jikuNo)
@@ -527,6 +529,7 @@ Partial Public Class Taomainin
         ElseIf e.X > 30 AndAlso e.Y > PicDraw.Height - 30 AndAlso e.Y < PicDraw.Height - 2 Then
             Dim srcPosf As PointF = ScaleValue(pntPos, 4)
             Dim jikuNo As Integer = JikuNoX(srcPosf.X)
+            If jikuNo = UBound(g_xmodule) Then jikuNo = -1
             If jikuNo >= JikuModuleNoStep Then
                 Dim jikuSpan As Single = JikuSpanX(jikuNo)
                 Dim mes As String = JikuNameX(jikuNo)
@@ -557,14 +560,17 @@ Partial Public Class Taomainin
         If Pos.X < 30 Then
             frm.optY.Checked = True
             ' The clicked span is the one after the axis found, as the tooltip shows. Its length is
-            ' g_ymodule(n + 1) - g_ymodule(n), so n + 1 must lie within the array.
+            ' g_ymodule(n + 1) - g_ymodule(n), so n + 1 must lie within the array: a click before
+            ' the first axis (n = -1) or from the last axis on has no span and does nothing.
             jikuNo = JikuNoY(srcPosf.Y)         ' clickpos of jiku
+            If jikuNo < 0 OrElse jikuNo + 1 > UBound(g_ymodule) Then frm.Dispose() : Exit Sub
             jikuSpan = g_ymodule(jikuNo + 1) - g_ymodule(jikuNo)
             frmpos.X = PicDraw.Location.X + 5
             frmpos.Y += PicDraw.Location.Y
         Else
             frm.optX.Checked = True
             jikuNo = JikuNoX(srcPosf.X)
+            If jikuNo < 0 OrElse jikuNo + 1 > UBound(g_xmodule) Then frm.Dispose() : Exit Sub
             jikuSpan = g_xmodule(jikuNo + 1) - g_xmodule(jikuNo)
             frmpos.X += PicDraw.Location.X
             frmpos.Y = PicDraw.Height + PicDraw.Location.Y - frm.Height - 30

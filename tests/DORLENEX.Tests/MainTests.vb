@@ -244,6 +244,34 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' a right click on the sample house's X scale strip, zoomed out until 100 m shows, at 100 m:
+    ''' past the last axis (91 m) there is no span, and nothing opens
+    ''' </summary>
+    <Fact>
+    Public Sub RightClickOnScalePastTheLastAxisDoesNothing()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        For i As Integer = 1 To 8 : frm.iconsmall.PerformClick() : Next
+        Dim x As Integer = taodrawdata.ClientValue(New PointF(100.0!, 0!), 3).X
+        Assert.InRange(x, 31, frm.PicDraw.Width - 1)
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If f IsNot Nothing Then shown &= f.GetType.Name & " " : f.Close()
+                           End Sub
+        t.Start()
+        Dim a As New MouseEventArgs(MouseButtons.Right, 1, x, frm.PicDraw.Height - 15, 0)
+        Try
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.PicDraw, {a})
+        Finally
+            t.Stop()
+            frm.mnunormal.PerformClick()
+        End Try
+        Assert.True(shown = "", shown)
+    End Sub
+
+    ''' <summary>
     ''' a click (PosRound) on the sample house's 1F at its far corner, the last member coordinate
     ''' of each axis, zoomed in once and panned three steps: the pixel there reads X = 10.0103, on
     ''' the last X (10.01) within its tolerance; it snaps to that corner (run on its own thread,
