@@ -695,8 +695,7 @@ Partial Public Module taowood4
 
     ''' <summary>
     ''' Returns the highest row index holding at least one filled slot, or -1 when no row does or
-    ''' the member is not listed below. INWALL and TUMAKABE load data but leave datatype at 0, so
-    ''' they always return -1.
+    ''' the member is not listed below.
     ''' </summary>
     Friend Function TaoMemberMaxIndex(ByVal mem As TaoMember) As Integer
         Dim i, j As Integer
@@ -715,23 +714,23 @@ Partial Public Module taowood4
             Case TaoMember.BALC3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.EBALC
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
             Case TaoMember.EBALC3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.EV
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
             Case TaoMember.EWALL
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.EYANE
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
             Case TaoMember.EYANE3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.EYUKA
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
             Case TaoMember.EYUKA3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.GOUSEI
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
             Case TaoMember.GOUSEI3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.HARI
@@ -739,11 +738,11 @@ Partial Public Module taowood4
             Case TaoMember.HASIRA
                 c = ColmMemberData(mem) : datatype = 1
             Case TaoMember.INWALL
-                l = LoadMemberData(mem)
+                l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.KABE
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.KAIDAN
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
             Case TaoMember.KAIDAN3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.MOYA
@@ -753,7 +752,7 @@ Partial Public Module taowood4
             Case TaoMember.PEWALL
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.PLOAD
-                l = LoadMemberData(mem) : datatype = 2
+                c = ColmMemberData(mem) : datatype = 1
             Case TaoMember.RCHARI
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.RCHASIRA
@@ -761,13 +760,13 @@ Partial Public Module taowood4
             Case TaoMember.TEMPLINE
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.TEMPPOINT
-                l = LoadMemberData(mem) : datatype = 2
+                c = ColmMemberData(mem) : datatype = 1
             Case TaoMember.TESURI
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.TUKA
                 c = ColmMemberData(mem) : datatype = 1
             Case TaoMember.TUMAKABE
-                l = LoadMemberData(mem)
+                l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.WLOAD
                 l = LoadMemberData(mem) : datatype = 2
             Case TaoMember.YANE
@@ -781,7 +780,7 @@ Partial Public Module taowood4
             Case TaoMember.YUKA3
                 p = PolyMemberData(mem) : datatype = 3
             Case TaoMember.ZONING
-                l = LoadMemberData(mem) : datatype = 2
+                r = RectMemberData(mem) : datatype = 2
         End Select
 
         Select Case datatype
@@ -864,9 +863,9 @@ Partial Public Module taowood4
 
         members = MemberKeyIndex()
         For i = 0 To members.Length - 1
-            ' The test is greater than 0, so a member held only in row 0 does not count as
-            ' present.
-            If TaoMemberMaxIndex(members(i)) > 0 Then
+            ' TaoMemberMaxIndex gives -1 when no row holds the member, so a member held only in
+            ' row 0 (its first floor) counts as present.
+            If TaoMemberMaxIndex(members(i)) >= 0 Then
                 Return True
             End If
         Next

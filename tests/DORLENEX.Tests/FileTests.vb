@@ -115,6 +115,43 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub HouseWithColumnsOnlyOn1FHasMembers()
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        ' the sample up to its first 1F column, then the member list ends
+        Dim lines As New List(Of String)
+        For Each l As String In File.ReadAllLines(CalcTests.SampleHouse(), Text.Encoding.GetEncoding(932))
+            lines.Add(l)
+            If l.StartsWith("COLM-F=") Then Exit For
+        Next
+        lines.Add("[MemberEnd]")
+        Dim house As String = Path.Combine(dir, "one.twh")
+        File.WriteAllText(house, String.Join(vbCrLf, lines) & vbCrLf, Text.Encoding.GetEncoding(932))
+        OpenProject(house)
+        Assert.Equal(1, CountColm(taowood4.TaoMember.HASIRA))
+        Assert.True(taowood4.TaoMemberExist())
+    End Sub
+
+    <Fact>
+    Public Sub HouseWithOnlyA1FSeismicFloorHasMembers()
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        ' the sample up to its member list, which holds only the 1F seismic floor
+        Dim lines As New List(Of String)
+        For Each l As String In File.ReadAllLines(CalcTests.SampleHouse(), Text.Encoding.GetEncoding(932))
+            If l.StartsWith("EYUKA-F=") OrElse lines.Contains("[Member]") = False Then lines.Add(l)
+        Next
+        lines.Add("[MemberEnd]")
+        Dim house As String = Path.Combine(dir, "floor.twh")
+        File.WriteAllText(house, String.Join(vbCrLf, lines) & vbCrLf, Text.Encoding.GetEncoding(932))
+        OpenProject(house)
+        Assert.Equal(0, taowood4.TaoMemberMaxIndex(taowood4.TaoMember.EYUKA))
+        Assert.True(taowood4.TaoMemberExist())
+    End Sub
+
+    <Fact>
     Public Sub IniValueWrittenIsReadBackAndOtherLinesStay()
         Dim dir As String = TempDir()
         Dim ini As String = Path.Combine(dir, "a.ini")
