@@ -165,6 +165,113 @@ Public Class MainTests
     End Sub
 
     ''' <summary>
+    ''' Coordinate table on the sample house's 1F seismic floor in polygon input, where the current
+    ''' member is the polygon twin: the floor's rectangle (row 0) moved with [変更] keeps its spec
+    ''' number, and 元に戻す brings it back as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub SampleFloorRectangleEditedInPolygonInputKeepsItsData()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf1.PerformClick()
+        frm.memeyuka.PerformClick()
+        frm.iconpoly.PerformClick()
+        Assert.Equal(taowood4.TaoMember.EYUKA3, taowood4.g_curmember)
+        Dim k As Integer = 1 - taowood4.g_MemberProp(taowood4.TaoMember.EYUKA).FirstKai
+        Dim rect As taowood4.TaoRectMember = taowood4.RectMemberData(taowood4.TaoMember.EYUKA)(k, 0)
+        Dim before As String = rect.SaveData
+        frm.mnuDrawOffSet.PerformClick()
+        Dim pos As Frmpos = taoundoredo.m_posform
+        Dim lv As ListView = GetType(TaoListView).GetProperty("ListView1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(pos.TaoListView1)
+        lv.Items(0).Selected = True
+        Dim b As Rectangle = lv.Items(0).Bounds
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 1, b.X + 2, b.Y + 2, 0)})
+        pos.txtabsx2.Text = "10.92"
+        GetType(TaoListView).GetMethod("RaiseEditClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pos.TaoListView1, Nothing)
+        Dim edited As taowood4.TaoRectMember = taowood4.RectMemberData(taowood4.TaoMember.EYUKA)(k, 0)
+        Assert.Equal(10.92!, edited.Pos2.X)
+        Assert.Equal(rect.A, edited.A)
+        frm.undo.PerformClick()
+        Assert.Equal(before, taowood4.RectMemberData(taowood4.TaoMember.EYUKA)(k, 0).SaveData)
+        pos.Close()
+        frm.iconrect.PerformClick()
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
+    ''' Coordinate table open on the sample house's 2F handrails (2F is their first floor), then the
+    ''' view goes down to 1F (the two-storey house falls back to the seismic roof, also from 2F) and
+    ''' an axis span is set there through a right click on the X scale: the table refreshes, with no
+    ''' handrail rows on 1F.
+    ''' </summary>
+    <Fact>
+    Public Sub HandrailTableKeptOpenDownTo1FRefreshesAfterASpanChange()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        frm.iconf2.PerformClick()
+        frm.memtesuri.PerformClick()
+        Click(frm, 2.73!, 8.19!)
+        Click(frm, 4.55!, 8.19!)
+        Assert.Equal(1, taowood4.TaoMemberKaiCount(taowood4.TaoMember.TESURI, 2))
+        frm.mnuDrawOffSet.PerformClick()
+        Dim pos As Frmpos = taoundoredo.m_posform
+        frm.iconf1.PerformClick()
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If TypeOf f Is frmjiku Then
+                                   CType(f, frmjiku).txtJikuSpan.Text = "1.82"
+                                   CType(f, frmjiku).cmdOK.PerformClick()
+                               ElseIf f IsNot Nothing Then
+                                   shown &= f.GetType.Name & " " & AllText(f) : f.Close()
+                               End If
+                           End Sub
+        t.Start()
+        Dim x As Integer = taodrawdata.ClientValue(New PointF(5.0!, 0!), 3).X
+        Dim a As New MouseEventArgs(MouseButtons.Right, 1, x, frm.PicDraw.Height - 15, 0)
+        Try
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.PicDraw, {a})
+        Finally
+            t.Stop()
+        End Try
+        Assert.True(shown = "", shown)
+        Assert.True(frm.undo.Enabled)
+        Assert.Empty(pos.TaoListView1.GetItemDataes)
+        frm.iconf2.PerformClick()
+        pos.Close()
+        taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
+    ''' a right click on the sample house's X scale strip, zoomed out until 100 m shows, at 100 m:
+    ''' past the last axis (91 m) there is no span, and nothing opens
+    ''' </summary>
+    <Fact>
+    Public Sub RightClickOnScalePastTheLastAxisDoesNothing()
+        Dim frm As Taomainin = MainWindow()
+        Assert.Equal(0, frm.NewProjectJob(CalcTests.SampleHouse()))
+        For i As Integer = 1 To 8 : frm.iconsmall.PerformClick() : Next
+        Dim x As Integer = taodrawdata.ClientValue(New PointF(100.0!, 0!), 3).X
+        Assert.InRange(x, 31, frm.PicDraw.Width - 1)
+        Dim shown As String = ""
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)
+                               If f IsNot Nothing Then shown &= f.GetType.Name & " " : f.Close()
+                           End Sub
+        t.Start()
+        Dim a As New MouseEventArgs(MouseButtons.Right, 1, x, frm.PicDraw.Height - 15, 0)
+        Try
+            GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.PicDraw, {a})
+        Finally
+            t.Stop()
+            frm.mnunormal.PerformClick()
+        End Try
+        Assert.True(shown = "", shown)
+    End Sub
+
+    ''' <summary>
     ''' a click (PosRound) on the sample house's 1F at its far corner, the last member coordinate
     ''' of each axis, zoomed in once and panned three steps: the pixel there reads X = 10.0103, on
     ''' the last X (10.01) within its tolerance; it snaps to that corner (run on its own thread,
