@@ -58,18 +58,14 @@ Partial Public Class TaoListView
         ' An empty string adds nothing and records no history.
         If data = "" Then Return -1
 
-        tem = ""
-        If Not m_undo Is Nothing Then
-            tem = "tvadd" & m_undosep & m_undosep & "{0}" & m_undosep & "{1}"
-        End If
+        ' The record is built with or without an undo list, as the host receives it when there is
+        ' none.
+        tem = "tvadd" & m_undosep & m_undosep & "{0}" & m_undosep & "{1}"
 
         ' count is the 1-based number the new row will have, so count - 1 is its index for
         ' EnsureVisible.
         count = ListView1.Items.Count + 1
-        tempdata = ""
-        If Not m_undo Is Nothing Then
-            tempdata = String.Format(tem, count.ToString, data)
-        End If
+        tempdata = String.Format(tem, count.ToString, data)
 
         ItemsAdd(data)
 
