@@ -117,24 +117,6 @@ Partial Public Class clskiso
         Return customc
     End Function
 
-    Friend Function NunoWidth(ByVal index As Integer) As Single
-        Dim width As Single
-        Dim arr() As String
-        ' With no width list, a positive F on g_gerd(0, index) wins; otherwise the common g_nunob
-        ' is used.
-        If m_nunowidth.Length = 0 Then
-            If g_gerd(0, index).F > 0 Then
-                width = g_gerd(0, index).F
-            Else
-                width = g_nunob
-            End If
-            Return width
-        End If
-        ' Here index is a position in m_nunowidth, and field 1 of that entry is the width.
-        arr = Split(m_nunowidth(index), ",")
-        width = CSng(arr(1))
-        Return width
-    End Function
     Friend Function HensinValue(ByVal index As Integer) As Single
         Dim arr() As String
         For li As Integer = 0 To m_CustomNuno.Length - 1
