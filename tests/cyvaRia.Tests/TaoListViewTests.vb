@@ -104,4 +104,15 @@ Public Class TaoListViewTests
         Assert.Contains("A,7", raised)
     End Sub
 
+    <Fact>
+    Public Sub SortJobWithoutUndoListRaisesItsTaggedRecord()
+        Dim tv As New TaoListView
+        tv.TaoDataSet({"No.", "名前", "値"}, {"l", "t", "s"}, {4, 10, 6}, {"A,3", "B,1", "C,2"})
+        Dim raised As String = Nothing
+        AddHandler tv.UndoRedoData, Sub(s, e) raised = e
+        tv.SortJob(1, SortOrder.Descending)
+        Assert.Equal({"C,2", "B,1", "A,3"}, tv.GetItemDataes())
+        Assert.Equal({"tvsort", "A,3" & vbCrLf & "B,1" & vbCrLf & "C,2", "C,2" & vbCrLf & "B,1" & vbCrLf & "A,3"}, Split(raised, ChrW(2)))
+    End Sub
+
 End Class
