@@ -123,12 +123,9 @@ Partial Public Class TaoListView
         End If
 
         'First set Undo 
-        undo = ""
-        If Not m_undo Is Nothing Then
-            ' The snapshot of all rows is taken before anything is added, so the record holds the
-            ' list before the change followed by the list after it.
-            undo = "tvadds" + m_undosep + GetItemData() + m_undosep
-        End If
+        ' The snapshot of all rows is taken before anything is added, so the record holds the
+        ' list before the change followed by the list after it, with or without an undo list.
+        undo = "tvadds" + m_undosep + GetItemData() + m_undosep
 
         For cnt = 0 To length - 1
             ' Rows flagged as duplicates carry negative indexes and are skipped, so with nomsg set
@@ -221,10 +218,7 @@ Partial Public Class TaoListView
         'For undo command
         count = 0
 
-        str = ""
-        If Not m_undo Is Nothing Then
-            str = "tvadds" + m_undosep + GetItemData() + m_undosep
-        End If
+        str = "tvadds" + m_undosep + GetItemData() + m_undosep
 
         For i = 0 To data.Length - 1
 
@@ -242,8 +236,8 @@ Partial Public Class TaoListView
             ReNumber()
 
             'for undo item check befor data delete after data delete
+            str += GetItemData()
             If Not m_undo Is Nothing Then
-                str += GetItemData()
                 m_undo.Add(str)
             Else
                 RaiseEvent UndoRedoData(Me, str)

@@ -115,4 +115,16 @@ Public Class TaoListViewTests
         Assert.Equal({"tvsort", "A,3" & vbCrLf & "B,1" & vbCrLf & "C,2", "C,2" & vbCrLf & "B,1" & vbCrLf & "A,3"}, Split(raised, ChrW(2)))
     End Sub
 
+    <Fact>
+    Public Sub RowsAddedWithoutUndoListRaiseTheListBeforeAndAfter()
+        Dim tv As New TaoListView
+        tv.TaoDataSet({"No.", "名前", "値"}, {"l", "t", "s"}, {4, 10, 6}, {"A,3"})
+        Dim raised As String = Nothing
+        AddHandler tv.UndoRedoData, Sub(s, e) raised = e
+        tv.DataesAdd({"D,4"}, {0}, {SortOrder.Ascending}, True)
+        Assert.Equal({"tvadds", "A,3", "A,3" & vbCrLf & "D,4"}, Split(raised, ChrW(2)))
+        tv.DataesAdd({"E,5"}, 1)
+        Assert.Equal({"tvadds", "A,3" & vbCrLf & "D,4", "A,3" & vbCrLf & "D,4" & vbCrLf & "E,5"}, Split(raised, ChrW(2)))
+    End Sub
+
 End Class
