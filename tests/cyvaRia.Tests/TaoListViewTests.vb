@@ -127,4 +127,14 @@ Public Class TaoListViewTests
         Assert.Equal({"tvadds", "A,3" & vbCrLf & "D,4", "A,3" & vbCrLf & "D,4" & vbCrLf & "E,5"}, Split(raised, ChrW(2)))
     End Sub
 
+    <Fact>
+    Public Sub RowSubItemsEditedWithoutUndoListRaiseTheirRecord()
+        Dim tv As New TaoListView
+        tv.TaoDataSet({"No.", "名前", "値"}, {"l", "t", "s"}, {4, 10, 6}, {"A,3", "B,1"})
+        Dim raised As String = Nothing
+        AddHandler tv.UndoRedoData, Sub(s, e) raised = e
+        tv.SubIndexDataesEdit(1, {2}, {"9"})
+        Assert.Equal({"tvedit", "B,1", "1", "B,9"}, Split(raised, ChrW(2)))
+    End Sub
+
 End Class
