@@ -184,4 +184,17 @@ Public Class GeometryTests
     Public Sub TextFormattingWidth_FullWidthCutByBytes()
         Assert.Equal("あい" & vbCrLf & "う,1", taostring.TextFormatting("あいう,1", 4, ",", 0))
     End Sub
+
+    ' " + " で折り返す: 1文字の項 "3" の前の " + " でも折り返し、項は落ちない
+    <Fact>
+    Public Sub StringCut_OneCharTermBeforeSep()
+        Assert.Equal("12" & vbCrLf & " + 3" & vbCrLf & " + 45", taostring.StringCut("12 + 3 + 45", 5, " + "))
+    End Sub
+
+    ' 最初の項（全角2文字）が nLen バイトを超え、区切り " + " より文字数が少ない: 例外にならず nLen バイトで切る
+    <Fact>
+    Public Sub StringCut_ShortFirstTermLongerThanLine()
+        Assert.Equal("基", taostring.StringCut("基礎 + 柱", 2, " + "))
+    End Sub
+
 End Class

@@ -403,7 +403,7 @@ Public Module taostring
                               nLen As Integer,
                               sep As String) As String
         Dim result, lstr0, lstr, rstr As String
-        Dim n, nsep As Integer
+        Dim n As Integer
         If txt.IndexOf(vbCrLf) >= 0 Then
             Dim s() As String = Split(txt, vbCrLf)
             ' The array overload rewrites s in place, and each element goes through the
@@ -425,7 +425,6 @@ Public Module taostring
                     ' in lstr0 is overwritten.
                     result = lstr0
                 Else
-                    nsep = LenB(sep)
                     Do        ' 区切り文字列が含まれる場合
                         ' A rest with no sep after its start is cut at nLen bytes, as a line without sep is.
                         If n <= 0 Then result = rstr & StringLenBCut(lstr0, nLen) : Exit Do
@@ -441,8 +440,8 @@ Public Module taostring
                             End If
                             n = lstr0.LastIndexOf(sep)
                         Else
-                            ' Searches further left, stepping back by the byte length of sep.
-                            n = lstr0.LastIndexOf(sep, n - nsep)
+                            ' Searches further left for a sep that ends before this one.
+                            n = lstr0.LastIndexOf(sep, n - 1)
                         End If
                     Loop
                 End If
