@@ -197,4 +197,12 @@ Public Class GeometryTests
         Assert.Equal("基", taostring.StringCut("基礎 + 柱", 2, " + "))
     End Sub
 
+    ' 通常の書体から太字を外す: 太字は付かない
+    <Fact>
+    Public Sub FontStyleRemove_AbsentStyleStaysOff()
+        Using f As New Font(FontFamily.GenericSansSerif, 10), r As Font = taostring.FontStyleRemove(f, FontStyle.Bold)
+            Assert.Equal(FontStyle.Regular, r.Style)
+        End Using
+    End Sub
+
 End Class

@@ -719,7 +719,7 @@ Public Module taostring
 
     Public Function FontStyleRemove(fnt As Font,
                                     removestyle As FontStyle) As Font
-        Return New Font(fnt, fnt.style Xor removestyle)
+        Return New Font(fnt, fnt.style And Not removestyle)
     End Function
 
     Public Function ArabicToRoman(val As Integer) As String
