@@ -205,4 +205,10 @@ Public Class GeometryTests
         End Using
     End Sub
 
+    ' 区切り ":" の前が chrn を超え "," を含む: 折り返しても ":" と後ろの部分は残る
+    <Fact>
+    Public Sub StringsFormat_WrappedKeepsSepAndRest()
+        Assert.Equal("aaaaaaaaaa" & vbCrLf & "  aa,bb:v", taostring.StringsFormat("aaaaaaaaaaaa,bb:v", ":", 10, 2, ","))
+        Assert.Equal("aaaa,bbbb,cccc:value", taostring.StringsFormat("aaaa,bbbb,cccc:value", ":", 10, 2, ",").Replace(" ", ""))
+    End Sub
 End Class

@@ -775,8 +775,9 @@ Public Module taostring
                 Dim s2 As String = TextFormatting(str2, chrn, sepsep, topspn)
                 If s2.IndexOf(vbCrLf) > 0 Then
                     s2 = StringsFormat(s2, sep, chrn, topspn, sepsep)
-                    s2 &= str1
                 End If
+                ' sep and the text after it follow the last line, as in the branch below.
+                If i1 > 0 Then s2 &= sep & str1
                 s(i) = s2
             ElseIf i1 > 0 Then
                 ' s(i) is read again because the first split consumed str1.
