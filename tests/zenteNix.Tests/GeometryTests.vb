@@ -184,4 +184,31 @@ Public Class GeometryTests
     Public Sub TextFormattingWidth_FullWidthCutByBytes()
         Assert.Equal("あい" & vbCrLf & "う,1", taostring.TextFormatting("あいう,1", 4, ",", 0))
     End Sub
+
+    ' " + " で折り返す: 1文字の項 "3" の前の " + " でも折り返し、項は落ちない
+    <Fact>
+    Public Sub StringCut_OneCharTermBeforeSep()
+        Assert.Equal("12" & vbCrLf & " + 3" & vbCrLf & " + 45", taostring.StringCut("12 + 3 + 45", 5, " + "))
+    End Sub
+
+    ' 最初の項（全角2文字）が nLen バイトを超え、区切り " + " より文字数が少ない: 例外にならず nLen バイトで切る
+    <Fact>
+    Public Sub StringCut_ShortFirstTermLongerThanLine()
+        Assert.Equal("基", taostring.StringCut("基礎 + 柱", 2, " + "))
+    End Sub
+
+    ' 通常の書体から太字を外す: 太字は付かない
+    <Fact>
+    Public Sub FontStyleRemove_AbsentStyleStaysOff()
+        Using f As New Font(FontFamily.GenericSansSerif, 10), r As Font = taostring.FontStyleRemove(f, FontStyle.Bold)
+            Assert.Equal(FontStyle.Regular, r.Style)
+        End Using
+    End Sub
+
+    ' 区切り ":" の前が chrn を超え "," を含む: 折り返しても ":" と後ろの部分は残る
+    <Fact>
+    Public Sub StringsFormat_WrappedKeepsSepAndRest()
+        Assert.Equal("aaaaaaaaaa" & vbCrLf & "  aa,bb:v", taostring.StringsFormat("aaaaaaaaaaaa,bb:v", ":", 10, 2, ","))
+        Assert.Equal("aaaa,bbbb,cccc:value", taostring.StringsFormat("aaaa,bbbb,cccc:value", ":", 10, 2, ",").Replace(" ", ""))
+    End Sub
 End Class
