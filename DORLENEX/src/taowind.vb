@@ -606,7 +606,7 @@ Public Module taowind
             groupcode = CInt(g_yanemen(kaiindex, idx).F)
             rcenter = New PointF(g_yanemen(kaiindex, idx).Gx, g_yanemen(kaiindex, idx).Gy)
             onaka = PolyInside(polyout, rcenter, polymin, polymax)
-            If onaka = 1 Then
+            If onaka = 1 AndAlso groupcode <> groupno Then
                 olddelete = True
                 Exit For
             End If

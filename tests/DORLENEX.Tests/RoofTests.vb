@@ -153,6 +153,18 @@ Public Class RoofTests
     End Sub
 
     ''' <summary>
+    ''' 吹抜け on the sample's 3F, the seismic roof in two groups: group 1's own roof planes lie in
+    ''' its outline, which is no void; a plane of group 2 there is one
+    ''' </summary>
+    <Fact>
+    Public Sub RoofVoidIsAPlaneOfAnotherGroupInsideTheOutline()
+        Dim y = TwoRoofGroupsOn3F()
+        Assert.False(DORLENEX.taowind.FukinukeYane(1, 1))
+        y(1, 0).F = 2
+        Assert.True(DORLENEX.taowind.FukinukeYane(1, 1))
+    End Sub
+
+    ''' <summary>
     ''' the seismic roof outlines of the sample (2 storeys, seismic roof on 2F and on 3F above the top
     ''' storey): both floors hold seismic roof and both give an outline, so the check is true
     ''' </summary>
