@@ -981,8 +981,9 @@ Public Module taowind
             YanemenLevelCalc(g_yanemen(kaiindex, idx))
             modify = True
         Next
-        ' The modified flag is set to False when the floor has no roof planes.
-        g_appdata.g_modify = modify
+        ' The modified flag is set only when a roof plane was recalculated; with no roof planes
+        ' on the floor it keeps what earlier edits left.
+        If modify Then g_appdata.g_modify = True
         Dim omsg As String
         If modify Then
             omsg = kaino.ToString & " F の屋根面レベルを変更しました"

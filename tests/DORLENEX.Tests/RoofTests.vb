@@ -119,6 +119,24 @@ Public Class RoofTests
     End Sub
 
     ''' <summary>
+    ''' 屋根面レベル再計算 on the sample's 2F, which holds no roof planes, after an unsaved edit: no
+    ''' plane is worked out again and the house is still marked as changed
+    ''' </summary>
+    <Fact>
+    Public Sub RoofLevelRecalcOnAFloorWithoutRoofPlanesKeepsTheHouseChanged()
+        Dim main As DORLENEX.Taomainin = MainTests.MainWindow()
+        Assert.Equal(0, main.NewProjectJob(CalcTests.SampleHouse()))
+        DORLENEX.taowood4.g_appdata.g_modify = True
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)?.Close()
+        t.Start()
+        DORLENEX.taowind.YanemenLevelReCalc(2)
+        t.Stop()
+        Assert.True(DORLENEX.taowood4.g_appdata.g_modify)
+        DORLENEX.taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' the group level check (風圧力 and 立面図 run it first) on the sample's 3F hip roof in two
     ''' groups, the seismic roof given a group-2 piece beside it: the south face and the east hip in
     ''' group 2, the north face and the west hip in group 1, each hip's heights raised 0.1. Each hip's
