@@ -752,6 +752,7 @@ Public Module taowind
         Dim overcheck As Integer
         Dim outno As ArrayList
         Dim outb As ArrayList
+        Dim delmark(0 To ocount - 1) As Boolean
 
         Dim idx As Integer
         For idx = 0 To ocount - 1
@@ -765,10 +766,10 @@ Public Module taowind
                     overcheck = PolyOverlap(outa(idx), outa(idx2))
                     If overcheck = 1 Then
                         outb.Add(outa(idx2))
-                        ' The mark is inserted into the caller's polygon lists. Any polygon
-                        ' containing an empty PointF, including a real vertex at (0,0), is treated
-                        ' as marked and is not kept on its own.
-                        outa(idx2).Insert(0, New PointF)    '消去マーク
+                        ' The mark is kept beside the polygons, so the caller's polygon lists and
+                        ' the returned groups hold only their own vertices. A marked polygon is not
+                        ' kept on its own.
+                        delmark(idx2) = True    '消去マーク
                     End If
                 End If
             Next
@@ -776,7 +777,7 @@ Public Module taowind
                 outb.Insert(0, outa(idx))
                 outno.Add(outb)
             Else
-                If outa(idx).Contains(New PointF) = False Then outno.Add(outa(idx))
+                If delmark(idx) = False Then outno.Add(outa(idx))
             End If
         Next
         Return outno

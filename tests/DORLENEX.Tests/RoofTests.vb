@@ -243,4 +243,20 @@ Public Class RoofTests
         Dim pieces As ArrayList = DORLENEX.taopolygon.PolygonExclude_A(face, hakama)
         Assert.Equal(0.052, Math.Round(zenteNix.taogrfx.PolyArea(zenteNix.taovalue.ArrayList2PointF(pieces, 0)), 3))
     End Sub
+
+    ''' <summary>
+    ''' 中抜け: a 2×2 square inside an 8×8 one makes one group of the two, each polygon with only its
+    ''' own five vertices, in the group and in the list handed in
+    ''' </summary>
+    <Fact>
+    Public Sub HollowGroupKeepsThePolygonsVertices()
+        Dim outer As New ArrayList From {New PointF(1, 1), New PointF(9, 1), New PointF(9, 9), New PointF(1, 9), New PointF(1, 1)}
+        Dim inner As New ArrayList From {New PointF(3, 3), New PointF(5, 3), New PointF(5, 5), New PointF(3, 5), New PointF(3, 3)}
+        Dim groups As ArrayList = DORLENEX.taowind.GroupNakanukeOutLine(New ArrayList From {outer, inner})
+        Assert.Equal(1, groups.Count)
+        Dim group As ArrayList = groups(0)
+        Assert.Equal(2, group.Count)
+        Assert.Equal({5, 5}, {CType(group(0), ArrayList).Count, CType(group(1), ArrayList).Count})
+        Assert.Equal(5, inner.Count)
+    End Sub
 End Class
