@@ -119,6 +119,24 @@ Public Class RoofTests
     End Sub
 
     ''' <summary>
+    ''' 屋根面レベル再計算 on the sample's 2F, which holds no roof planes, after an unsaved edit: no
+    ''' plane is worked out again and the house is still marked as changed
+    ''' </summary>
+    <Fact>
+    Public Sub RoofLevelRecalcOnAFloorWithoutRoofPlanesKeepsTheHouseChanged()
+        Dim main As DORLENEX.Taomainin = MainTests.MainWindow()
+        Assert.Equal(0, main.NewProjectJob(CalcTests.SampleHouse()))
+        DORLENEX.taowood4.g_appdata.g_modify = True
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub() Application.OpenForms.Cast(Of Form).LastOrDefault(Function(o) o.Modal)?.Close()
+        t.Start()
+        DORLENEX.taowind.YanemenLevelReCalc(2)
+        t.Stop()
+        Assert.True(DORLENEX.taowood4.g_appdata.g_modify)
+        DORLENEX.taowood4.g_appdata.g_modify = False
+    End Sub
+
+    ''' <summary>
     ''' the group level check (風圧力 and 立面図 run it first) on the sample's 3F hip roof in two
     ''' groups, the seismic roof given a group-2 piece beside it: the south face and the east hip in
     ''' group 2, the north face and the west hip in group 1, each hip's heights raised 0.1. Each hip's
@@ -150,6 +168,18 @@ Public Class RoofTests
         DORLENEX.taowood4.YanemenLevelChange(1, 1, 0.1!)
         DORLENEX.taowind.GroupLevelCheck()
         Assert.Equal({0, 1.274}, {Height(y(1, 1), 10.465!, 2.275!), Height(y(1, 1), 7.28!, 5.46!)})
+    End Sub
+
+    ''' <summary>
+    ''' 吹抜け on the sample's 3F, the seismic roof in two groups: group 1's own roof planes lie in
+    ''' its outline, which is no void; a plane of group 2 there is one
+    ''' </summary>
+    <Fact>
+    Public Sub RoofVoidIsAPlaneOfAnotherGroupInsideTheOutline()
+        Dim y = TwoRoofGroupsOn3F()
+        Assert.False(DORLENEX.taowind.FukinukeYane(1, 1))
+        y(1, 0).F = 2
+        Assert.True(DORLENEX.taowind.FukinukeYane(1, 1))
     End Sub
 
     ''' <summary>
@@ -212,5 +242,21 @@ Public Class RoofTests
         Dim hakama As PointF() = {New PointF(5.005, 2.275), New PointF(5.915, 2.275), New PointF(5.46, 2.73), New PointF(5.005, 2.275)}
         Dim pieces As ArrayList = DORLENEX.taopolygon.PolygonExclude_A(face, hakama)
         Assert.Equal(0.052, Math.Round(zenteNix.taogrfx.PolyArea(zenteNix.taovalue.ArrayList2PointF(pieces, 0)), 3))
+    End Sub
+
+    ''' <summary>
+    ''' 中抜け: a 2×2 square inside an 8×8 one makes one group of the two, each polygon with only its
+    ''' own five vertices, in the group and in the list handed in
+    ''' </summary>
+    <Fact>
+    Public Sub HollowGroupKeepsThePolygonsVertices()
+        Dim outer As New ArrayList From {New PointF(1, 1), New PointF(9, 1), New PointF(9, 9), New PointF(1, 9), New PointF(1, 1)}
+        Dim inner As New ArrayList From {New PointF(3, 3), New PointF(5, 3), New PointF(5, 5), New PointF(3, 5), New PointF(3, 3)}
+        Dim groups As ArrayList = DORLENEX.taowind.GroupNakanukeOutLine(New ArrayList From {outer, inner})
+        Assert.Equal(1, groups.Count)
+        Dim group As ArrayList = groups(0)
+        Assert.Equal(2, group.Count)
+        Assert.Equal({5, 5}, {CType(group(0), ArrayList).Count, CType(group(1), ArrayList).Count})
+        Assert.Equal(5, inner.Count)
     End Sub
 End Class
