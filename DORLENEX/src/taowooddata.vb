@@ -1839,9 +1839,10 @@ Module taowooddata
                 If colmmem(index, lastindex).Area = 0 Then
                     Exit For
                 End If
-                ' Entries with a negative area, or with Gx not above 0, are skipped without ending
-                ' the floor. Their numbers are not reused, so saved entry numbers can have gaps.
-                If colmmem(index, lastindex).Area > 0 AndAlso colmmem(index, lastindex).Gx > 0 Then
+                ' Entries with Gx not above 0 are skipped without ending the floor. Their numbers
+                ' are not reused, so saved entry numbers can have gaps. A negative area (a polygon
+                ' drawn clockwise) is written as it is.
+                If colmmem(index, lastindex).Gx > 0 Then
                     kdline = "=" & datakai.ToString & "," & (lastindex + 1).ToString & ","
                     Dim datahst As String
                     datahst = colmmem(index, lastindex).SaveData

@@ -102,6 +102,30 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ClockwisePolygonFloorSurvivesSaveAndOpen()
+        taowood4.g_appdata = Nothing
+        Dim main As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
+        main.m_taolicence = New zenteNix.taoLicence
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        OpenProject(CalcTests.SampleHouse())
+        ' a 1F seismic floor polygon clicked clockwise: its signed area is negative
+        Dim poly As Drawing.PointF() = {New Drawing.PointF(15.47F, 12.74F), New Drawing.PointF(18.2F, 12.74F),
+                                        New Drawing.PointF(18.2F, 10.01F), New Drawing.PointF(15.47F, 10.01F)}
+        taowood4.TaoPolyMemberAdd(taowood4.TaoMember.EYUKA3, 1, taowood4.MakeTaoPolymember(poly, {1.0F}))
+        Assert.True(taowood4.g_e3yuka(0, 0).Area < 0)
+
+        Dim saved As String = Path.Combine(dir, "saved.twh")
+        Assert.True(taowooddata.ProjectSave(saved, ".twh"))
+
+        OpenProject(saved)
+        Assert.Equal(1, taowood4.g_e3yuka.GetLength(1))
+        Assert.Equal(4, taowood4.g_e3yuka(0, 0).pos.Length)
+        Assert.Equal(18.2F, taowood4.g_e3yuka(0, 0).pos(1).X)
+    End Sub
+
+    <Fact>
     Public Sub ProjectWithUpperCaseExtensionAndZaiProjectAreKnown()
         Dim dir As String = TempDir()
         taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
