@@ -180,4 +180,26 @@ Public Class FileTests
         Assert.Equal("D:\x.twh", taofile.taoRelative2FullPath("D:\x.twh"))
     End Sub
 
+    <Fact>
+    Public Sub BackupNameStampReadsBackAsTheTimeItWasMade()
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        taowood4.g_appdata = Nothing
+        Dim t As Date = Now
+        Dim before As New Date(t.Year, t.Month, t.Day, t.Hour, t.Minute, t.Second)
+        Dim name As String = taofile.BackUpFileName()
+        Dim stamp As String = name.Substring(name.LastIndexOf("_") + 1).Replace(".twh", "")
+        Dim flags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+        Dim d As Date = CDate(GetType(taowood4).GetMethod("DateStringToDateTime", flags).Invoke(Nothing, {stamp}))
+        Assert.InRange(d, before, Now)
+        ' six backups of one project: the five newest are kept, found by the same stamp
+        Dim files(5) As String
+        For i As Integer = 0 To 5
+            files(i) = dir & "\backup\a_2024051710000" & i & ".twh"
+        Next
+        Dim kept() As String = CType(GetType(taowood4).GetMethod("SameBackUp5", flags).Invoke(Nothing, {files}), String())
+        Assert.Equal({files(5), files(4), files(3), files(2), files(1)}, kept)
+    End Sub
+
 End Class
