@@ -706,7 +706,7 @@ Partial Public Module taowood4
         Dim sakjk As New ArrayList  '残して削除アイテム
         Dim rte() As String
 
-        For kk As Integer = 0 To lnas - 1
+        For kk As Integer = 0 To lnas
             mae = files(kk)
             If backflis.Contains(kk) = False Then
                 mae = Regex.Replace(mae, kizionly, "")

@@ -202,4 +202,12 @@ Public Class FileTests
         Assert.Equal({files(5), files(4), files(3), files(2), files(1)}, kept)
     End Sub
 
+    <Fact>
+    Public Sub BackupsOfTwoProjectsAreBothKept()
+        Dim files() As String = {"C:\backup\a_20240517100000.twh", "C:\backup\b_20240517100000.twh"}
+        Dim flags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
+        Dim kept() As String = CType(GetType(taowood4).GetMethod("SameBackUp5", flags).Invoke(Nothing, {files}), String())
+        Assert.Equal(files, kept)
+    End Sub
+
 End Class
