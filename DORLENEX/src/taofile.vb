@@ -150,7 +150,7 @@ Module taofile
             If g_appdata.g_datafile <> "" Then name = IO.Path.GetFileNameWithoutExtension(g_appdata.g_datafile)
             If g_appdata.g_datatype <> "" Then ext = g_appdata.g_datatype
         End If
-        Return folder & "\" & name & "_" & Now.ToString("yyyyMMddHHmmss") & ext
+        Return folder & "\" & name & "_" & Now.ToString("yyyyMMdd HHmmss") & ext
     End Function
 
     ''' <summary>

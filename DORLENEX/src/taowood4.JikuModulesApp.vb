@@ -698,7 +698,7 @@ Partial Public Module taowood4
         Next
     End Sub
     Private Function SameBackUp5(ByVal files() As String) As String()
-        Dim kizionly As String = "\d{14}"
+        Dim kizionly As String = "\d{8} \d{6}"
         Dim mae, con As String
         Dim lnas As Integer = files.Length - 1
         Dim backflis As New ArrayList '削除アイテム番号
@@ -769,9 +769,9 @@ Partial Public Module taowood4
     Private Function DateStringToDateTime(ByVal backupdate As String) As Date
         Dim dd As String = backupdate.Substring(0, 4) & "/"
         dd = dd & backupdate.Substring(4, 2) & "/"
-        dd = dd & backupdate.Substring(6, 2) & " " & backupdate.Substring(8, 2) & ":"
-        dd = dd & backupdate.Substring(10, 2) & ":"
-        dd = dd & backupdate.Substring(12, 2)
+        dd = dd & backupdate.Substring(6, 5) & ":"
+        dd = dd & backupdate.Substring(11, 2) & ":"
+        dd = dd & backupdate.Substring(13, 2)
         Dim udd As Date = Date.Parse(dd)
         Return udd
     End Function

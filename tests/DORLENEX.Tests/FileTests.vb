@@ -196,7 +196,7 @@ Public Class FileTests
         ' six backups of one project: the five newest are kept, found by the same stamp
         Dim files(5) As String
         For i As Integer = 0 To 5
-            files(i) = dir & "\backup\a_2024051710000" & i & ".twh"
+            files(i) = dir & "\backup\a_20240517 10000" & i & ".twh"
         Next
         Dim kept() As String = CType(GetType(taowood4).GetMethod("SameBackUp5", flags).Invoke(Nothing, {files}), String())
         Assert.Equal({files(5), files(4), files(3), files(2), files(1)}, kept)
@@ -204,7 +204,7 @@ Public Class FileTests
 
     <Fact>
     Public Sub BackupsOfTwoProjectsAreBothKept()
-        Dim files() As String = {"C:\backup\a_20240517100000.twh", "C:\backup\b_20240517100000.twh"}
+        Dim files() As String = {"C:\backup\a_20240517 100000.twh", "C:\backup\b_20240517 100000.twh"}
         Dim flags = Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic
         Dim kept() As String = CType(GetType(taowood4).GetMethod("SameBackUp5", flags).Invoke(Nothing, {files}), String())
         Assert.Equal(files, kept)
