@@ -706,7 +706,7 @@ Partial Public Module taowood4
         Dim sakjk As New ArrayList  '残して削除アイテム
         Dim rte() As String
 
-        For kk As Integer = 0 To lnas - 1
+        For kk As Integer = 0 To lnas
             mae = files(kk)
             If backflis.Contains(kk) = False Then
                 mae = Regex.Replace(mae, kizionly, "")
@@ -769,9 +769,9 @@ Partial Public Module taowood4
     Private Function DateStringToDateTime(ByVal backupdate As String) As Date
         Dim dd As String = backupdate.Substring(0, 4) & "/"
         dd = dd & backupdate.Substring(4, 2) & "/"
-        dd = dd & backupdate.Substring(8, 3) & ":"
-        dd = dd & backupdate.Substring(10, 2) & ":"
-        dd = dd & backupdate.Substring(12, 2)
+        dd = dd & backupdate.Substring(6, 5) & ":"
+        dd = dd & backupdate.Substring(11, 2) & ":"
+        dd = dd & backupdate.Substring(13, 2)
         Dim udd As Date = Date.Parse(dd)
         Return udd
     End Function
