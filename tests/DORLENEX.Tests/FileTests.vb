@@ -42,6 +42,21 @@ Public Class FileTests
         taowooddata.TaoMemberRead(filename)
     End Sub
 
+    ''' <summary>
+    ''' the main form with its licence object made first, as in the program, then the sample opened
+    ''' with a temporary folder as the application folder; returns that folder
+    ''' </summary>
+    Private Shared Function SampleOpenedInATempFolder() As String
+        taowood4.g_appdata = Nothing
+        Dim main As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
+        main.m_taolicence = New zenteNix.taoLicence
+        Dim dir As String = TempDir()
+        taowood4.g_apppath = dir
+        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
+        OpenProject(CalcTests.SampleHouse())
+        Return dir
+    End Function
+
     <Fact>
     Public Sub ProjectSavedAndOpenedAgainKeepsMembersAndSettings()
         ' As in the program, the main form (whose licence object stamps the save) is made before
@@ -83,13 +98,7 @@ Public Class FileTests
 
     <Fact>
     Public Sub CoverTitleAndWindNotesOfManyLinesSurviveSaveAndOpen()
-        taowood4.g_appdata = Nothing
-        Dim main As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
-        main.m_taolicence = New zenteNix.taoLicence
-        Dim dir As String = TempDir()
-        taowood4.g_apppath = dir
-        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
-        OpenProject(CalcTests.SampleHouse())
+        Dim dir As String = SampleOpenedInATempFolder()
         taowood4.g_appdata.g_covertitle = "耐震診断書"
         taowood4.g_appdata.g_windnewsdata = "一行目" & vbCrLf & "二行目"
 
@@ -103,13 +112,7 @@ Public Class FileTests
 
     <Fact>
     Public Sub ClockwisePolygonFloorSurvivesSaveAndOpen()
-        taowood4.g_appdata = Nothing
-        Dim main As Taomainin = Global.DORLENEX.My.MyProject.Forms.Taomainin
-        main.m_taolicence = New zenteNix.taoLicence
-        Dim dir As String = TempDir()
-        taowood4.g_apppath = dir
-        taowood4.g_appini = New clsIniProf(Path.Combine(dir, "DORLENEX.ini"))
-        OpenProject(CalcTests.SampleHouse())
+        Dim dir As String = SampleOpenedInATempFolder()
         ' a 1F seismic floor polygon clicked clockwise: its signed area is negative
         Dim poly As Drawing.PointF() = {New Drawing.PointF(15.47F, 12.74F), New Drawing.PointF(18.2F, 12.74F),
                                         New Drawing.PointF(18.2F, 10.01F), New Drawing.PointF(15.47F, 10.01F)}
